@@ -1,0 +1,53 @@
+Partial Class FrmEinstellungen
+  Inherits System.Windows.Forms.Form
+
+  Friend WithEvents but_Uebernehmen As System.Windows.Forms.Button
+  Friend WithEvents but_Abbrechen As System.Windows.Forms.Button
+  Friend WithEvents grb_LaufMehrfach As System.Windows.Forms.GroupBox
+  Friend WithEvents grb_Anwendung As System.Windows.Forms.GroupBox
+  Friend WithEvents chk_APPImmerVorne As System.Windows.Forms.CheckBox
+  Friend WithEvents chk_BarCodeImmerWaehlbar As System.Windows.Forms.CheckBox
+  Friend WithEvents anz_Demarkiert As System.Windows.Forms.PictureBox
+  Friend WithEvents anz_Markiert As System.Windows.Forms.PictureBox
+  Friend WithEvents chk_APPMinimieren As System.Windows.Forms.CheckBox
+  Friend WithEvents chk_AufBarCodeFokusSetzen As System.Windows.Forms.CheckBox
+  Friend WithEvents but_Listenpfad As System.Windows.Forms.Button
+  Friend WithEvents tbx_AnzeigeDauerBeiBarcodestart As System.Windows.Forms.TextBox
+  Friend WithEvents lbl_VerzuegerungszeitStartBarcode As System.Windows.Forms.Label
+  Friend WithEvents chk_BildBeiBCAnzeigen As System.Windows.Forms.CheckBox
+  Friend WithEvents lbl_s As System.Windows.Forms.Label
+  Friend WithEvents anz_MessungLaeuft As System.Windows.Forms.PictureBox
+  Friend WithEvents anz_Abgeschlossen As System.Windows.Forms.PictureBox
+  Friend WithEvents lbl_MessungLaeuft As System.Windows.Forms.Label
+  Friend WithEvents lbl_PPMessungAbgeschlossen As System.Windows.Forms.Label
+  Friend WithEvents lbl_Deaktiviert As System.Windows.Forms.Label
+  Friend WithEvents lbl_Aktiviert As System.Windows.Forms.Label
+  Friend WithEvents ChkProgrammAuswahlSperren As System.Windows.Forms.CheckBox
+  Friend WithEvents chk_BestaetigungBeiPPStartMitBCOhneBestaetigungMehrfachlauf As System.Windows.Forms.CheckBox
+  Friend WithEvents but_APPEinstellungenPfadSetzen As System.Windows.Forms.Button
+  Friend WithEvents chkMessungMitLokalerProgrammKopie As System.Windows.Forms.CheckBox
+  Friend WithEvents butTempOrdnerFuerMessablauf As System.Windows.Forms.Button
+  Friend WithEvents butProzessliste As System.Windows.Forms.Button
+  Friend WithEvents lbl_S2 As System.Windows.Forms.Label
+  Friend WithEvents txtVerzoegerungszeitBeiBCStart As System.Windows.Forms.TextBox
+  Friend WithEvents lblVerzoegerungszeitBeiBCStart As System.Windows.Forms.Label
+  Friend WithEvents chkMehrfachlauf As System.Windows.Forms.CheckBox
+  Friend WithEvents chkEinzelllauf As System.Windows.Forms.CheckBox
+  Friend WithEvents cbx_KurzberichtAnzeigen As System.Windows.Forms.CheckBox
+  Friend WithEvents chkProgrammMitDoppelklickStarten As System.Windows.Forms.CheckBox
+  Friend WithEvents grpBarcode As System.Windows.Forms.GroupBox
+  Friend WithEvents butTrennmusterDefinieren As System.Windows.Forms.Button
+  Friend WithEvents anz_AbgeschlossenMasseOOT As System.Windows.Forms.PictureBox
+  Friend WithEvents lbl_PPMessungAbgeschlossenMasseOOT As System.Windows.Forms.Label
+  Friend WithEvents tabAllgemein As System.Windows.Forms.TabPage
+  Friend WithEvents tabEinzellauf As System.Windows.Forms.TabPage
+  Friend WithEvents tabMehrfachlauf As System.Windows.Forms.TabPage
+  Friend WithEvents tabPalettenlauf As System.Windows.Forms.TabPage
+  Friend WithEvents chk_ParameterEingabemoeglichkeitBeiPalettenlaufSperren As System.Windows.Forms.CheckBox
+  Friend WithEvents grb_LaufEinzell As System.Windows.Forms.GroupBox
+  Friend WithEvents anz_AbgeschlossenMasseOOTEinzell As System.Windows.Forms.PictureBox
+  Friend WithEvents lbl_PPMessungAbgeschlossenMasseOOTEinzell As System.Windows.Forms.Label
+  Friend WithEvents lbl_PPMessungAbgeschlossenEinzell As System.Windows.Forms.Label
+  Friend WithEvents anz_AbgeschlossenEinzell As System.Windows.Forms.PictureBox
+  Friend WithEvents chk_BestaetigungBeiPPStartMitBCOhneBestaetigungPalettenlauf As System.Windows.Forms.CheckBox
+End Class

@@ -1,0 +1,49 @@
+Partial Class FrmEinstellungen
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkUseAddOnAfterCreatingFileForSettingsByPalletRun As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents dgvUseAddOnAfterCreatingFileForSettingsByPalletRun As Global.System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn6 As Global.System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents butApplikationPfadSetzen As Global.System.Windows.Forms.Button
+    Friend WithEvents chkAplicationRun As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents chkUseAddOnStartOfOperatorInterface As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents dgvUseAddOnStartOfOperatorInterface As Global.System.Windows.Forms.DataGridView
+    Friend WithEvents chkUseAddOnAfterPartProgramWasOpen As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents dgvUseAddOnAfterPartProgramWasOpen As Global.System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn8 As Global.System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents SettingsToolTip As Global.System.Windows.Forms.ToolTip
+    Friend WithEvents anz_AbgeschlossenMasseCritEinzel As Global.System.Windows.Forms.PictureBox
+    Friend WithEvents lbl_PPMessungAbgeschlossenMasseCritEinzel As Global.System.Windows.Forms.Label
+    Friend WithEvents anz_AbgeschlossenMasseCrit As Global.System.Windows.Forms.PictureBox
+    Friend WithEvents lbl_PPMessungAbgeschlossenMasseCrit As Global.System.Windows.Forms.Label
+    Friend WithEvents ChkUseAddOnAfterClosingOfPictureForm As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents DgvUseAddOnAfterClosingOfPictureForm As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn9 As Global.System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Chk_ShowClampingNumber As System.Windows.Forms.CheckBox
+    Friend WithEvents Chk_OriginAfterAbortPallet As System.Windows.Forms.CheckBox
+    Friend WithEvents Chk_OriginAfterAbortMulti As System.Windows.Forms.CheckBox
+    Friend WithEvents chk_BestaetigungBeiPPStartManuellOhneBestaetigungPalettenlauf As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents LblConfirmMeasPallet As Global.System.Windows.Forms.Label
+    Friend WithEvents ChkRestartPallet As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents ChkNextMrPallet As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents ChkAbortPallet As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents chkBestaetigungBeiPPStartManuellOhneBestaetigungEinfachlauf As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents LblConfirmMeasSingle As Global.System.Windows.Forms.Label
+    Friend WithEvents ChkMsgMoveWristPallet As Global.System.Windows.Forms.CheckBox
+    Friend WithEvents TlpGeneral As Global.System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents PanSingle As Global.System.Windows.Forms.Panel
+    Friend WithEvents PanMulti As Windows.Forms.Panel
+    Friend WithEvents PanPallet As Windows.Forms.Panel
+    Friend WithEvents PanAddOns As Windows.Forms.Panel
+    Friend WithEvents GrpAvailableClosingOptionsPallet As Windows.Forms.GroupBox
+    Friend WithEvents LblAttentionMoveWristPallet As Windows.Forms.Label
+    Friend WithEvents LblAttentionMoveWristMulti As Windows.Forms.Label
+    Friend WithEvents ChkMsgMoveWristMulti As Windows.Forms.CheckBox
+    Friend WithEvents GrpAvailableClosingOptionsMulti As Windows.Forms.GroupBox
+    Friend WithEvents ChkAbortMulti As Windows.Forms.CheckBox
+    Friend WithEvents ChkNextMrMulti As Windows.Forms.CheckBox
+    Friend WithEvents ChkRestartMulti As Windows.Forms.CheckBox
+    Friend WithEvents ChkLoadDefaultValPallet As Windows.Forms.CheckBox
+    Friend WithEvents DataGridViewTextBoxColumn7 As Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TabPcd As Windows.Forms.TabPage
+End Class

@@ -1,0 +1,4 @@
+Partial Class FrmHaupt
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,49 @@
+Partial Class FrmHaupt
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DateiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BeendenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MessauftragEinrichten As System.Windows.Forms.OpenFileDialog
+    Public WithEvents TimerMessAblaufStart As System.Windows.Forms.Timer
+    Friend WithEvents too_StatusLebel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents MessauftragToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ÖffnenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SpeichernToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DateiToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MessauftragToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ÖffnenToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SpeichernToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuLeiste As System.Windows.Forms.MenuStrip
+    Friend WithEvents DateiToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MessauftragToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SpeichernToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ÖffnenToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BeendenToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DateiMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BeendenMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MessauftragMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OeffnenMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SpeichernMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tooStatus As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents StatusText As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents InfoMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NeuMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProgrammeAusOrdnerMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Ordnerauswahl As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents EinzelllaufRegister As System.Windows.Forms.TabPage
+    Friend WithEvents MehrfacheLaufRegister As System.Windows.Forms.TabPage
+    Friend WithEvents dgvMessauftragMehrfachlauf As System.Windows.Forms.DataGridView
+    Friend WithEvents but_PPHinzu As System.Windows.Forms.Button
+    Friend WithEvents ImportierenMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents but_MessungStarten As System.Windows.Forms.Button
+    Friend WithEvents ExtrasMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EinstellungenMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProgrammStartenMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DataGridViewImageColumn1 As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents SicherheitMenu As ToolStripMenuItem
+    Public WithEvents TimerStarttimer As Timer
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents dgvMessauftragEinzell As DataGridView
+    Friend WithEvents LizenzinfoMenu As ToolStripMenuItem
+End Class
