@@ -368,8 +368,8 @@ Public Class Updater
                             exeStream.CopyTo(fileStream)
                         End Using
                     End Using
-                    Dim fileVersionInfo = FileVersionInfo.GetVersionInfo(tempExePath)
-                    _downloadVersion = New Version(fileVersionInfo.FileVersion.Trim())
+                    Dim versionInfo = FileVersionInfo.GetVersionInfo(tempExePath)
+                    _downloadVersion = New Version(versionInfo.FileVersion.Trim())
                     Return _downloadVersion > _callerFileVersion
                 Catch
                 Finally
