@@ -1,4 +1,4 @@
-Public Class FrmAnzeigeBildGruppe
+Partial Public Class FrmAnzeigeBildGruppe
 #Region "Anzeige Bild"
     ''' <summary>
     ''' The window is maximized and borderless; a click on the picture closes it and returns to

@@ -22,8 +22,16 @@ Partial Class FrmAnzeigeBildGruppe
     'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Me.pic_Anzeige = New System.Windows.Forms.PictureBox()
+        Me.BtnZurueck = New System.Windows.Forms.Button()
+        Me.LblCurrentHdrText = New System.Windows.Forms.Label()
+        Me.LblHeaderText = New System.Windows.Forms.Label()
+        Me.panz = New System.Windows.Forms.PictureBox()
+        Me.Tmr = New System.Windows.Forms.Timer(Me.components)
+        Me.Timer1Anzeigebildgruppe = New System.Windows.Forms.Timer(Me.components)
         CType(Me.pic_Anzeige, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.panz, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'pic_Anzeige
@@ -39,12 +47,61 @@ Partial Class FrmAnzeigeBildGruppe
         Me.pic_Anzeige.TabIndex = 1
         Me.pic_Anzeige.TabStop = False
         '
+        'BtnZurueck
+        '
+        Me.BtnZurueck.Location = New System.Drawing.Point(12, 14)
+        Me.BtnZurueck.Name = "BtnZurueck"
+        Me.BtnZurueck.Size = New System.Drawing.Size(75, 30)
+        Me.BtnZurueck.TabIndex = 0
+        Me.BtnZurueck.Text = "<<"
+        Me.BtnZurueck.UseVisualStyleBackColor = True
+        Me.BtnZurueck.Visible = False
+        '
+        'LblCurrentHdrText
+        '
+        Me.LblCurrentHdrText.AutoSize = True
+        Me.LblCurrentHdrText.Location = New System.Drawing.Point(100, 14)
+        Me.LblCurrentHdrText.Name = "LblCurrentHdrText"
+        Me.LblCurrentHdrText.Size = New System.Drawing.Size(0, 15)
+        Me.LblCurrentHdrText.TabIndex = 3
+        Me.LblCurrentHdrText.Visible = False
+        '
+        'LblHeaderText
+        '
+        Me.LblHeaderText.AutoSize = True
+        Me.LblHeaderText.Location = New System.Drawing.Point(400, 14)
+        Me.LblHeaderText.Name = "LblHeaderText"
+        Me.LblHeaderText.Size = New System.Drawing.Size(0, 15)
+        Me.LblHeaderText.TabIndex = 4
+        Me.LblHeaderText.Visible = False
+        '
+        'panz
+        '
+        Me.panz.Location = New System.Drawing.Point(12, 14)
+        Me.panz.Name = "panz"
+        Me.panz.Size = New System.Drawing.Size(16, 16)
+        Me.panz.TabIndex = 5
+        Me.panz.TabStop = False
+        Me.panz.Visible = False
+        '
+        'Tmr
+        '
+        Me.Tmr.Interval = 100
+        '
+        'Timer1Anzeigebildgruppe
+        '
+        Me.Timer1Anzeigebildgruppe.Interval = 1000
+        '
         'frmAnzeigeBildGruppe
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(19, Byte), Integer), CType(CType(46, Byte), Integer), CType(CType(53, Byte), Integer))
         Me.ClientSize = New System.Drawing.Size(883, 669)
+        Me.Controls.Add(Me.BtnZurueck)
+        Me.Controls.Add(Me.LblCurrentHdrText)
+        Me.Controls.Add(Me.LblHeaderText)
+        Me.Controls.Add(Me.panz)
         Me.Controls.Add(Me.pic_Anzeige)
         Me.Font = New System.Drawing.Font("Open Sans", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
@@ -57,9 +114,17 @@ Partial Class FrmAnzeigeBildGruppe
         Me.TopMost = True
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         CType(Me.pic_Anzeige, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.panz, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
+        Me.PerformLayout()
 
     End Sub
 
     Friend WithEvents pic_Anzeige As System.Windows.Forms.PictureBox
+    Friend WithEvents BtnZurueck As System.Windows.Forms.Button
+    Friend WithEvents LblCurrentHdrText As System.Windows.Forms.Label
+    Friend WithEvents LblHeaderText As System.Windows.Forms.Label
+    Friend WithEvents panz As System.Windows.Forms.PictureBox
+    Friend WithEvents Tmr As System.Windows.Forms.Timer
+    Friend WithEvents Timer1Anzeigebildgruppe As System.Windows.Forms.Timer
 End Class

@@ -2,12 +2,12 @@ Imports System.Collections.Concurrent
 Imports System.Drawing.Image
 Imports System.Runtime.InteropServices
 
-Public Class FrmAnzeigeBildGruppe
+Partial Public Class FrmAnzeigeBildGruppe
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Set from outside the form; the back and closing handler calls Threads.ClearAll() on it with
-    ''' no null check, so it must be assigned before either one can fire.
+    ''' Set from outside the form; the back and closing handler calls Threads.ClearAll() through it.
+    ''' Threads is shared, so that call also works while the field is not assigned.
     ''' </summary>
     Public dctThreadsWithImageRessourcesForDisposing As dctThreadsWithImageRessourcesForDisposingClass
 
@@ -20,6 +20,9 @@ Public Class FrmAnzeigeBildGruppe
     Private dctGroupPictures As ConcurrentDictionary(Of Integer, ConcurrentDictionary(Of Integer, Image))
 
     Private CurrentPictureIndex As Integer
+
+    Private intSizeUeberschriften As Integer = 16
+    Private blnThreadAnzeigeBildGruppeEnable As Boolean
 
 #End Region
 
@@ -97,6 +100,13 @@ Public Class FrmAnzeigeBildGruppe
         s.Left = (Screen.PrimaryScreen.Bounds.Width - s.Width) / 2
     End Sub
 
+    Private Sub dbResizeForm(ByVal blnResizeFont As Boolean, ByVal intFontSize As Integer, ByRef intWidth As Integer, ByRef intHeight As Integer)
+        If blnResizeFont AndAlso intFontSize > 0 Then LblHeaderText.Font = New Font(LblHeaderText.Font.FontFamily, intFontSize)
+        Dim sz As Size = TextRenderer.MeasureText(LblHeaderText.Text, LblHeaderText.Font)
+        intWidth = sz.Width
+        intHeight = sz.Height
+    End Sub
+
 
     Public Sub New()
 
@@ -110,5 +120,30 @@ Public Class FrmAnzeigeBildGruppe
 #End If
     End Sub
 #End Region
+
+    Private Class ClsToolBox
+        Public Shared Sub SubDispose(ByVal objImage As Image)
+            If objImage IsNot Nothing Then objImage.Dispose()
+        End Sub
+
+        Public Shared Sub SubTraceNew(ByVal objNew As Object)
+            Debug.WriteLine("New " & objNew.GetType().Name)
+        End Sub
+    End Class
+
+    Public Class dctThreadsWithImageRessourcesForDisposingClass
+        Public Shared ReadOnly Property Threads As New ThreadsWithImageRessources
+
+        Public Class ThreadsWithImageRessources
+            Inherits ConcurrentDictionary(Of Integer, Threading.Thread)
+
+            Public Sub ClearAll()
+                For Each trd As Threading.Thread In Values
+                    If trd IsNot Nothing AndAlso trd.IsAlive Then trd.Join(100)
+                Next
+                Clear()
+            End Sub
+        End Class
+    End Class
 
 End Class

@@ -1,18 +1,19 @@
 Imports System.Collections.Concurrent
 
-Public Class FrmAnzeigeBildPalette
+Partial Public Class FrmAnzeigeBildPalette
     Inherits System.Windows.Forms.Form
 
 #Region "Klassenvariabeln"
 
     ''' <summary>
-    ''' Must be set by the caller, because the close handler calls Threads.ClearAll() on it
-    ''' unconditionally.
+    ''' Set by the caller; the close handler calls Threads.ClearAll() through it. Threads is
+    ''' shared, so that call also works while the field is not assigned.
     ''' </summary>
     Public dctThreadsWithImageRessourcesForDisposing As dctThreadsWithImageRessourcesForDisposingClass
 
     Private CurrentPictureIndex As Integer
     Private CurrentBook As ConcurrentDictionary(Of Integer, Image)
+    Private blnThreadAnzeigeBildPaletteEnable As Boolean
 #End Region
 
 #Region "Anzeigeeinstellung"
@@ -80,5 +81,29 @@ Public Class FrmAnzeigeBildPalette
 #End If
     End Sub
 
+    Private Class ClsToolBox
+        Public Shared Sub SubDispose(ByVal objImage As Image)
+            If objImage IsNot Nothing Then objImage.Dispose()
+        End Sub
+
+        Public Shared Sub SubTraceNew(ByVal objNew As Object)
+            Debug.WriteLine("New " & objNew.GetType().Name)
+        End Sub
+    End Class
+
+    Public Class dctThreadsWithImageRessourcesForDisposingClass
+        Public Shared ReadOnly Property Threads As New ThreadsWithImageRessources
+
+        Public Class ThreadsWithImageRessources
+            Inherits ConcurrentDictionary(Of Integer, Threading.Thread)
+
+            Public Sub ClearAll()
+                For Each trd As Threading.Thread In Values
+                    If trd IsNot Nothing AndAlso trd.IsAlive Then trd.Join(100)
+                Next
+                Clear()
+            End Sub
+        End Class
+    End Class
 
 End Class

@@ -2,7 +2,7 @@
 ''' Borderless, TopMost window dragged by its own surface; it dims FrmHaupt to half opacity while
 ''' open.
 ''' </summary>
-Public Class FrmAnzeigeDerProzesse
+Partial Public Class FrmAnzeigeDerProzesse
 
     ''' <summary>
     ''' Grab point in client coordinates, set on MouseDown.

@@ -1,4 +1,4 @@
-Public Class FrmAnzeigeKurzReport
+Partial Public Class FrmAnzeigeKurzReport
     ''' <summary>
     ''' One entry per part as "name;good;critical;oot;report path;oot path"; entry i is shown in
     ''' grid row i, and the double-click handler relies on that index match.

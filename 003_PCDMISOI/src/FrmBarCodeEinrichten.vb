@@ -10,7 +10,7 @@ Imports System.Windows
 ''' Enter or the button runs OkClicked, which checks the preview with ItemContains before storing
 ''' it.
 ''' </summary>
-Public NotInheritable Class FrmBarCodeEinrichten
+Partial Public NotInheritable Class FrmBarCodeEinrichten
     ''' <summary>
     ''' Grid chosen in Load from GestartetAus; OkClicked, ItemContains and FormClosing all rely on
     ''' it being set there.

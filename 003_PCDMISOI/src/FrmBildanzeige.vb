@@ -4,7 +4,7 @@
 ''' layout timer arranges the buttons. Every way out (buttons, keys, picture click, auto-close
 ''' timer) ends in FormClosing, which restores the main window.
 ''' </summary>
-Public Class FrmBildanzeige
+Partial Public Class FrmBildanzeige
 
     ''' <summary>
     ''' Path of the selected routine, read from the main window's program label each time

@@ -10,7 +10,7 @@ Imports PCDMIS_OI.CustControl
 ''' task succeeds are the three button lists reloaded and the two changed flags cleared. However the
 ''' form closes, the settings window is shown again.
 ''' </summary>
-Public Class FrmChangePath
+Partial Public Class FrmChangePath
     ''' <summary>
     ''' Created in the Load handler, so it is Nothing until the form has loaded; the worker tasks
     ''' read both paths from it.

@@ -302,7 +302,7 @@ Partial Public Class FrmEinstellungen
             Next
 
             ' Only the stack trace is logged, not the exception message.
-            ShowUsedOptions(TlpSettings, usePages)
+            ShowUsedOptions(TlpSettings, usePages, TlpSettings.GetRow(LblSingle))
 
         Catch ex As Exception
 

@@ -309,16 +309,21 @@ weiter:
     End Sub
 
     Private Sub ShowPicture_MouseHover(sender As Object, e As EventArgs) Handles chk_BestaetigungBeiPPStartMitBCOhneBestaetigungPalettenlauf.MouseHover, chkBestaetigungBeiPPStartMitBCOhneBestaetigungEinfachlauf.MouseHover
-        Dim Chk As CheckBox = DirectCast(sender, CheckBox)
-        ' Placeholder {0} in the tooltip text is replaced by the caption of text 18, written in
-        ' angle brackets.
-        Dim ToolTipText As String = Lng.Einstellungen(113).Replace("{0}", "<" & Lng.Einstellungen(18) & ">")
-        SettingsToolTip.SetToolTip(Chk, ToolTipText)
+
+        Dim obj As CheckBox = DirectCast(sender, CheckBox)
+        ' Builds the tooltip from language entry 113 by putting entry 18, wrapped in angle
+        ' brackets, where "{0}" appears. The tooltip is rebuilt on every hover, so it follows the
+        ' language table that is currently loaded.
+        Dim strTemp As String = Lng.Einstellungen.Item(113).Replace("{0}", "<" & Lng.Einstellungen.Item(18) & ">")
+        SettingsToolTip.SetToolTip(obj, strTemp)
+
     End Sub
 
     Private Sub ChkMsgMoveWrist_MouseHover(sender As Object, e As EventArgs) Handles ChkMsgMoveWristPallet.MouseHover
-        Dim Chk As CheckBox = DirectCast(sender, CheckBox)
-        SettingsToolTip.SetToolTip(Chk, Lng.Einstellungen(114))
+        Dim obj As CheckBox = DirectCast(sender, CheckBox)
+        ' The text comes from language entry 114 of the settings table and is assigned again on
+        ' each hover.
+        SettingsToolTip.SetToolTip(obj, Lng.Einstellungen.Item(114))
     End Sub
 
     Private Sub ChkMsgMoveWristMulti_CheckedChanged(sender As Object, e As EventArgs) Handles ChkMsgMoveWristMulti.CheckedChanged

@@ -41,6 +41,16 @@ Partial Class FrmEinstellungen
         lbl_Einstellungenpfad = New Label()
         but_APPEinstellungenPfadSetzen = New Button()
         chk_APPEinstellungenPfadWaehlbar = New CheckBox()
+        TbTempOrdnerFuerMessablauf = New CustControl.CustomTextBox()
+        TbListenpfad = New CustControl.CustomTextBox()
+        TbEinstellungenpfad = New CustControl.CustomTextBox()
+        TbAplicationFullName = New CustControl.CustomTextBox()
+        GbSettingsLocation = New GroupBox()
+        RbRegistry = New CustControl.CustRadioButton()
+        RbFile = New CustControl.CustRadioButton()
+        ChSettingsReadOnly = New CheckBox()
+        BtDefaultSettingsPath = New Button()
+        BtSaveIni = New Button()
         chk_APPMinimieren = New CheckBox()
         chk_APPImmerVorne = New CheckBox()
         ChkProgrammAuswahlSperren = New CheckBox()
@@ -64,6 +74,7 @@ Partial Class FrmEinstellungen
         chkActivateLastStatus = New CheckBox()
         chkStartBarcodeReadingByHand = New CheckBox()
         lblBarcodeStartFile = New Label()
+        TbBarcodeStartFile = New CustControl.CustomTextBox()
         butSetFile = New Button()
         chkReadBarcodeFromFile = New CheckBox()
         butTrennmusterDefinieren = New Button()
@@ -77,6 +88,7 @@ Partial Class FrmEinstellungen
         grb_PCDMIS = New GroupBox()
         chkZuletztVerwendeteVariablenwertFuerJedesProgrammVorschlagen = New CheckBox()
         chk_PPLogdateiSchreiben = New CheckBox()
+        ChbProbeValidation = New CheckBox()
         Tlp1 = New TableLayoutPanel()
         lblWarningLimit = New Label()
         lblShutDownCounter = New Label()
@@ -216,6 +228,7 @@ Partial Class FrmEinstellungen
         CType(anz_Demarkiert, ComponentModel.ISupportInitialize).BeginInit()
         CType(anz_MessungLaeuft, ComponentModel.ISupportInitialize).BeginInit()
         grb_Anwendung.SuspendLayout()
+        GbSettingsLocation.SuspendLayout()
         grpBarcode.SuspendLayout()
         tabsEinstellungen.SuspendLayout()
         tabAllgemein.SuspendLayout()
@@ -470,21 +483,21 @@ Partial Class FrmEinstellungen
         ' grb_Anwendung
         ' 
         grb_Anwendung.Controls.Add(LblListPath)
-        grb_Anwendung.Controls.Add(lblAplicationFullName)
+        grb_Anwendung.Controls.Add(TbAplicationFullName)
         grb_Anwendung.Controls.Add(butApplikationPfadSetzen)
         grb_Anwendung.Controls.Add(chkAplicationRun)
         grb_Anwendung.Controls.Add(butProzessliste)
-        grb_Anwendung.Controls.Add(lbl_Listenpfad)
+        grb_Anwendung.Controls.Add(TbListenpfad)
         grb_Anwendung.Controls.Add(BtChangePath)
         grb_Anwendung.Controls.Add(but_Listenpfad)
         grb_Anwendung.Controls.Add(chkProgrammMitDoppelklickStarten)
         grb_Anwendung.Controls.Add(cbx_KurzberichtAnzeigen)
         grb_Anwendung.Controls.Add(butTempOrdnerFuerMessablauf)
-        grb_Anwendung.Controls.Add(lblTempOrdnerFuerMessablauf)
+        grb_Anwendung.Controls.Add(TbTempOrdnerFuerMessablauf)
         grb_Anwendung.Controls.Add(chkMessungMitLokalerProgrammKopie)
-        grb_Anwendung.Controls.Add(lbl_Einstellungenpfad)
+        grb_Anwendung.Controls.Add(TbEinstellungenpfad)
         grb_Anwendung.Controls.Add(but_APPEinstellungenPfadSetzen)
-        grb_Anwendung.Controls.Add(chk_APPEinstellungenPfadWaehlbar)
+        grb_Anwendung.Controls.Add(GbSettingsLocation)
         grb_Anwendung.Controls.Add(chk_APPMinimieren)
         grb_Anwendung.Controls.Add(chk_APPImmerVorne)
         grb_Anwendung.Controls.Add(ChkProgrammAuswahlSperren)
@@ -712,6 +725,170 @@ Partial Class FrmEinstellungen
         chk_APPEinstellungenPfadWaehlbar.TabIndex = 7
         chk_APPEinstellungenPfadWaehlbar.Text = "APPEinstellungenPfadWaehlbar"
         chk_APPEinstellungenPfadWaehlbar.UseVisualStyleBackColor = True
+        ' 
+        ' TbTempOrdnerFuerMessablauf
+        ' 
+        TbTempOrdnerFuerMessablauf.Anchor = AnchorStyles.Top Or AnchorStyles.Right
+        TbTempOrdnerFuerMessablauf.BackColor = Color.FromArgb(CByte(27), CByte(60), CByte(68))
+        TbTempOrdnerFuerMessablauf.BorderColor = Color.FromArgb(CByte(0), CByte(151), CByte(186))
+        TbTempOrdnerFuerMessablauf.BorderDisabledColor = Color.FromArgb(CByte(63), CByte(83), CByte(90))
+        TbTempOrdnerFuerMessablauf.BorderSize = 1
+        TbTempOrdnerFuerMessablauf.BorderStyle = BorderStyle.FixedSingle
+        TbTempOrdnerFuerMessablauf.Font = New Font("Open Sans", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        TbTempOrdnerFuerMessablauf.ForeColor = Color.White
+        TbTempOrdnerFuerMessablauf.Hint = Nothing
+        TbTempOrdnerFuerMessablauf.Location = New Point(33, 172)
+        TbTempOrdnerFuerMessablauf.Margin = New Padding(21, 3, 3, 3)
+        TbTempOrdnerFuerMessablauf.Name = "TbTempOrdnerFuerMessablauf"
+        TbTempOrdnerFuerMessablauf.Size = New Size(540, 24)
+        TbTempOrdnerFuerMessablauf.TabIndex = 6
+        ' 
+        ' TbEinstellungenpfad
+        ' 
+        TbEinstellungenpfad.Anchor = AnchorStyles.Top Or AnchorStyles.Right
+        TbEinstellungenpfad.BackColor = Color.FromArgb(CByte(27), CByte(60), CByte(68))
+        TbEinstellungenpfad.BorderColor = Color.FromArgb(CByte(0), CByte(151), CByte(186))
+        TbEinstellungenpfad.BorderDisabledColor = Color.FromArgb(CByte(63), CByte(83), CByte(90))
+        TbEinstellungenpfad.BorderSize = 1
+        TbEinstellungenpfad.BorderStyle = BorderStyle.FixedSingle
+        TbEinstellungenpfad.Font = New Font("Open Sans", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        TbEinstellungenpfad.ForeColor = Color.White
+        TbEinstellungenpfad.Hint = Nothing
+        TbEinstellungenpfad.Location = New Point(33, 263)
+        TbEinstellungenpfad.Margin = New Padding(21, 3, 3, 3)
+        TbEinstellungenpfad.Name = "TbEinstellungenpfad"
+        TbEinstellungenpfad.Size = New Size(540, 24)
+        TbEinstellungenpfad.TabIndex = 9
+        ' 
+        ' TbAplicationFullName
+        ' 
+        TbAplicationFullName.Anchor = AnchorStyles.Top Or AnchorStyles.Right
+        TbAplicationFullName.BackColor = Color.FromArgb(CByte(27), CByte(60), CByte(68))
+        TbAplicationFullName.BorderColor = Color.FromArgb(CByte(0), CByte(151), CByte(186))
+        TbAplicationFullName.BorderDisabledColor = Color.FromArgb(CByte(63), CByte(83), CByte(90))
+        TbAplicationFullName.BorderSize = 1
+        TbAplicationFullName.BorderStyle = BorderStyle.FixedSingle
+        TbAplicationFullName.Font = New Font("Open Sans", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        TbAplicationFullName.ForeColor = Color.White
+        TbAplicationFullName.Hint = Nothing
+        TbAplicationFullName.Location = New Point(33, 370)
+        TbAplicationFullName.Margin = New Padding(21, 3, 3, 3)
+        TbAplicationFullName.Name = "TbAplicationFullName"
+        TbAplicationFullName.Size = New Size(540, 24)
+        TbAplicationFullName.TabIndex = 24
+        ' 
+        ' TbListenpfad
+        ' 
+        TbListenpfad.Anchor = AnchorStyles.Top Or AnchorStyles.Right
+        TbListenpfad.BackColor = Color.FromArgb(CByte(27), CByte(60), CByte(68))
+        TbListenpfad.BorderColor = Color.FromArgb(CByte(0), CByte(151), CByte(186))
+        TbListenpfad.BorderDisabledColor = Color.FromArgb(CByte(63), CByte(83), CByte(90))
+        TbListenpfad.BorderSize = 1
+        TbListenpfad.BorderStyle = BorderStyle.FixedSingle
+        TbListenpfad.Font = New Font("Open Sans", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        TbListenpfad.ForeColor = Color.White
+        TbListenpfad.Hint = Nothing
+        TbListenpfad.Location = New Point(33, 462)
+        TbListenpfad.Margin = New Padding(21, 3, 3, 3)
+        TbListenpfad.Name = "TbListenpfad"
+        TbListenpfad.Size = New Size(540, 24)
+        TbListenpfad.TabIndex = 27
+        ' 
+        ' GbSettingsLocation
+        ' 
+        GbSettingsLocation.Anchor = AnchorStyles.Top Or AnchorStyles.Right
+        GbSettingsLocation.Controls.Add(RbRegistry)
+        GbSettingsLocation.Controls.Add(RbFile)
+        GbSettingsLocation.Controls.Add(ChSettingsReadOnly)
+        GbSettingsLocation.Controls.Add(BtDefaultSettingsPath)
+        GbSettingsLocation.Controls.Add(BtSaveIni)
+        GbSettingsLocation.Font = New Font("Open Sans", 11.25F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        GbSettingsLocation.ForeColor = Color.White
+        GbSettingsLocation.Location = New Point(240, 505)
+        GbSettingsLocation.Name = "GbSettingsLocation"
+        GbSettingsLocation.Size = New Size(333, 115)
+        GbSettingsLocation.TabIndex = 30
+        GbSettingsLocation.TabStop = False
+        GbSettingsLocation.Text = "Settings location"
+        ' 
+        ' RbRegistry
+        ' 
+        RbRegistry.AutoSize = True
+        RbRegistry.Checked = True
+        RbRegistry.CheckedColor = Color.FromArgb(CByte(0), CByte(151), CByte(186))
+        RbRegistry.DisabledBackColor = Color.FromArgb(CByte(26), CByte(63), CByte(74))
+        RbRegistry.DisabledCheckedBackColor = Color.FromArgb(CByte(14), CByte(105), CByte(127))
+        RbRegistry.DisabledForeColor = Color.FromArgb(CByte(100), CByte(119), CByte(123))
+        RbRegistry.Font = New Font("Open Sans", 9.75F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        RbRegistry.Location = New Point(9, 24)
+        RbRegistry.Margin = New Padding(6, 1, 3, 3)
+        RbRegistry.MinimumSize = New Size(0, 21)
+        RbRegistry.Name = "RbRegistry"
+        RbRegistry.Padding = New Padding(10, 0, 0, 0)
+        RbRegistry.Size = New Size(100, 22)
+        RbRegistry.TabIndex = 0
+        RbRegistry.TabStop = True
+        RbRegistry.Text = "Registry"
+        RbRegistry.UnCheckedColor = Color.FromArgb(CByte(32), CByte(81), CByte(95))
+        RbRegistry.UseVisualStyleBackColor = True
+        ' 
+        ' RbFile
+        ' 
+        RbFile.AutoSize = True
+        RbFile.CheckedColor = Color.FromArgb(CByte(0), CByte(151), CByte(186))
+        RbFile.DisabledBackColor = Color.FromArgb(CByte(26), CByte(63), CByte(74))
+        RbFile.DisabledCheckedBackColor = Color.FromArgb(CByte(14), CByte(105), CByte(127))
+        RbFile.DisabledForeColor = Color.FromArgb(CByte(100), CByte(119), CByte(123))
+        RbFile.Font = New Font("Open Sans", 9.75F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        RbFile.Location = New Point(150, 24)
+        RbFile.Margin = New Padding(6, 1, 3, 3)
+        RbFile.MinimumSize = New Size(0, 21)
+        RbFile.Name = "RbFile"
+        RbFile.Padding = New Padding(10, 0, 0, 0)
+        RbFile.Size = New Size(100, 22)
+        RbFile.TabIndex = 1
+        RbFile.Text = "File"
+        RbFile.UnCheckedColor = Color.FromArgb(CByte(32), CByte(81), CByte(95))
+        RbFile.UseVisualStyleBackColor = True
+        ' 
+        ' ChSettingsReadOnly
+        ' 
+        ChSettingsReadOnly.AutoSize = True
+        ChSettingsReadOnly.Font = New Font("Open Sans", 9.75F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        ChSettingsReadOnly.ForeColor = Color.White
+        ChSettingsReadOnly.Location = New Point(9, 52)
+        ChSettingsReadOnly.Margin = New Padding(6, 3, 3, 3)
+        ChSettingsReadOnly.Name = "ChSettingsReadOnly"
+        ChSettingsReadOnly.Size = New Size(95, 22)
+        ChSettingsReadOnly.TabIndex = 2
+        ChSettingsReadOnly.Text = "Read only"
+        ChSettingsReadOnly.UseVisualStyleBackColor = True
+        ' 
+        ' BtDefaultSettingsPath
+        ' 
+        BtDefaultSettingsPath.FlatAppearance.BorderColor = Color.FromArgb(CByte(98), CByte(156), CByte(86))
+        BtDefaultSettingsPath.FlatStyle = FlatStyle.Flat
+        BtDefaultSettingsPath.Font = New Font("Open Sans", 9.75F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        BtDefaultSettingsPath.ForeColor = Color.White
+        BtDefaultSettingsPath.Location = New Point(9, 78)
+        BtDefaultSettingsPath.Name = "BtDefaultSettingsPath"
+        BtDefaultSettingsPath.Size = New Size(150, 31)
+        BtDefaultSettingsPath.TabIndex = 3
+        BtDefaultSettingsPath.Text = "Default path"
+        BtDefaultSettingsPath.UseVisualStyleBackColor = True
+        ' 
+        ' BtSaveIni
+        ' 
+        BtSaveIni.FlatAppearance.BorderColor = Color.FromArgb(CByte(98), CByte(156), CByte(86))
+        BtSaveIni.FlatStyle = FlatStyle.Flat
+        BtSaveIni.Font = New Font("Open Sans", 9.75F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        BtSaveIni.ForeColor = Color.White
+        BtSaveIni.Location = New Point(170, 78)
+        BtSaveIni.Name = "BtSaveIni"
+        BtSaveIni.Size = New Size(150, 31)
+        BtSaveIni.TabIndex = 4
+        BtSaveIni.Text = "Save ini"
+        BtSaveIni.UseVisualStyleBackColor = True
         ' 
         ' chk_APPMinimieren
         ' 
@@ -974,7 +1151,7 @@ Partial Class FrmEinstellungen
         ' 
         grpBarcode.Controls.Add(chkActivateLastStatus)
         grpBarcode.Controls.Add(chkStartBarcodeReadingByHand)
-        grpBarcode.Controls.Add(lblBarcodeStartFile)
+        grpBarcode.Controls.Add(TbBarcodeStartFile)
         grpBarcode.Controls.Add(butSetFile)
         grpBarcode.Controls.Add(chkReadBarcodeFromFile)
         grpBarcode.Controls.Add(butTrennmusterDefinieren)
@@ -1037,6 +1214,23 @@ Partial Class FrmEinstellungen
         lblBarcodeStartFile.Size = New Size(539, 40)
         lblBarcodeStartFile.TabIndex = 44
         lblBarcodeStartFile.Text = "..."
+        ' 
+        ' TbBarcodeStartFile
+        ' 
+        TbBarcodeStartFile.Enabled = False
+        TbBarcodeStartFile.BackColor = Color.FromArgb(CByte(27), CByte(60), CByte(68))
+        TbBarcodeStartFile.BorderColor = Color.FromArgb(CByte(0), CByte(151), CByte(186))
+        TbBarcodeStartFile.BorderDisabledColor = Color.FromArgb(CByte(63), CByte(83), CByte(90))
+        TbBarcodeStartFile.BorderSize = 1
+        TbBarcodeStartFile.BorderStyle = BorderStyle.FixedSingle
+        TbBarcodeStartFile.Font = New Font("Open Sans", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        TbBarcodeStartFile.ForeColor = Color.White
+        TbBarcodeStartFile.Hint = Nothing
+        TbBarcodeStartFile.Location = New Point(24, 263)
+        TbBarcodeStartFile.Margin = New Padding(21, 3, 3, 3)
+        TbBarcodeStartFile.Name = "TbBarcodeStartFile"
+        TbBarcodeStartFile.Size = New Size(540, 24)
+        TbBarcodeStartFile.TabIndex = 44
         ' 
         ' butSetFile
         ' 
@@ -1187,6 +1381,7 @@ Partial Class FrmEinstellungen
         ' grb_PCDMIS
         ' 
         grb_PCDMIS.Controls.Add(chkZuletztVerwendeteVariablenwertFuerJedesProgrammVorschlagen)
+        grb_PCDMIS.Controls.Add(ChbProbeValidation)
         grb_PCDMIS.Controls.Add(chk_PPLogdateiSchreiben)
         grb_PCDMIS.Controls.Add(Tlp1)
         grb_PCDMIS.Controls.Add(PanName)
@@ -1215,6 +1410,21 @@ Partial Class FrmEinstellungen
         chkZuletztVerwendeteVariablenwertFuerJedesProgrammVorschlagen.TabIndex = 72
         chkZuletztVerwendeteVariablenwertFuerJedesProgrammVorschlagen.Text = "Zuletzt Verwendete Variablenwert Fuer Jedes Programm Vorschlagen"
         chkZuletztVerwendeteVariablenwertFuerJedesProgrammVorschlagen.UseVisualStyleBackColor = True
+        ' 
+        ' ChbProbeValidation
+        ' 
+        ChbProbeValidation.AutoSize = True
+        ChbProbeValidation.Checked = True
+        ChbProbeValidation.CheckState = CheckState.Checked
+        ChbProbeValidation.Font = New Font("Open Sans", 9.75F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        ChbProbeValidation.ForeColor = Color.White
+        ChbProbeValidation.Location = New Point(180, 83)
+        ChbProbeValidation.Margin = New Padding(6, 3, 3, 3)
+        ChbProbeValidation.Name = "ChbProbeValidation"
+        ChbProbeValidation.Size = New Size(146, 22)
+        ChbProbeValidation.TabIndex = 73
+        ChbProbeValidation.Text = "Tasterüberwachung"
+        ChbProbeValidation.UseVisualStyleBackColor = True
         ' 
         ' chk_PPLogdateiSchreiben
         ' 
@@ -3030,6 +3240,8 @@ Partial Class FrmEinstellungen
         CType(anz_MessungLaeuft, ComponentModel.ISupportInitialize).EndInit()
         grb_Anwendung.ResumeLayout(False)
         grb_Anwendung.PerformLayout()
+        GbSettingsLocation.ResumeLayout(False)
+        GbSettingsLocation.PerformLayout()
         grpBarcode.ResumeLayout(False)
         grpBarcode.PerformLayout()
         tabsEinstellungen.ResumeLayout(False)

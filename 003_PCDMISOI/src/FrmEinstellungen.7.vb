@@ -88,21 +88,16 @@ Partial Public Class FrmEinstellungen
     End Sub
 
     Private Sub ShowPicture_MouseHover(sender As Object, e As EventArgs) Handles chk_BestaetigungBeiPPStartMitBCOhneBestaetigungPalettenlauf.MouseHover, chkBestaetigungBeiPPStartMitBCOhneBestaetigungEinfachlauf.MouseHover
-
-        Dim obj As CheckBox = DirectCast(sender, CheckBox)
-        ' Builds the tooltip from language entry 113 by putting entry 18, wrapped in angle
-        ' brackets, where "{0}" appears. The tooltip is rebuilt on every hover, so it follows the
-        ' language table that is currently loaded.
-        Dim strTemp As String = Lng.Einstellungen.Item(113).Replace("{0}", "<" & Lng.Einstellungen.Item(18) & ">")
-        SettingsToolTip.SetToolTip(obj, strTemp)
-
+        Dim Chk As CheckBox = DirectCast(sender, CheckBox)
+        ' Placeholder {0} in the tooltip text is replaced by the caption of text 18, written in
+        ' angle brackets.
+        Dim ToolTipText As String = Lng.Einstellungen(113).Replace("{0}", "<" & Lng.Einstellungen(18) & ">")
+        SettingsToolTip.SetToolTip(Chk, ToolTipText)
     End Sub
 
     Private Sub ChkMsgMoveWrist_MouseHover(sender As Object, e As EventArgs) Handles ChkMsgMoveWristPallet.MouseHover
-        Dim obj As CheckBox = DirectCast(sender, CheckBox)
-        ' The text comes from language entry 114 of the settings table and is assigned again on
-        ' each hover.
-        SettingsToolTip.SetToolTip(obj, Lng.Einstellungen.Item(114))
+        Dim Chk As CheckBox = DirectCast(sender, CheckBox)
+        SettingsToolTip.SetToolTip(Chk, Lng.Einstellungen(114))
     End Sub
 
     Private Sub ChkMsgMoveWristMulti_CheckedChanged(sender As Object, e As EventArgs) Handles ChkMsgMoveWristMulti.CheckedChanged
@@ -347,7 +342,7 @@ Partial Public Class FrmEinstellungen
                             ' The dialog is minimized while the missing-path message, which uses
                             ' language entry 32, is shown, and is restored afterwards.
                             Me.WindowState = FormWindowState.Minimized
-                            InfoPathDoesntExist(.FolderAlleEinstellungen, Lng.Einstellungen.Item(32))
+                            InfoPathDoesntExist(.FolderAlleEinstellungen, Lng.Einstellungen(32))
                             .APPEinstellungenPfadWaehlbar = False
                             Me.WindowState = FormWindowState.Normal
                         End If
@@ -395,7 +390,7 @@ Partial Public Class FrmEinstellungen
                             End If
                         Else
                             Me.WindowState = FormWindowState.Minimized
-                            InfoPathDoesntExist(.ProgrammDefaultPath, Lng.Einstellungen.Item(34))
+                            InfoPathDoesntExist(.ProgrammDefaultPath, Lng.Einstellungen(34))
                             .MessungMitLokalerProgrammKopie = False
                             Me.WindowState = FormWindowState.Normal
                         End If

@@ -38,7 +38,7 @@ Partial Public Class FrmEinstellungen
 
                 ' Order-sensitive comparison using the type's equality, so merely reordering the
                 ' offsets also counts as a change and rewrites the file.
-                Dim hasChange = Not NewList.ToList.SequenceEqual(Of Cls_StartOffset)(oriStartOffset)
+                Dim hasChange = Not NewList.ToList.SequenceEqual(oriStartOffset)
                 Dim useMPChange = Not (useMPDefaultOffset = MultiPallet.UseDefinedOffset)
                 Dim PallUpdt As Boolean = False
 

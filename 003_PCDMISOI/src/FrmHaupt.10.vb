@@ -172,19 +172,11 @@ Partial Public Class FrmHaupt
         End Try
     End Sub
 
-    '-------------------------------------------------------------------------------
-    ' Änderung der Farben wenn die Registerkarte Palette aktive ist
-    ' Palette ist im Dummest modus und wird bei Klick Aktive gefärbt
-    '-------------------------------------------------------------------------------
-    Private Sub ButConfigPallet_EnabledChanged(ByVal sender As Object, e As EventArgs) Handles butConfigPallet.EnabledChanged
-        Dim tmpBool = True
-        ' The background image follows the Enabled state: PalletOn when enabled and PalletOff when
-        ' disabled, so the image changes whenever code enables or disables the button.
-        Select Case Me.butConfigPallet.Enabled
-            Case tmpBool
-                butConfigPallet.BackgroundImage = My.Resources.PalletOn
-            Case Else
-                butConfigPallet.BackgroundImage = My.Resources.PalletOff
+    Private Sub ButConfigPallet_EnabledChanged(sender As Object,e As EventArgs) Handles butConfigPallet.EnabledChanged
+        Select Case butConfigPallet.Enabled
+            ' The background picture follows the enabled state.
+            Case True : butConfigPallet.BackgroundImage = My.Resources.PalletOn
+            Case False : butConfigPallet.BackgroundImage = My.Resources.PalletOff
         End Select
     End Sub
 #End Region
@@ -654,62 +646,61 @@ Partial Public Class FrmHaupt
 
 #Region "Diverse Anpassung der Labels - Strings, Visible und Enabled"
 
-    '-------------------------------------------------------------------------------
-    ' Setzt alle Values zurück auf Defaulst Value für erneuten Textausgabe auf die Maschinentasten
-    '-------------------------------------------------------------------------------
     Private Sub RemotePanelButtonsDefaultValues()
         Try
-            ' When called from a thread other than the UI thread, the same reset runs through
-            ' Invoke, which blocks until the UI thread has executed it; both branches perform
-            ' identical steps.
+            ' Both branches do the same work, so a change in one must be copied to the other. Exit
+            ' Sub keeps the work from running a second time after Invoke.
             If Me.InvokeRequired Then
-                Me.Invoke(Sub()
-                              LblPcdMsg.Text = Nothing
-                              ' Clearing both prompt references makes
-                              ' Start_PCDMIS_MsgBox_RemotepanelButtons fall through to its empty
-                              ' Case Else until a new prompt is assigned.
-                              PCD_MessageBox = Nothing
-                              Pcd_InputDialog = Nothing
-                              tbxMeinKommentar.Text = Nothing
-                              tbxMeinKommentar.Visible = False
-                              butEraseHit.Visible = True
-                              butContinue.Visible = True
-                              'Default wert für weiter
-                              ToolTipFirst.SetToolTip(butContinue, Lng.Registerkarten(40))
-                              LblContinue.Text = Lng.Registerkarten(40)
-                              EnableEraseAndContinueBtn()
-                              butStop.Visible = True
-                              butStop.Enabled = True
-                              butStop.BackgroundImage = My.Resources._Stop
-                              'Default wert für stop
-                              ToolTipFirst.SetToolTip(butStop, Lng.Registerkarten(41))
-                              LblStop.Text = Lng.Registerkarten(41)
-                              butCancel.Visible = True
-                              butCancel.Enabled = True
-                              butCancel.BackgroundImage = My.Resources.Cancel
-                          End Sub)
-            Else
-                LblPcdMsg.Text = Nothing
-                PCD_MessageBox = Nothing
-                Pcd_InputDialog = Nothing
-                tbxMeinKommentar.Text = Nothing
-                tbxMeinKommentar.Visible = False
-                butEraseHit.Visible = True
-                butContinue.Visible = True
-                'Default wert für weiter
-                ToolTipFirst.SetToolTip(butContinue, Lng.Registerkarten(40))
-                LblContinue.Text = Lng.Registerkarten(40)
-                EnableEraseAndContinueBtn()
-                butStop.Visible = True
-                butStop.Enabled = True
-                butStop.BackgroundImage = My.Resources._Stop
-                'Default wert für stop
-                ToolTipFirst.SetToolTip(butStop, Lng.Registerkarten(41))
-                LblStop.Text = Lng.Registerkarten(41)
-                butCancel.Visible = True
-                butCancel.Enabled = True
-                butCancel.BackgroundImage = My.Resources.Cancel
+                Me.Invoke(
+                    New DlgStringValue(
+                    Sub()
+                        LblPcdMsg.Text = Nothing
+                        ' With both references cleared, Continue, Stop and Cancel act on the
+                        ' execution window again.
+                        PCD_MessageBox = Nothing
+
+                        Pcd_InputDialog = Nothing
+
+                        tbxMeinKommentar.Text = Nothing
+                        tbxMeinKommentar.Visible = False
+                        butEraseHit.Visible = True
+                        butContinue.Visible = True
+                        ToolTipFirst.SetToolTip(butContinue, Lng.Registerkarten(40)) 'Play
+                        LblContinue.Text = Lng.Registerkarten(40) 'Play
+                        EnableEraseAndContinueBtn()
+                        butStop.Visible = True
+                        butStop.Enabled = True
+                        butStop.BackgroundImage = My.Resources._Stop
+                        ToolTipFirst.SetToolTip(butStop, Lng.Registerkarten(41)) 'Stop
+                        LblStop.Text = Lng.Registerkarten(41) 'Stop
+                        butCancel.Visible = True
+                        butCancel.Enabled = True
+                        butCancel.BackgroundImage = My.Resources.Cancel
+                    End Sub))
+
+                Exit Sub
             End If
+
+            LblPcdMsg.Text = Nothing
+            PCD_MessageBox = Nothing
+
+            Pcd_InputDialog = Nothing
+
+            tbxMeinKommentar.Text = Nothing
+            tbxMeinKommentar.Visible = False
+            butEraseHit.Visible = True
+            butContinue.Visible = True
+            ToolTipFirst.SetToolTip(butContinue, Lng.Registerkarten(40)) 'Play
+            LblContinue.Text = Lng.Registerkarten(40) 'Play
+            EnableEraseAndContinueBtn()
+            butStop.Visible = True
+            butStop.Enabled = True
+            butStop.BackgroundImage = My.Resources._Stop
+            ToolTipFirst.SetToolTip(butStop, Lng.Registerkarten(41)) 'Stop
+            LblStop.Text = Lng.Registerkarten(41) 'Stop
+            butCancel.Visible = True
+            butCancel.Enabled = True
+            butCancel.BackgroundImage = My.Resources.Cancel
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -825,4 +816,56 @@ Partial Public Class FrmHaupt
 
 #End Region
 
+
+    Private Sub EnableEraseAndContinueBtn()
+        Const lastState As Boolean = True
+
+        Try
+
+            ' In DCC mode erase-hit and continue are greyed out and disabled; otherwise both are
+            ' enabled. Both branches must stay identical.
+            Select Case Me.InvokeRequired
+                Case lastState
+                    Me.Invoke(
+                        New DlgStringValue(
+                        Sub()
+
+                            Select Case PCD.ModeDCC
+                                Case lastState
+                                    butEraseHit.Enabled = False
+                                    butEraseHit.BackgroundImage = My.Resources.StepBackGrey
+
+                                    butContinue.Enabled = False
+                                    butContinue.BackgroundImage = My.Resources.PlayGray
+                                Case Else
+                                    butEraseHit.Enabled = True
+                                    butEraseHit.BackgroundImage = My.Resources.StepBack
+
+                                    butContinue.Enabled = True
+                                    butContinue.BackgroundImage = My.Resources.Play
+                            End Select
+
+                        End Sub))
+
+                Case Else
+                    Select Case PCD.ModeDCC
+                        Case lastState
+                            butEraseHit.Enabled = False
+                            butEraseHit.BackgroundImage = My.Resources.StepBackGrey
+
+                            butContinue.Enabled = False
+                            butContinue.BackgroundImage = My.Resources.PlayGray
+                        Case Else
+                            butEraseHit.Enabled = True
+                            butEraseHit.BackgroundImage = My.Resources.StepBack
+
+                            butContinue.Enabled = True
+                            butContinue.BackgroundImage = My.Resources.Play
+                    End Select
+
+            End Select
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
 End Class

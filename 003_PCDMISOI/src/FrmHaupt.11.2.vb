@@ -291,61 +291,62 @@ Partial Public Class FrmHaupt
         End Try
     End Sub
 
+    '-------------------------------------------------------------------------------
+    ' Setzt alle Values zurück auf Defaulst Value für erneuten Textausgabe auf die Maschinentasten
+    '-------------------------------------------------------------------------------
     Private Sub RemotePanelButtonsDefaultValues()
         Try
-            ' Both branches do the same work, so a change in one must be copied to the other. Exit
-            ' Sub keeps the work from running a second time after Invoke.
+            ' When called from a thread other than the UI thread, the same reset runs through
+            ' Invoke, which blocks until the UI thread has executed it; both branches perform
+            ' identical steps.
             If Me.InvokeRequired Then
-                Me.Invoke(
-                    New DlgStringValue(
-                    Sub()
-                        LblPcdMsg.Text = Nothing
-                        ' With both references cleared, Continue, Stop and Cancel act on the
-                        ' execution window again.
-                        PCD_MessageBox = Nothing
-
-                        Pcd_InputDialog = Nothing
-
-                        tbxMeinKommentar.Text = Nothing
-                        tbxMeinKommentar.Visible = False
-                        butEraseHit.Visible = True
-                        butContinue.Visible = True
-                        ToolTipFirst.SetToolTip(butContinue, Lng.Registerkarten(40)) 'Play
-                        LblContinue.Text = Lng.Registerkarten(40) 'Play
-                        EnableEraseAndContinueBtn()
-                        butStop.Visible = True
-                        butStop.Enabled = True
-                        butStop.BackgroundImage = My.Resources._Stop
-                        ToolTipFirst.SetToolTip(butStop, Lng.Registerkarten(41)) 'Stop
-                        LblStop.Text = Lng.Registerkarten(41) 'Stop
-                        butCancel.Visible = True
-                        butCancel.Enabled = True
-                        butCancel.BackgroundImage = My.Resources.Cancel
-                    End Sub))
-
-                Exit Sub
+                Me.Invoke(Sub()
+                              LblPcdMsg.Text = Nothing
+                              ' Clearing both prompt references makes
+                              ' Start_PCDMIS_MsgBox_RemotepanelButtons fall through to its empty
+                              ' Case Else until a new prompt is assigned.
+                              PCD_MessageBox = Nothing
+                              Pcd_InputDialog = Nothing
+                              tbxMeinKommentar.Text = Nothing
+                              tbxMeinKommentar.Visible = False
+                              butEraseHit.Visible = True
+                              butContinue.Visible = True
+                              'Default wert für weiter
+                              ToolTipFirst.SetToolTip(butContinue, Lng.Registerkarten(40))
+                              LblContinue.Text = Lng.Registerkarten(40)
+                              EnableEraseAndContinueBtn()
+                              butStop.Visible = True
+                              butStop.Enabled = True
+                              butStop.BackgroundImage = My.Resources._Stop
+                              'Default wert für stop
+                              ToolTipFirst.SetToolTip(butStop, Lng.Registerkarten(41))
+                              LblStop.Text = Lng.Registerkarten(41)
+                              butCancel.Visible = True
+                              butCancel.Enabled = True
+                              butCancel.BackgroundImage = My.Resources.Cancel
+                          End Sub)
+            Else
+                LblPcdMsg.Text = Nothing
+                PCD_MessageBox = Nothing
+                Pcd_InputDialog = Nothing
+                tbxMeinKommentar.Text = Nothing
+                tbxMeinKommentar.Visible = False
+                butEraseHit.Visible = True
+                butContinue.Visible = True
+                'Default wert für weiter
+                ToolTipFirst.SetToolTip(butContinue, Lng.Registerkarten(40))
+                LblContinue.Text = Lng.Registerkarten(40)
+                EnableEraseAndContinueBtn()
+                butStop.Visible = True
+                butStop.Enabled = True
+                butStop.BackgroundImage = My.Resources._Stop
+                'Default wert für stop
+                ToolTipFirst.SetToolTip(butStop, Lng.Registerkarten(41))
+                LblStop.Text = Lng.Registerkarten(41)
+                butCancel.Visible = True
+                butCancel.Enabled = True
+                butCancel.BackgroundImage = My.Resources.Cancel
             End If
-
-            LblPcdMsg.Text = Nothing
-            PCD_MessageBox = Nothing
-
-            Pcd_InputDialog = Nothing
-
-            tbxMeinKommentar.Text = Nothing
-            tbxMeinKommentar.Visible = False
-            butEraseHit.Visible = True
-            butContinue.Visible = True
-            ToolTipFirst.SetToolTip(butContinue, Lng.Registerkarten(40)) 'Play
-            LblContinue.Text = Lng.Registerkarten(40) 'Play
-            EnableEraseAndContinueBtn()
-            butStop.Visible = True
-            butStop.Enabled = True
-            butStop.BackgroundImage = My.Resources._Stop
-            ToolTipFirst.SetToolTip(butStop, Lng.Registerkarten(41)) 'Stop
-            LblStop.Text = Lng.Registerkarten(41) 'Stop
-            butCancel.Visible = True
-            butCancel.Enabled = True
-            butCancel.BackgroundImage = My.Resources.Cancel
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -430,58 +431,6 @@ Partial Public Class FrmHaupt
         ' Always returns True, also after a logged exception.
         Return True
     End Function
-
-    Private Sub EnableEraseAndContinueBtn()
-        Const lastState As Boolean = True
-
-        Try
-
-            ' In DCC mode erase-hit and continue are greyed out and disabled; otherwise both are
-            ' enabled. Both branches must stay identical.
-            Select Case Me.InvokeRequired
-                Case lastState
-                    Me.Invoke(
-                        New DlgStringValue(
-                        Sub()
-
-                            Select Case PCD.ModeDCC
-                                Case lastState
-                                    butEraseHit.Enabled = False
-                                    butEraseHit.BackgroundImage = My.Resources.StepBackGrey
-
-                                    butContinue.Enabled = False
-                                    butContinue.BackgroundImage = My.Resources.PlayGray
-                                Case Else
-                                    butEraseHit.Enabled = True
-                                    butEraseHit.BackgroundImage = My.Resources.StepBack
-
-                                    butContinue.Enabled = True
-                                    butContinue.BackgroundImage = My.Resources.Play
-                            End Select
-
-                        End Sub))
-
-                Case Else
-                    Select Case PCD.ModeDCC
-                        Case lastState
-                            butEraseHit.Enabled = False
-                            butEraseHit.BackgroundImage = My.Resources.StepBackGrey
-
-                            butContinue.Enabled = False
-                            butContinue.BackgroundImage = My.Resources.PlayGray
-                        Case Else
-                            butEraseHit.Enabled = True
-                            butEraseHit.BackgroundImage = My.Resources.StepBack
-
-                            butContinue.Enabled = True
-                            butContinue.BackgroundImage = My.Resources.Play
-                    End Select
-
-            End Select
-        Catch ex As Exception
-            WriteError(ex.StackTrace, True, False)
-        End Try
-    End Sub
 
     Private Sub ContinueRun()
         Try

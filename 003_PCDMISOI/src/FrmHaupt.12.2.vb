@@ -21,28 +21,22 @@ Partial Public Class FrmHaupt
 #Region "Nachrichtenfenster vor dem Löschen schließen"
 
     ''' <summary>
-    ''' If a PC-DMIS message box is pending, this button answers it with No instead of erasing a
-    ''' hit. The reference is cleared afterwards even when the box has no No button, so the next
-    ''' click erases a hit again.
+    ''' With no message box it erases the last hit in the execution window. With a message box it
+    ''' answers No if that button exists and drops the reference either way.
     ''' </summary>
     Private Sub ButEraseHit_Click(sender As Object, e As EventArgs) Handles butEraseHit.Click
-
         Try
-            Select Case PCD_MessageBox Is Nothing
-                Case True
-                    ' The null-conditional calls make this a no-op when no part program or
-                    ' execution window 1 is available.
-                    PCD.Part?.GetExecutionWindow(1)?.EraseHit()
-                Case Else
-                    If PCD_MessageBox.HasButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_NO) Then
-                        PCD_MessageBox.PressButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_NO)
-                    End If
-                    PCD_MessageBox = Nothing
-            End Select
+            If PCD_MessageBox Is Nothing Then
+                PCD.Part?.GetExecutionWindow(1)?.EraseHit()
+            Else
+                If PCD_MessageBox.HasButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_NO) Then
+                    PCD_MessageBox.PressButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_NO)
+                End If
+                PCD_MessageBox = Nothing
+            End If
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
-
     End Sub
 
 #End Region
@@ -453,11 +447,11 @@ Partial Public Class FrmHaupt
 
 #Region "Farbe der Button in Einzell- und Mehrfachlauf anpassen"
     ''' <summary>
-    ''' The button background image follows its Enabled state.
+    ''' Keeps the button image in step with its enabled state.
     ''' </summary>
     Private Sub BtLoadRoutine_EnabledChanged(sender As Object, e As EventArgs) Handles BtLoadRoutine.EnabledChanged
-        Dim UpDown As Button = DirectCast(sender, Button)
-        ButtonBackGroundImage(UpDown)
+        Dim aBtnSender As Button = sender
+        ButtonBackGroundImage(aBtnSender)
     End Sub
 
 #End Region
@@ -484,50 +478,45 @@ Partial Public Class FrmHaupt
     End Sub
 
 #Region "Kontextmenü anzeigen"
+    ''' <summary>
+    ''' Brings this window to the front, records the row and lets Freigabe decide whether rows may
+    ''' be deleted. A left button loads like a single click, so with double-click start off,
+    ''' LoadMRbyMouseClickPallet is reached from both this handler and CellMouseClick. A right click
+    ''' on a data cell opens ListeEintragEinrichten when Freigabe is set or no settings password
+    ''' exists, and shows the locked notice otherwise. A right click on the row header, column -1,
+    ''' shows that row's image without buttons.
+    ''' </summary>
     Private Sub DgvMessauftragListenPalettenlauf_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvMessauftragListenPalettenlauf.CellMouseDown
-
         Try
-            If e.RowIndex <> -1 Then
-                Dim DGV As DataGridView = DirectCast(sender, DataGridView)
-                DGV.AllowUserToDeleteRows = Freigabe
-                ' GewaehlteZeile must be set here, because LoadMRbyMouseClickPallet reads the
-                ' routine path from this row.
-                GewaehlteZeile = e.RowIndex
+            SetForegroundWindow(Handle.ToInt32) 'In den Vordergrund
+            If e.RowIndex = -1 Then Exit Sub
+            CType(sender, DataGridView).AllowUserToDeleteRows = Freigabe
+            GewaehlteZeile = e.RowIndex
 
-                Select Case e.Button
-                    Case MouseButtons.Left
-                        LoadMRbyMouseClickPallet(Not APPSetting.ProgrammMitDoppelklickStarten, e)
-                    Case MouseButtons.Right
-                        ' Right-clicking a data column (index above 0) opens the entry editor.
-                        ' This requires a release or an empty settings password.
-                        Select Case e.ColumnIndex > 0
-                            Case True
-                                If Freigabe Or APPSetting.EinstellungenPasswort = "" Then
-                                    GestartetAus = "Barcode_PalettenlaufListe"
-                                    ListeEintragEinrichten(sender, {e.RowIndex, e.ColumnIndex}, False)
-                                Else
-                                    InfoEinstellungenImGespaertenZustand()
-                                End If
-                            Case Else
-                                ' Right-clicking the row header (column -1) shows the part image
-                                ' for that row. Column 0 does nothing on right-click.
-                                If e.ColumnIndex = -1 Then
-                                    PicWithRMClick = True
-                                    Select Case e.ColumnIndex
-                                        Case Else
-                                            KeineSchaltflaechen = True
-                                            Bildanzeigen(sender, e.RowIndex)
-                                    End Select
-                                End If
-                        End Select
-                End Select
-            End If
+            Select Case e.Button
+                Case MouseButtons.Left
+                    LoadMRbyMouseClickPallet(Not APPSetting.ProgrammMitDoppelklickStarten, e)
+                Case MouseButtons.Right
+                    If e.ColumnIndex > 0 Then
+                        If Freigabe Or APPSetting.EinstellungenPasswort = "" Then
+                            GestartetAus = "Barcode_PalettenlaufListe"
+                            ListeEintragEinrichten(sender, {e.RowIndex, e.ColumnIndex}, False)
+                        Else
+                            InfoEinstellungenImGespaertenZustand()
+                        End If
+                    ElseIf e.ColumnIndex = -1 Then
+                        PicWithRMClick = True
+                        Dim s = e.ColumnIndex
+                        KeineSchaltflaechen = True
+                        Bildanzeigen(sender, e.RowIndex)
+                    End If
 
+            End Select
+            ' Reset after every mouse-down on a data row that completes without error.
             ChangeFirstCaption = False
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
-
     End Sub
 
 #End Region
@@ -750,48 +739,251 @@ Partial Public Class FrmHaupt
 #End Region
 
 #Region "Kontextmenü anzeigen"
-    Private Sub Grt_MessauftragListen_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvMessauftragListen.CellMouseDown
+    ''' <summary>
+    ''' Records the clicked row and refreshes AllowUserToDeleteRows on every mouse down. A right
+    ''' click on a column above 0 opens list entry editing; a right click on the row header shows
+    ''' the picture. Left clicks add nothing here beyond storing the row.
+    ''' </summary>
+    Private Sub Grt_MessauftragListen_CellMouseDown(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs) Handles dgvMessauftragListen.CellMouseDown ' Kontextmenü ist nur im gesperrtem Zustand etwas freigegeben
 
         Try
-            If e.RowIndex <> -1 Then
-                GewaehlteZeile = e.RowIndex
-                Dim DGV As DataGridView = DirectCast(sender, DataGridView)
-                DGV.AllowUserToDeleteRows = Freigabe
-
+            ' Brings this form to the foreground before the grid reacts.
+            SetForegroundWindow(Me.Handle.ToInt32)
+            If e.RowIndex <> -1 Then '  RowIndex = bei Kopfzeile = -1
+                ' LoadList and the other list methods read this value, so it has to be set here
+                ' before the click events that follow.
+                GewaehlteZeile = e.RowIndex ' Datensatznummer
+                CType(sender, DataGridView).AllowUserToDeleteRows = Freigabe
                 Select Case e.Button
-                    ' A left click does nothing here. Loading is handled by the click and
-                    ' double-click handlers.
                     Case MouseButtons.Left
+
                     Case MouseButtons.Right
-                        Select Case e.ColumnIndex > 0
-                            Case True
-                                If Freigabe Or APPSetting.EinstellungenPasswort = "" Then
-                                    GestartetAus = "Barcode_Liste"
-                                    ListeEintragEinrichten(sender, {e.RowIndex, e.ColumnIndex}, False)
-                                Else
-                                    InfoEinstellungenImGespaertenZustand()
-                                End If
-                            Case Else
-                                If e.ColumnIndex = -1 Then
-                                    PicWithRMClick = True
-                                    Select Case e.ColumnIndex
-                                        Case Else
-                                            KeineSchaltflaechen = True
-                                            Bildanzeigen(sender, e.RowIndex)
-                                    End Select
-                                End If
-                        End Select
+                        ' Column 0 is excluded, so a right click there does nothing.
+                        If e.ColumnIndex > 0 Then           ' bei Messaufträge oder Mehrfachaufträge + Bild
+                            ' Editing is allowed when Freigabe is set or when no settings password
+                            ' is configured.
+                            If (Freigabe Or APPSetting.EinstellungenPasswort = "") Then
+                                GestartetAus = "Barcode_Liste"
+                                ListeEintragEinrichten(sender, {e.RowIndex, e.ColumnIndex}, False) ' neue Zeile in der Tabelle "Messauftragslisten"
+                            Else
+                                InfoEinstellungenImGespaertenZustand()
+                            End If
+                        ElseIf e.ColumnIndex = -1 Then '(-1) Kopfzeile : Programm vorankündigen nur bei angezeigtem Bild die Kopfzeile
+                            ' The three flags are set before Bildanzeigen is called.
+                            PicWithRMClick = True
+                            Dim DgvRichtungsPfeileUmschalten As Integer = e.ColumnIndex
+                            KeineSchaltflaechen = True
+                            Bildanzeigen(sender, e.RowIndex)
+                        End If
+
                 End Select
             End If
+            ' Reset after every mouse down, including header clicks and any button.
             ChangeFirstCaption = False
+
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
-        End Try
 
+        End Try
     End Sub
 
 #End Region
 
 #End Region
 
+
+    ''' <summary>
+    ''' Picks what continue means from the pending dialogs. With neither dialog it resumes execution
+    ''' and re-enables Stop and Cancel. With an input dialog it submits the typed comment. With a
+    ''' message box it presses OK, or Yes if there is no OK. StopPressed is cleared on every path.
+    ''' </summary>
+    Private Sub ContinueRun()
+        Try
+            If PCD_MessageBox Is Nothing Then
+                If Pcd_InputDialog Is Nothing Then
+                    ' The null-conditional calls make this a no-op when there is no part program
+                    ' or execution window.
+                    PCD.Part?.GetExecutionWindow(1)?.Continue()
+                    ' Brief pause after Continue, before EnableEraseAndContinueBtn reads
+                    ' PCD.ModeDCC to set the buttons.
+                    Thread.Sleep(100)
+                    EnableEraseAndContinueBtn()
+                    butStop.Enabled = True
+                    butStop.BackgroundImage = My.Resources._Stop
+                    butCancel.Enabled = True
+                    butCancel.BackgroundImage = My.Resources.Cancel
+                Else
+                    ' Stops the blinking and hides the box before the hand-over. The text is
+                    ' written into the dialog before OK is pressed, and the box is emptied only
+                    ' afterwards, so the typed comment is still available when it is copied.
+                    TimerEingabeFeldTimer.Enabled = False
+                    tbxMeinKommentar.Visible = False
+                    Pcd_InputDialog.SetInputText(tbxMeinKommentar.Text)
+                    Pcd_InputDialog.PressOKButton()
+                    Pcd_InputDialog = Nothing
+                    tbxMeinKommentar.Text = Nothing
+                End If
+            Else
+                ' OK takes precedence over Yes. A box with neither button is left unanswered, but
+                ' the reference is still dropped below.
+                If PCD_MessageBox.HasButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_OK) Then
+                    PCD_MessageBox.PressButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_OK)
+                ElseIf PCD_MessageBox.HasButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_YES) Then
+                    PCD_MessageBox.PressButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_YES)
+                End If
+                ' Dropping the reference means the next button click drives the execution window
+                ' again.
+                PCD_MessageBox = Nothing
+            End If
+            StopPressed = False
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Without a pending message box, stops execution and switches to the paused layout: Continue,
+    ''' step back and Cancel are enabled and Stop is greyed. With a message box it answers No and/or
+    ''' Abort. Unlike ContinueRun, it keeps the PCD_MessageBox reference afterwards.
+    ''' </summary>
+    Private Sub StopRun()
+        Try
+            If PCD_MessageBox Is Nothing Then
+                PCD.Part?.GetExecutionWindow(1)?.stop()
+                Thread.Sleep(100)
+                StopPressed = True
+                butContinue.Enabled = True
+                butContinue.BackgroundImage = My.Resources.Play
+                butEraseHit.Enabled = True
+                butEraseHit.BackgroundImage = My.Resources.StepBack
+                butStop.Enabled = False
+                butStop.BackgroundImage = My.Resources.StopGrey
+                butCancel.Enabled = True
+                butCancel.BackgroundImage = My.Resources.Cancel
+            Else
+                ' The two checks are independent, so a box offering both No and Abort receives
+                ' both presses.
+                If PCD_MessageBox.HasButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_NO) Then
+                    PCD_MessageBox.PressButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_NO)
+                End If
+                If PCD_MessageBox.HasButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_ABORT) Then
+                    PCD_MessageBox.PressButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_ABORT)
+                End If
+            End If
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Cancels in one of three ways, depending on what is pending: the run itself, the input
+    ''' dialog, or the message box. Every path that does not throw then clears StopPressed, logs
+    ''' "Canceled", sets ProgrammAbgebrochenManuellGeschlossen and starts TimerProgrammAngehalten
+    ''' through TimerSetzen. PartTerminationType is set first, so it holds even if a later call
+    ''' throws.
+    ''' </summary>
+    Private Sub CancelRun()
+        ' Name of this method, used only as a prefix in the debug log lines.
+        Dim method As String = New StackTrace().GetFrame(0).GetMethod().Name
+        Try
+            PartTerminationType = 2
+            If DebugMode Then WriteLogFile($"PRC: {method}; PCD_MessageBox = {PCD_MessageBox?.ToString()}", "CancelRun")
+
+            If PCD_MessageBox Is Nothing Then
+                If Pcd_InputDialog Is Nothing Then
+                    If DebugMode Then WriteLogFile($"PRC: {method}; PC-DMIS STOP button pressed = {StopPressed}", "CancelRun")
+                    ' The run is stopped first unless the operator already stopped it, followed by
+                    ' a half-second pause before CancelExecution. The second log line records
+                    ' StopPressed after that pause.
+                    If Not StopPressed Then
+                        PCD.Part?.GetExecutionWindow(1)?.stop()
+                        Thread.Sleep(500)
+                        If DebugMode Then WriteLogFile($"PRC: {method}; PC-DMIS STOP button pressed after break = {StopPressed}", "CancelRun")
+                    End If
+
+                    PCD.Part?.GetExecutionWindow(1)?.CancelExecution()
+                    Thread.Sleep(100)
+
+                    ' After cancelling, continue and step back are set from PCD.ModeDCC like after
+                    ' a resume.
+                    EnableEraseAndContinueBtn()
+                Else
+                    TimerEingabeFeldTimer.Enabled = False
+                    tbxMeinKommentar.Visible = False
+                    ' The input dialog is cancelled without copying the typed text. The box is
+                    ' hidden and emptied as in ContinueRun.
+                    Pcd_InputDialog.PressCancelButton()
+
+                    Pcd_InputDialog = Nothing
+                    tbxMeinKommentar.Text = Nothing
+                End If
+            Else
+
+                ' With a message box pending, a click is first sent to item myBtnCancel of
+                ' PcdWinExecDlghWnd. Then the box's own Cancel button is pressed if it has one,
+                ' and the reference is dropped either way.
+                SendDlgItemMessage(PcdWinExecDlghWnd, myBtnCancel, BM_CLICK, 0, 0)
+                If PCD_MessageBox.HasButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_CANCEL) Then
+                    PCD_MessageBox.PressButton(ENUM_BUTTON_TYPE.BUTTON_TYPE_CANCEL)
+                    If DebugMode Then WriteLogFile($"PRC: {method}; PC-DMIS Dialog has CANCEL button = True", "CancelRun")
+                End If
+                PCD_MessageBox = Nothing
+                If DebugMode Then WriteLogFile($"PRC: {method}; PC-DMIS STOP button = {myBtnCancel}", "CancelRun")
+            End If
+
+
+            StopPressed = False
+            LogProgrammSchreiben("Canceled")
+            ProgrammAbgebrochenManuellGeschlossen = True
+
+            ' Reached on all three paths, including the dialog paths where the run itself was not
+            ' cancelled.
+            TimerSetzen(TimerProgrammAngehalten, True)
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Forwards ERASE, PLAY, STOP or CANCEL, compared case-insensitively, to PCD.ExWin when it
+    ''' reports Available. Otherwise, and after any exception, it clicks dialog item bt of
+    ''' PcdWinExecDlghWnd. On the available path only STOP uses the item click, and only STOP sets
+    ''' StopPressed. An unknown command on that path just writes the debug log.
+    ''' </summary>
+    Private Sub PassToPcdExDlg(ByVal command As String, ByVal bt As Integer)
+        Dim method As String = New StackTrace().GetFrame(0).GetMethod().Name
+        Try
+            Dim available As Boolean
+            ' Checked separately so that a failure reading Available counts as unavailable. When
+            ' ExWin is Nothing, the null-conditional yields Nothing, which becomes False when
+            ' assigned to a Boolean.
+            Try
+                available = PCD.ExWin?.Available
+            Catch ex As Exception
+                available = False
+            End Try
+
+            If available Then
+                Select Case command.ToUpper
+                    Case "ERASE"
+                        PCD.ExWin.EraseHit()
+                    Case "PLAY"
+                        PCD.ExWin.Continue()
+                    Case "STOP"
+                        SendDlgItemMessage(PcdWinExecDlghWnd, bt, BM_CLICK, 0, 0)
+                        StopPressed = True
+                    Case "CANCEL"
+                        PCD.ExWin.CancelExecution()
+                End Select
+
+                If DebugMode Then WriteLogFile($"PRC: {method}; Send command to PC-DMIS Execute Window = {command}({bt})", "PassToPcdExDlg")
+            Else
+                SendDlgItemMessage(PcdWinExecDlghWnd, bt, BM_CLICK, 0, 0)
+                If DebugMode Then WriteLogFile($"PRC: {method}; Send command to PC-DMIS Execute Window = {command}({bt})", "PassToPcdExDlg")
+            End If
+        Catch ex As Exception
+            ' On any failure the command is still delivered as a click on item bt.
+            SendDlgItemMessage(PcdWinExecDlghWnd, bt, BM_CLICK, 0, 0)
+        End Try
+    End Sub
 End Class

@@ -248,52 +248,44 @@ Partial Public Class FrmHaupt
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Records the clicked row and refreshes AllowUserToDeleteRows on every mouse down. A right
-    ''' click on a column above 0 opens list entry editing; a right click on the row header shows
-    ''' the picture. Left clicks add nothing here beyond storing the row.
-    ''' </summary>
-    Private Sub Grt_MessauftragListen_CellMouseDown(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs) Handles dgvMessauftragListen.CellMouseDown ' Kontextmenü ist nur im gesperrtem Zustand etwas freigegeben
+    Private Sub Grt_MessauftragListen_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvMessauftragListen.CellMouseDown
 
         Try
-            ' Brings this form to the foreground before the grid reacts.
-            SetForegroundWindow(Me.Handle.ToInt32)
-            If e.RowIndex <> -1 Then '  RowIndex = bei Kopfzeile = -1
-                ' LoadList and the other list methods read this value, so it has to be set here
-                ' before the click events that follow.
-                GewaehlteZeile = e.RowIndex ' Datensatznummer
-                CType(sender, DataGridView).AllowUserToDeleteRows = Freigabe
+            If e.RowIndex <> -1 Then
+                GewaehlteZeile = e.RowIndex
+                Dim DGV As DataGridView = DirectCast(sender, DataGridView)
+                DGV.AllowUserToDeleteRows = Freigabe
+
                 Select Case e.Button
+                    ' A left click does nothing here. Loading is handled by the click and
+                    ' double-click handlers.
                     Case MouseButtons.Left
-
                     Case MouseButtons.Right
-                        ' Column 0 is excluded, so a right click there does nothing.
-                        If e.ColumnIndex > 0 Then           ' bei Messaufträge oder Mehrfachaufträge + Bild
-                            ' Editing is allowed when Freigabe is set or when no settings password
-                            ' is configured.
-                            If (Freigabe Or APPSetting.EinstellungenPasswort = "") Then
-                                GestartetAus = "Barcode_Liste"
-                                ListeEintragEinrichten(sender, {e.RowIndex, e.ColumnIndex}, False) ' neue Zeile in der Tabelle "Messauftragslisten"
-                            Else
-                                InfoEinstellungenImGespaertenZustand()
-                            End If
-                        ElseIf e.ColumnIndex = -1 Then '(-1) Kopfzeile : Programm vorankündigen nur bei angezeigtem Bild die Kopfzeile
-                            ' The three flags are set before Bildanzeigen is called.
-                            PicWithRMClick = True
-                            Dim DgvRichtungsPfeileUmschalten As Integer = e.ColumnIndex
-                            KeineSchaltflaechen = True
-                            Bildanzeigen(sender, e.RowIndex)
-                        End If
-
+                        Select Case e.ColumnIndex > 0
+                            Case True
+                                If Freigabe Or APPSetting.EinstellungenPasswort = "" Then
+                                    GestartetAus = "Barcode_Liste"
+                                    ListeEintragEinrichten(sender, {e.RowIndex, e.ColumnIndex}, False)
+                                Else
+                                    InfoEinstellungenImGespaertenZustand()
+                                End If
+                            Case Else
+                                If e.ColumnIndex = -1 Then
+                                    PicWithRMClick = True
+                                    Select Case e.ColumnIndex
+                                        Case Else
+                                            KeineSchaltflaechen = True
+                                            Bildanzeigen(sender, e.RowIndex)
+                                    End Select
+                                End If
+                        End Select
                 End Select
             End If
-            ' Reset after every mouse down, including header clicks and any button.
             ChangeFirstCaption = False
-
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
-
         End Try
+
     End Sub
 
     ''' <summary>
@@ -358,20 +350,15 @@ Partial Public Class FrmHaupt
         Return 0
     End Function
 
-    ''' <summary>
-    ''' Setzt den Timer="False" da sonst bei jedem Zellenübergang das Bild angezeigt wird.
-    ''' False - Bild bei dgv-Zellen und Fixtureview ausgeschaltet
-    ''' True - Bild wird angezeigt und Timer damit auch eingeschaltet
-    ''' </summary>
     Private Sub SetTimerBarcodeActiviertFalse()
-        ' Runs the stop and the reset through Invoke when called from another thread. Invoke waits
-        ' until the UI thread has done both, and the two branches do the same work.
         Try
-            If InvokeRequired Then
-                Invoke(New RefreshThreadDelegateLoad(Sub()
-                                                         TimerBarcodeActiviert.Stop()
-                                                         Pic = 0 ' Timer Intaialisierung ist immer 0 nur durch Verschieben von 1 erfolgt positive Bildanzeige  
-                                                     End Sub))
+            ' The timer and Pic belong to the UI thread, so calls from other threads are
+            ' marshalled there.
+            If Me.InvokeRequired Then
+                Me.Invoke(Sub()
+                              TimerBarcodeActiviert.Stop()
+                              Pic = 0
+                          End Sub)
             Else
                 TimerBarcodeActiviert.Stop()
                 Pic = 0
@@ -379,6 +366,7 @@ Partial Public Class FrmHaupt
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
+
     End Sub
 
 #Region "Zufälliges Programm von Liste"
@@ -437,22 +425,19 @@ Partial Public Class FrmHaupt
     End Sub
 #End Region
 
-    ''' <summary>
-    ''' The timer is stopped before the start code runs, so one tick leads to one evaluation of the
-    ''' scan even if the start code keeps processing messages, for example while a dialog is open.
-    ''' </summary>
     Private Sub BCProgrammStart_Tick(sender As Object, e As EventArgs) Handles TimerBCProgrammStart.Tick
         Try
-            If InvokeRequired Then
-                Invoke(New RefreshThreadDelegateLoad(Sub()
-                                                         TimerBCProgrammStart.Stop()
-                                                         ProgramStartViaBarcode()
-                                                     End Sub))
+            If Me.InvokeRequired Then
+                Me.Invoke(Sub()
+                              ' The timer is stopped before the start, so each timer run
+                              ' triggers at most one program start.
+                              TimerBCProgrammStart.Stop()
+                              ProgramStartViaBarcode()
+                          End Sub)
             Else
                 TimerBCProgrammStart.Stop()
                 ProgramStartViaBarcode()
             End If
-
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try

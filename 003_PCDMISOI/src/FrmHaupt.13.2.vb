@@ -64,15 +64,20 @@ Partial Public Class FrmHaupt
         ' place number.
         Return 0
     End Function
+    ''' <summary>
+    ''' Setzt den Timer="False" da sonst bei jedem Zellenübergang das Bild angezeigt wird.
+    ''' False - Bild bei dgv-Zellen und Fixtureview ausgeschaltet
+    ''' True - Bild wird angezeigt und Timer damit auch eingeschaltet
+    ''' </summary>
     Private Sub SetTimerBarcodeActiviertFalse()
+        ' Runs the stop and the reset through Invoke when called from another thread. Invoke waits
+        ' until the UI thread has done both, and the two branches do the same work.
         Try
-            ' The timer and Pic belong to the UI thread, so calls from other threads are
-            ' marshalled there.
-            If Me.InvokeRequired Then
-                Me.Invoke(Sub()
-                              TimerBarcodeActiviert.Stop()
-                              Pic = 0
-                          End Sub)
+            If InvokeRequired Then
+                Invoke(New RefreshThreadDelegateLoad(Sub()
+                                                         TimerBarcodeActiviert.Stop()
+                                                         Pic = 0 ' Timer Intaialisierung ist immer 0 nur durch Verschieben von 1 erfolgt positive Bildanzeige  
+                                                     End Sub))
             Else
                 TimerBarcodeActiviert.Stop()
                 Pic = 0
@@ -80,7 +85,6 @@ Partial Public Class FrmHaupt
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
-
     End Sub
 
     Private Sub ButPause_Click(sender As Object, e As EventArgs) Handles butPause.Click
@@ -133,19 +137,22 @@ Partial Public Class FrmHaupt
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The timer is stopped before the start code runs, so one tick leads to one evaluation of the
+    ''' scan even if the start code keeps processing messages, for example while a dialog is open.
+    ''' </summary>
     Private Sub BCProgrammStart_Tick(sender As Object, e As EventArgs) Handles TimerBCProgrammStart.Tick
         Try
-            If Me.InvokeRequired Then
-                Me.Invoke(Sub()
-                              ' The timer is stopped before the start, so each timer run
-                              ' triggers at most one program start.
-                              TimerBCProgrammStart.Stop()
-                              ProgramStartViaBarcode()
-                          End Sub)
+            If InvokeRequired Then
+                Invoke(New RefreshThreadDelegateLoad(Sub()
+                                                         TimerBCProgrammStart.Stop()
+                                                         ProgramStartViaBarcode()
+                                                     End Sub))
             Else
                 TimerBCProgrammStart.Stop()
                 ProgramStartViaBarcode()
             End If
+
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -556,18 +563,16 @@ Partial Public Class FrmHaupt
 
     Private Sub DgvFictureAssignment_CellMouseMove(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvFictureAssignment.CellMouseMove
         Try
-            ' The place number under the mouse is shown in the window title only when
-            ' ShowClampingNumber is False. Header cells, which have index -1, are ignored.
-            If APPSetting.ShowClampingNumber = False Then 'show on top of the page
-                Dim Hit As DataGridView.HitTestInfo = Nothing
-                Dim Zelle As DataGridViewCell = Nothing
-                Dim MyDgv As DataGridView = CType(sender, DataGridView)
+            ' When clamp numbers are not drawn inside the cells, the number of the place under the
+            ' mouse is shown in the window title between asterisks instead.
+            If APPSetting.ShowClampingNumber = False Then
+                Dim DGV As DataGridView = CType(sender, DataGridView)
 
                 If e.RowIndex > -1 And e.ColumnIndex > -1 Then
-                    MyDgv.SuspendLayout()
-                    Dim myMessplatzNr = MyMeasurePlaceNumber(e.RowIndex, e.ColumnIndex).ToString
-                    Me.Text = NewTitle("                    **********     " & myMessplatzNr & "     **********                    ")
-                    MyDgv.ResumeLayout()
+                    DGV.SuspendLayout()
+                    Dim TitleString As String = MyMeasurePlaceNumber(e.RowIndex, e.ColumnIndex).ToString
+                    Text = NewTitle("                    **********     " & TitleString & "     **********                    ")
+                    DGV.ResumeLayout()
                 End If
             End If
         Catch ex As Exception

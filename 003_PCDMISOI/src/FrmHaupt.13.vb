@@ -247,16 +247,18 @@ Partial Public Class FrmHaupt
 
     Private Sub DgvFictureAssignment_CellMouseMove(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvFictureAssignment.CellMouseMove
         Try
-            ' When clamp numbers are not drawn inside the cells, the number of the place under the
-            ' mouse is shown in the window title between asterisks instead.
-            If APPSetting.ShowClampingNumber = False Then
-                Dim DGV As DataGridView = CType(sender, DataGridView)
+            ' The place number under the mouse is shown in the window title only when
+            ' ShowClampingNumber is False. Header cells, which have index -1, are ignored.
+            If APPSetting.ShowClampingNumber = False Then 'show on top of the page
+                Dim Hit As DataGridView.HitTestInfo = Nothing
+                Dim Zelle As DataGridViewCell = Nothing
+                Dim MyDgv As DataGridView = CType(sender, DataGridView)
 
                 If e.RowIndex > -1 And e.ColumnIndex > -1 Then
-                    DGV.SuspendLayout()
-                    Dim TitleString As String = MyMeasurePlaceNumber(e.RowIndex, e.ColumnIndex).ToString
-                    Text = NewTitle("                    **********     " & TitleString & "     **********                    ")
-                    DGV.ResumeLayout()
+                    MyDgv.SuspendLayout()
+                    Dim myMessplatzNr = MyMeasurePlaceNumber(e.RowIndex, e.ColumnIndex).ToString
+                    Me.Text = NewTitle("                    **********     " & myMessplatzNr & "     **********                    ")
+                    MyDgv.ResumeLayout()
                 End If
             End If
         Catch ex As Exception

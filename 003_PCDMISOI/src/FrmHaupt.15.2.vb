@@ -196,43 +196,62 @@ Partial Public Class FrmHaupt
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Runs on a background thread: starts a new PC-DMIS process with the all-users settings folder
+    ''' and the configured visibility, waits 200 ms, then waits for readiness and binds
+    ''' PartPrograms. Finally it closes the wait form and starts TimerAfterPCDMISStart on the UI
+    ''' thread.
+    ''' </summary>
     Private Sub AsyncWorker_DoWork(sender As Object, e As DoWorkEventArgs) Handles AsyncWorker.DoWork
-
         Try
             AsyncWorker.CancelAsync()
 
-            Dim pcdEngine As New Engine_PCDLRN.PCDMIS
-            Dim version = pcdEngine.ConvertPCDMISVersionStringToVersion(APPSetting.FolderAlleUserEinstellungen, pcdEngine.GetLastUsedPCDMISVersion(APPSetting.FolderAlleEinstellungen, True))
-            ' The measurement software is started in the last used version. It is shown unless it
-            ' is configured to run invisible.
-            PCD.App = pcdEngine.StartPCDMISProces(APPSetting.FolderAlleUserEinstellungen, Not APPSetting.PCDMIS_Unsichtbar, version, True)
+            Dim MyPcd = New PCDMIS()
+
+            App = PCD.App ' setting variable after opening a file using file >open. If not done the variable will become invalid
+
+            PCD.App = MyPcd.StartPCDMISProces(APPSetting.FolderAlleUserEinstellungen, Not APPSetting.PCDMIS_Unsichtbar, Nothing, False)
+
+            Dim t = Task.Delay(200)
+            t.Wait()
+
             If PCD.App IsNot Nothing Then
-                ' The wait is limited so that a start that never becomes ready does not block the
-                ' worker forever.
+
                 PCD.App.WaitUntilReady(300)
                 PCD.Parts = PCD.App.PartPrograms
+
+                'Programm wird unsichtbar, das verursacht Probleme mit PCDsuche und beim Teach//Auta, Fenster geht im Hintergrund auf, gut um unsichtbar zu arbeiten
                 PCD.App.Visible = Not APPSetting.PCDMIS_Unsichtbar
-            End If
-            ' A Windows Forms timer needs an Interval above 0, so a wait time of 0 or less is
-            ' raised to 1 second.
-            If APPSetting.WaitTimeOnStartPCDMIS <= 0 Then
-                APPSetting.WaitTimeOnStartPCDMIS = 1
+
+
             End If
 
-            ' DoWork runs off the UI thread. The wait form and the timer must be handled through
-            ' Invoke.
+            ' A wait time of 0 or less is raised to 1 second, so the timer interval is at least
+            ' 1000 ms.
+            If APPSetting.WaitTimeOnStartPCDMIS <= 0 Then APPSetting.WaitTimeOnStartPCDMIS = 1
+
+            ' DoWork runs on a thread pool thread, so this branch closes the wait form and starts
+            ' the form timer through the UI thread whenever the form handle exists.
             If Me.InvokeRequired Then
-                Invoke(Sub()
-                           FrmWarten.Close()
-                           ' The wait time is in seconds and Interval is in milliseconds, so 5
-                           ' becomes 5000.
-                           TimerAfterPCDMISStart.Interval = APPSetting.WaitTimeOnStartPCDMIS * 1000
-                           TimerAfterPCDMISStart.Start()
-                       End Sub)
+                Me.Invoke(Sub()
+
+
+                              FrmWarten.Close()
+                              TimerAfterPCDMISStart.Interval = APPSetting.WaitTimeOnStartPCDMIS * 1000
+                              TimerAfterPCDMISStart.Start()
+
+
+                          End Sub)
             Else
+
+
                 FrmWarten.Close()
+
+                ' Pcdmis ist evtl noch nicht ganz eingefahren' warten  Standartzeit 10 sekunden dann geht es in der interface weiter
+
                 TimerAfterPCDMISStart.Interval = APPSetting.WaitTimeOnStartPCDMIS * 1000
                 TimerAfterPCDMISStart.Start()
+
             End If
 
         Catch ex As Exception

@@ -665,100 +665,68 @@ Partial Public Class FrmHaupt
 
     End Sub
 
-    ''' <summary>
-    ''' Prepares for a restart of the measuring software. It snapshots every timer's Enabled state
-    ''' into Timer before any timer is stopped, because stopping first would record all of them as
-    ''' disabled. It then stops the timers, closes the pallet program if one is open, and starts
-    ''' TimerCloseProcess last so that the stop loop does not catch it.
-    ''' </summary>
     Private Sub StopAllTimers()
-        'Muss als Lauftyp Palettelauf erkennen ob noch ein Programm gemessen wird und reagieren.
-
         Try
-
-            ' PcdWillRestart is set before anything is stopped.
+            ' Marks the restart as intended before timers and routines are shut down.
             PcdWillRestart = True
-
             Timer.Starttimer = TimerStarttimer.Enabled
             Timer.ProgrammAbbruchStarten = TimerProgrammAbbruchStarten.Enabled
             Timer.MsgBoxUpdate = TimerMsgBoxUpdate.Enabled
             Timer.OIMitArgumentGestartet = TimerOIMitArgumentGestartet.Enabled
             Timer.EingabeFeldTimer = TimerEingabeFeldTimer.Enabled
-
-            '////////Rahmenfarben Prozesse/////////
             Timer.RahmenFarbeProzesseUmschalten = TimerRahmenFarbeProzesseUmschalten.Enabled
-            '///////////////////////////////////////////////////
             Timer.MessAblaufStart = TimerMessAblaufStart.Enabled
             Timer.EventsStarter = TimerEventsStarter.Enabled
-
-            '/////////Einfachlauf/////////
             Timer.ProgrammAngehaltenEinfachlauf = TimerProgrammAngehaltenEinfachlauf.Enabled
             Timer.ProgrammEndeEinfachlauf = TimerProgrammEndeEinfachlauf.Enabled
             Timer.ProzesseGeschlossenEinfachlauf = TimerProzesseGeschlossenEinfachlauf.Enabled
-            '//////////////////////////////////////////////////////////////////////////////////////////
             Timer.BCProgrammStart = TimerBCProgrammStart.Enabled
             Timer.BCMessung = TimerBCMessung.Enabled
             Timer.BCFokus = TimerBCFokus.Enabled
-            '/////////Mehrfachlauf/////////
             Timer.ProgrammEndeMehrfachlauf = TimerProgrammEndeMehrfachlauf.Enabled
             Timer.ProzesseGeschlossenMehrfachlauf = TimerProzesseGeschlossenMehrfachlauf.Enabled
             Timer.CopyBarcodeFromFile = TimerCopyBarcodeFromFile.Enabled
-
-            '///////Palettenlauf////////////////////////////////////////////////////////////////////
             Timer.ProgrammEndePalettenlauf = TimerProgrammEndePalettenlauf.Enabled
             Timer.ProzesseGeschlossenPalettenlauf = TimerProzesseGeschlossenPalettenlauf.Enabled
             Timer.LaufFreigabePalettenlauf = TimerLaufFreigabePalettenlauf.Enabled
-            '///////////////////////////////////////////////////////////////////////////////////////
             Timer.ProgrammAngehalten = TimerProgrammAngehalten.Enabled
             Timer.MonitoringBarcodeFileExists = TimerMonitoringBarcodeFileExists.Enabled
             Timer.ProgrammLaufEnde = TimerProgrammLaufEnde.Enabled
             Timer.TasteranzeigeMonitor = TimerTasteranzeigeMonitor.Enabled
-            '//////////////////////////////////PCD//////////////////////////////////////////////////
             Timer.SetFilter = TimerSetFilter.Enabled
             Timer.BarcodeActiviert = TimerBarcodeActiviert.Enabled
             Timer.RunPartProgram = TimerRunPartProgram.Enabled
 
-            ' Only Windows Forms timers registered in the form's components container are stopped.
-            ' TimerGrabPcdExecuteWindow is stopped separately, and only if it exists.
-            For Each tim As System.Windows.Forms.Timer In components.Components.OfType(Of System.Windows.Forms.Timer)()
-
-                tim.Stop()
-
+            ' The timer states above must be saved before this loop stops them, or every saved
+            ' state would read False. Any timer added to the form needs a line here and a matching
+            ' line in RestartAllTimers.
+            For Each tmr As System.Windows.Forms.Timer In components.Components.OfType(Of System.Windows.Forms.Timer)()
+                tmr.Stop()
             Next
 
             TimerGrabPcdExecuteWindow?.Stop()
 
             If APPSetting.Lauftyp = "Palettenlauf" Then
-
-                ' The open program path is kept for RestartAllTimers to reload. After a successful
-                ' close, the thread blocks in 200 ms steps and has no upper bound: it only goes on
-                ' once both PCD_Events and Pcd_EventsMaschine are Nothing.
+                ' Saved so RestartAllTimers can load the same pallet routine again. It is Nothing
+                ' if no part program is open.
                 TempPalettenProgramm = PCD.Part?.FullName
-
-                If CloseRoutine(False) Then
-
+                If CloseRoutine() Then
+                    ' Blocks the UI thread in 200 ms steps and has no timeout. The loop ends as
+                    ' soon as either event object becomes Nothing.
                     Do
-
-                        Thread.Sleep(200)
-
-                    Loop While PCD_Events IsNot Nothing AndAlso Pcd_EventsMaschine IsNot Nothing
-
+                        System.Threading.Thread.Sleep(200)
+                    Loop While (PCD_Events IsNot Nothing) AndAlso (Pcd_EventsMaschine IsNot Nothing)
                 End If
-
             End If
-
-            ' Execute buttons are disabled and the waiting form is shown while the process is
-            ' being closed.
             EnableExecuteButtons(False)
 
             FrmWarten.Show()
-
+            ' Started after the stop loop, so it is the only timer left running while the
+            ' measuring program restarts.
             TimerCloseProcess.Start()
-
         Catch ex As Exception
-            WriteError(ex.StackTrace, True)
+            Mdl_ErrorLog.WriteError(ex.StackTrace)
         End Try
-
     End Sub
 
     ''' <summary>

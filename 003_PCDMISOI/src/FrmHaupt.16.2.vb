@@ -64,68 +64,100 @@ Partial Public Class FrmHaupt
 
 
 
+    ''' <summary>
+    ''' Prepares for a restart of the measuring software. It snapshots every timer's Enabled state
+    ''' into Timer before any timer is stopped, because stopping first would record all of them as
+    ''' disabled. It then stops the timers, closes the pallet program if one is open, and starts
+    ''' TimerCloseProcess last so that the stop loop does not catch it.
+    ''' </summary>
     Private Sub StopAllTimers()
+        'Muss als Lauftyp Palettelauf erkennen ob noch ein Programm gemessen wird und reagieren.
+
         Try
-            ' Marks the restart as intended before timers and routines are shut down.
+
+            ' PcdWillRestart is set before anything is stopped.
             PcdWillRestart = True
+
             Timer.Starttimer = TimerStarttimer.Enabled
             Timer.ProgrammAbbruchStarten = TimerProgrammAbbruchStarten.Enabled
             Timer.MsgBoxUpdate = TimerMsgBoxUpdate.Enabled
             Timer.OIMitArgumentGestartet = TimerOIMitArgumentGestartet.Enabled
             Timer.EingabeFeldTimer = TimerEingabeFeldTimer.Enabled
+
+            '////////Rahmenfarben Prozesse/////////
             Timer.RahmenFarbeProzesseUmschalten = TimerRahmenFarbeProzesseUmschalten.Enabled
+            '///////////////////////////////////////////////////
             Timer.MessAblaufStart = TimerMessAblaufStart.Enabled
             Timer.EventsStarter = TimerEventsStarter.Enabled
+
+            '/////////Einfachlauf/////////
             Timer.ProgrammAngehaltenEinfachlauf = TimerProgrammAngehaltenEinfachlauf.Enabled
             Timer.ProgrammEndeEinfachlauf = TimerProgrammEndeEinfachlauf.Enabled
             Timer.ProzesseGeschlossenEinfachlauf = TimerProzesseGeschlossenEinfachlauf.Enabled
+            '//////////////////////////////////////////////////////////////////////////////////////////
             Timer.BCProgrammStart = TimerBCProgrammStart.Enabled
             Timer.BCMessung = TimerBCMessung.Enabled
             Timer.BCFokus = TimerBCFokus.Enabled
+            '/////////Mehrfachlauf/////////
             Timer.ProgrammEndeMehrfachlauf = TimerProgrammEndeMehrfachlauf.Enabled
             Timer.ProzesseGeschlossenMehrfachlauf = TimerProzesseGeschlossenMehrfachlauf.Enabled
             Timer.CopyBarcodeFromFile = TimerCopyBarcodeFromFile.Enabled
+
+            '///////Palettenlauf////////////////////////////////////////////////////////////////////
             Timer.ProgrammEndePalettenlauf = TimerProgrammEndePalettenlauf.Enabled
             Timer.ProzesseGeschlossenPalettenlauf = TimerProzesseGeschlossenPalettenlauf.Enabled
             Timer.LaufFreigabePalettenlauf = TimerLaufFreigabePalettenlauf.Enabled
+            '///////////////////////////////////////////////////////////////////////////////////////
             Timer.ProgrammAngehalten = TimerProgrammAngehalten.Enabled
             Timer.MonitoringBarcodeFileExists = TimerMonitoringBarcodeFileExists.Enabled
             Timer.ProgrammLaufEnde = TimerProgrammLaufEnde.Enabled
             Timer.TasteranzeigeMonitor = TimerTasteranzeigeMonitor.Enabled
+            '//////////////////////////////////PCD//////////////////////////////////////////////////
             Timer.SetFilter = TimerSetFilter.Enabled
             Timer.BarcodeActiviert = TimerBarcodeActiviert.Enabled
             Timer.RunPartProgram = TimerRunPartProgram.Enabled
 
-            ' The timer states above must be saved before this loop stops them, or every saved
-            ' state would read False. Any timer added to the form needs a line here and a matching
-            ' line in RestartAllTimers.
-            For Each tmr As System.Windows.Forms.Timer In components.Components.OfType(Of System.Windows.Forms.Timer)()
-                tmr.Stop()
+            ' Only Windows Forms timers registered in the form's components container are stopped.
+            ' TimerGrabPcdExecuteWindow is stopped separately, and only if it exists.
+            For Each tim As System.Windows.Forms.Timer In components.Components.OfType(Of System.Windows.Forms.Timer)()
+
+                tim.Stop()
+
             Next
 
             TimerGrabPcdExecuteWindow?.Stop()
 
             If APPSetting.Lauftyp = "Palettenlauf" Then
-                ' Saved so RestartAllTimers can load the same pallet routine again. It is Nothing
-                ' if no part program is open.
+
+                ' The open program path is kept for RestartAllTimers to reload. After a successful
+                ' close, the thread blocks in 200 ms steps and has no upper bound: it only goes on
+                ' once both PCD_Events and Pcd_EventsMaschine are Nothing.
                 TempPalettenProgramm = PCD.Part?.FullName
-                If CloseRoutine() Then
-                    ' Blocks the UI thread in 200 ms steps and has no timeout. The loop ends as
-                    ' soon as either event object becomes Nothing.
+
+                If CloseRoutine(False) Then
+
                     Do
-                        System.Threading.Thread.Sleep(200)
-                    Loop While (PCD_Events IsNot Nothing) AndAlso (Pcd_EventsMaschine IsNot Nothing)
+
+                        Thread.Sleep(200)
+
+                    Loop While PCD_Events IsNot Nothing AndAlso Pcd_EventsMaschine IsNot Nothing
+
                 End If
+
             End If
+
+            ' Execute buttons are disabled and the waiting form is shown while the process is
+            ' being closed.
             EnableExecuteButtons(False)
 
             FrmWarten.Show()
-            ' Started after the stop loop, so it is the only timer left running while the
-            ' measuring program restarts.
+
             TimerCloseProcess.Start()
+
         Catch ex As Exception
-            Mdl_ErrorLog.WriteError(ex.StackTrace)
+            WriteError(ex.StackTrace, True)
         End Try
+
     End Sub
 
     Private Function GetBictureFromCFGFile(ByVal sFile As String) As Bitmap
@@ -177,185 +209,6 @@ Partial Public Class FrmHaupt
             Mdl_ErrorLog.WriteError(ex.StackTrace)
         End Try
     End Sub
-
-#Region "Registerkarte-Setup"
-    Private Sub Register_0()
-        Try
-            MRManuelLoaded = False
-
-            ' While a measurement runs, switching tabs changes neither the layout nor the run
-            ' type.
-            If APPSetting.WirdGemessen = False Then
-
-                RbMultiPallet.Checked = False
-                APPSetting.Lauftyp = "Einfachlauf"
-                ProgrammStartenMenu.Visible = True
-                butStartPalletRun.Visible = False
-                ListeMenu.Visible = True
-                NeuMenue.Visible = True
-                ListeLadenMenu.Visible = True
-                ListeSpeichernMenu.Visible = True
-                StartargumentlisteEinrichtenMenu.Visible = True
-                MessauftragMenu.Visible = False
-
-                GridBreiteSetzen()
-
-                With dgvMessauftragEinzell
-                    For I = 0 To .RowCount - 1
-                        .Rows(I).DefaultCellStyle.BackColor = Color.FromArgb(31, 56, 63)
-                        ' Rows already coloured as locked keep that colour. All other rows are
-                        ' reset to the free colour.
-                        If (.Rows(I).DefaultCellStyle.ForeColor <> APPSetting.FarbeGesperrt) Then .Rows(I).DefaultCellStyle.ForeColor = APPSetting.FarbeFrei
-                    Next
-                End With
-                SchowTitle()
-                ' The file is deleted on every switch to this layout, so a released test list does
-                ' not carry over.
-                If System.IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini") Then Kill(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini")
-                ObjekteFuerBarcodeAktivieren()
-            End If
-
-
-        Catch ex As Exception
-            Mdl_ErrorLog.WriteError(ex.StackTrace)
-        End Try
-    End Sub
-
-
-
-    'Set layout for multiruns
-    Private Sub Register_1()
-        Try
-            MRManuelLoaded = False
-            If (APPSetting.WirdGemessen = False) Then
-
-                RbMultiPallet.Checked = False
-
-
-                APPSetting.Lauftyp = "Mehrfachlauf"
-                StartArt = "Manual-Multiple"
-                OeffnenMenu.Visible = True
-                SpeichernMenu.Visible = True
-                NeuMenu.Visible = True
-                StartargumentlisteEinrichtenMenu.Visible = True
-                ListeMenu.Visible = APPSetting.StartMitListeMehrfachlauf
-                NeuMenue.Visible = True
-                ListeLadenMenu.Visible = True
-                ListeSpeichernMenu.Visible = True
-                ImportMenu.Visible = False
-                butStartPalletRun.Visible = ShowPlayButton()
-                MessauftragMenu.Visible = Not APPSetting.StartMitListeMehrfachlauf
-                ProgrammStartenMenu.Visible = False
-                ' Each of these pairs is complementary: the setting shows either the list view or
-                ' the single-job grid.
-                rbt_AnsichtListe.Checked = Not APPSetting.StartMitListeMehrfachlauf
-                rbt_AnsichtListen.Checked = APPSetting.StartMitListeMehrfachlauf
-                dgvMessauftragMehrfachlauf.Visible = Not APPSetting.StartMitListeMehrfachlauf
-                dgvMessauftragListen.Visible = APPSetting.StartMitListeMehrfachlauf
-
-
-                GridBreiteSetzen()
-
-                With Me
-                    Select Case APPSetting.APP_WindowState
-                        Case FormWindowState.Normal
-                            ' The net width is unchanged. The two assignments only raise the
-                            ' form's resize handling, and only in Normal window state.
-                            .Width += 1
-                            .Width -= 1
-                    End Select
-                End With
-
-                ButtonBackGroundImage(but_PPHinzu)
-
-                SchowTitle()
-                If System.IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini") Then Kill(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini")
-
-                ObjekteFuerBarcodeAktivieren()
-                ' Reads the radio button set above from StartMitListeMehrfachlauf, so it must stay
-                ' after that assignment.
-                PanLoadRemove.Visible = rbt_AnsichtListe.Checked
-
-            End If
-
-        Catch ex As Exception
-            Mdl_ErrorLog.WriteError(ex.StackTrace)
-        End Try
-    End Sub
-
-
-    'Set layout for palettenruns
-    Public Sub Register_2()
-        Try
-            If (APPSetting.WirdGemessen = False) Then
-                APPSetting.Lauftyp = "Palettenlauf"
-                StartArt = "Manual-Pallet"
-
-                NeuMenu.Visible = False
-                OeffnenMenu.Visible = False
-                SpeichernMenu.Visible = False
-                ProgrammStartenMenu.Visible = False
-                ListeMenu.Visible = APPSetting.StartMitListePalettenlauf
-                NeuMenue.Visible = True
-                ListeLadenMenu.Visible = True
-                ListeSpeichernMenu.Visible = True
-                ImportMenu.Visible = False
-                MessauftragMenu.Visible = False
-                StartargumentlisteEinrichtenMenu.Visible = True
-
-                grb_BereicheTabelle.Visible = False
-                grb_VariablenTabelle.Visible = False
-                pic_Teil.Image = Nothing
-                lbl_AusgewaehltesProgramm.Text = "..."
-                but_Palettenprogramm_Start.Enabled = False
-                ' An empty 0 x 0 array rather than Nothing, so code reading it can call GetLength
-                ' without a null check.
-                LaufvariablenPalettenlauf = New String(-1, -1) {}
-
-                dgvMessauftragPalettenlaufBereiche.RowCount = 0
-                dgvMessauftragPalettenlaufVariablenShow.RowCount = 0
-
-                If System.IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini") Then Kill(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini")
-
-                ' Multi-pallet start skips the rest of the single-pallet layout. An active barcode
-                ' mode is toggled off through the same permission check as the menu, so without
-                ' permission it stays on.
-                If APPSetting.MultiplePallet.Enabled AndAlso APPSetting.MultiplePallet.UseAtStart Then
-                    If APPSetting.StartMitBarCodeActiv Then
-                        ContextBarcodeActivate(Lng.Menu(44))
-                        TimerCopyBarcodeFromFile.Enabled = False
-                    End If
-                    SchowTitle()
-                    RbMultiPallet.Checked = True
-                    Exit Sub
-                End If
-
-                butStartPalletRun.Visible = ShowPlayButton()
-                rbtAnsichtProgrammeinstellungen.Checked = Not APPSetting.StartMitListePalettenlauf
-                rbtAuflistungPalettenlauf.Checked = APPSetting.StartMitListePalettenlauf
-                dgvMessauftragListenPalettenlauf.Visible = APPSetting.StartMitListePalettenlauf
-
-                EingabemoeglichkeitParameterPalettenlauf(False)
-                WerteFuerPalettenlaufSetzen()
-
-                GridBreiteSetzen()
-
-                ButtonBackGroundImage(BtLoadRoutine)
-                SchowTitle()
-                ObjekteFuerBarcodeAktivieren()
-                ChkAllPlaces.Checked = True
-                ' Depends on the view selected above, so it must stay after those assignments.
-                tbxBarkodeStart.Visible = APPSetting.StartMitBarCodeActiv AndAlso (Not rbtAnsichtProgrammeinstellungen.Checked)
-
-                MenueBarcodeFileReadingActivate.Visible = Not (rbtAnsichtProgrammeinstellungen.Checked)
-
-            End If
-
-        Catch ex As Exception
-            Mdl_ErrorLog.WriteError(ex.StackTrace, , True)
-        End Try
-    End Sub
-#End Region
 
     Private Sub TimerCopyBarcodeFromFile_Tick(sender As Object, e As EventArgs) Handles TimerCopyBarcodeFromFile.Tick
         Try

@@ -230,6 +230,185 @@ Partial Public Class FrmHaupt
     End Sub
 #End Region
 
+#Region "Registerkarte-Setup"
+    Private Sub Register_0()
+        Try
+            MRManuelLoaded = False
+
+            ' While a measurement runs, switching tabs changes neither the layout nor the run
+            ' type.
+            If APPSetting.WirdGemessen = False Then
+
+                RbMultiPallet.Checked = False
+                APPSetting.Lauftyp = "Einfachlauf"
+                ProgrammStartenMenu.Visible = True
+                butStartPalletRun.Visible = False
+                ListeMenu.Visible = True
+                NeuMenue.Visible = True
+                ListeLadenMenu.Visible = True
+                ListeSpeichernMenu.Visible = True
+                StartargumentlisteEinrichtenMenu.Visible = True
+                MessauftragMenu.Visible = False
+
+                GridBreiteSetzen()
+
+                With dgvMessauftragEinzell
+                    For I = 0 To .RowCount - 1
+                        .Rows(I).DefaultCellStyle.BackColor = Color.FromArgb(31, 56, 63)
+                        ' Rows already coloured as locked keep that colour. All other rows are
+                        ' reset to the free colour.
+                        If (.Rows(I).DefaultCellStyle.ForeColor <> APPSetting.FarbeGesperrt) Then .Rows(I).DefaultCellStyle.ForeColor = APPSetting.FarbeFrei
+                    Next
+                End With
+                SchowTitle()
+                ' The file is deleted on every switch to this layout, so a released test list does
+                ' not carry over.
+                If System.IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini") Then Kill(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini")
+                ObjekteFuerBarcodeAktivieren()
+            End If
+
+
+        Catch ex As Exception
+            Mdl_ErrorLog.WriteError(ex.StackTrace)
+        End Try
+    End Sub
+
+
+
+    'Set layout for multiruns
+    Private Sub Register_1()
+        Try
+            MRManuelLoaded = False
+            If (APPSetting.WirdGemessen = False) Then
+
+                RbMultiPallet.Checked = False
+
+
+                APPSetting.Lauftyp = "Mehrfachlauf"
+                StartArt = "Manual-Multiple"
+                OeffnenMenu.Visible = True
+                SpeichernMenu.Visible = True
+                NeuMenu.Visible = True
+                StartargumentlisteEinrichtenMenu.Visible = True
+                ListeMenu.Visible = APPSetting.StartMitListeMehrfachlauf
+                NeuMenue.Visible = True
+                ListeLadenMenu.Visible = True
+                ListeSpeichernMenu.Visible = True
+                ImportMenu.Visible = False
+                butStartPalletRun.Visible = ShowPlayButton()
+                MessauftragMenu.Visible = Not APPSetting.StartMitListeMehrfachlauf
+                ProgrammStartenMenu.Visible = False
+                ' Each of these pairs is complementary: the setting shows either the list view or
+                ' the single-job grid.
+                rbt_AnsichtListe.Checked = Not APPSetting.StartMitListeMehrfachlauf
+                rbt_AnsichtListen.Checked = APPSetting.StartMitListeMehrfachlauf
+                dgvMessauftragMehrfachlauf.Visible = Not APPSetting.StartMitListeMehrfachlauf
+                dgvMessauftragListen.Visible = APPSetting.StartMitListeMehrfachlauf
+
+
+                GridBreiteSetzen()
+
+                With Me
+                    Select Case APPSetting.APP_WindowState
+                        Case FormWindowState.Normal
+                            ' The net width is unchanged. The two assignments only raise the
+                            ' form's resize handling, and only in Normal window state.
+                            .Width += 1
+                            .Width -= 1
+                    End Select
+                End With
+
+                ButtonBackGroundImage(but_PPHinzu)
+
+                SchowTitle()
+                If System.IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini") Then Kill(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini")
+
+                ObjekteFuerBarcodeAktivieren()
+                ' Reads the radio button set above from StartMitListeMehrfachlauf, so it must stay
+                ' after that assignment.
+                PanLoadRemove.Visible = rbt_AnsichtListe.Checked
+
+            End If
+
+        Catch ex As Exception
+            Mdl_ErrorLog.WriteError(ex.StackTrace)
+        End Try
+    End Sub
+
+
+    'Set layout for palettenruns
+    Public Sub Register_2()
+        Try
+            If (APPSetting.WirdGemessen = False) Then
+                APPSetting.Lauftyp = "Palettenlauf"
+                StartArt = "Manual-Pallet"
+
+                NeuMenu.Visible = False
+                OeffnenMenu.Visible = False
+                SpeichernMenu.Visible = False
+                ProgrammStartenMenu.Visible = False
+                ListeMenu.Visible = APPSetting.StartMitListePalettenlauf
+                NeuMenue.Visible = True
+                ListeLadenMenu.Visible = True
+                ListeSpeichernMenu.Visible = True
+                ImportMenu.Visible = False
+                MessauftragMenu.Visible = False
+                StartargumentlisteEinrichtenMenu.Visible = True
+
+                grb_BereicheTabelle.Visible = False
+                grb_VariablenTabelle.Visible = False
+                pic_Teil.Image = Nothing
+                lbl_AusgewaehltesProgramm.Text = "..."
+                but_Palettenprogramm_Start.Enabled = False
+                ' An empty 0 x 0 array rather than Nothing, so code reading it can call GetLength
+                ' without a null check.
+                LaufvariablenPalettenlauf = New String(-1, -1) {}
+
+                dgvMessauftragPalettenlaufBereiche.RowCount = 0
+                dgvMessauftragPalettenlaufVariablenShow.RowCount = 0
+
+                If System.IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini") Then Kill(APPSetting.FolderAlleUserEinstellungen & "ForTestReleasedList.ini")
+
+                ' Multi-pallet start skips the rest of the single-pallet layout. An active barcode
+                ' mode is toggled off through the same permission check as the menu, so without
+                ' permission it stays on.
+                If APPSetting.MultiplePallet.Enabled AndAlso APPSetting.MultiplePallet.UseAtStart Then
+                    If APPSetting.StartMitBarCodeActiv Then
+                        ContextBarcodeActivate(Lng.Menu(44))
+                        TimerCopyBarcodeFromFile.Enabled = False
+                    End If
+                    SchowTitle()
+                    RbMultiPallet.Checked = True
+                    Exit Sub
+                End If
+
+                butStartPalletRun.Visible = ShowPlayButton()
+                rbtAnsichtProgrammeinstellungen.Checked = Not APPSetting.StartMitListePalettenlauf
+                rbtAuflistungPalettenlauf.Checked = APPSetting.StartMitListePalettenlauf
+                dgvMessauftragListenPalettenlauf.Visible = APPSetting.StartMitListePalettenlauf
+
+                EingabemoeglichkeitParameterPalettenlauf(False)
+                WerteFuerPalettenlaufSetzen()
+
+                GridBreiteSetzen()
+
+                ButtonBackGroundImage(BtLoadRoutine)
+                SchowTitle()
+                ObjekteFuerBarcodeAktivieren()
+                ChkAllPlaces.Checked = True
+                ' Depends on the view selected above, so it must stay after those assignments.
+                tbxBarkodeStart.Visible = APPSetting.StartMitBarCodeActiv AndAlso (Not rbtAnsichtProgrammeinstellungen.Checked)
+
+                MenueBarcodeFileReadingActivate.Visible = Not (rbtAnsichtProgrammeinstellungen.Checked)
+
+            End If
+
+        Catch ex As Exception
+            Mdl_ErrorLog.WriteError(ex.StackTrace, , True)
+        End Try
+    End Sub
+#End Region
+
 #Region "Start by timer"
 
     Private Sub TimerCopyBarcodeFromFile_Tick(sender As Object, e As EventArgs) Handles TimerCopyBarcodeFromFile.Tick

@@ -243,241 +243,247 @@ Partial Public Class FrmHaupt
     End Sub
 
     ''' <summary>
-    ''' Assigns the datasource <paramref name="source"/>, sets the target cell
-    ''' and adjusts the appearance of  DataGridView DgvMultiPallet.
+    ''' Rebuilds the pallet grid from source and selects the name cell of the given row, which must
+    ''' be lower than the row count. When UseDefinedOffset is on, every row's StartOffset combo is
+    ''' also filled and checked against the defined offsets. A Nothing source does nothing at all.
     ''' </summary>
-    ''' <param name="source">A <see cref="BindingList(Of ClsPallets)"/> representing the datasource</param>
-    ''' <param name="row">target row as <see cref="Integer"/>. Defaults to <c>0</c>.</param>
-    ''' <remarks>
-    ''' Once the Datasource is added to DgvMultiPallet,
-    ''' this sets the target cell to <c>row = &lt;index>, column = 0</c>.
-    ''' </remarks>
-    Public Sub SetMultiPalletDgvSource(ByVal source As BindingList(Of ClsPallets), Optional row As Integer = 0)
-        Dim dgv As DataGridView = DgvMultiPallet
-        Try
-            If source Is Nothing Then Exit Sub
-            dgv.SuspendLayout()
-            dgv.Visible = False
+    Public Sub SetMultiPalletDgvSource(source As BindingList(Of ClsPallets), Optional row As Integer = 0)
+        With DgvMultiPallet
+            Try
+                If source IsNot Nothing Then
+                    ' The grid is hidden and its layout suspended while columns are torn down and
+                    ' rebuilt; both are undone at the end of the block.
+                    .SuspendLayout()
+                    .Visible = False
+                    ' Removing before adding keeps exactly one DataError subscription however
+                    ' often this method runs.
+                    RemoveHandler .DataError, AddressOf Dgv_DataError
+                    AddHandler .DataError, AddressOf Dgv_DataError
 
-            ' Set error handler and font style for the DGV
-            RemoveHandler dgv.DataError, AddressOf MdlDGV.Dgv_DataError
-            AddHandler dgv.DataError, AddressOf MdlDGV.Dgv_DataError
-
-            dgv.Font = New Drawing.Font("Open Sans", 9.75, FontStyle.Regular)
-            dgv.ColumnHeadersDefaultCellStyle.Font = New Drawing.Font("Open Sans", 10.25, FontStyle.Bold)
-            dgv.DefaultCellStyle.Font = New Drawing.Font("Open Sans", 9.75, FontStyle.Regular)
-            dgv.RowsDefaultCellStyle.Font = New Drawing.Font("Open Sans", 9.75, FontStyle.Regular)
-            dgv.RowTemplate.DefaultCellStyle.Font = New Drawing.Font("Open Sans", 9.75, FontStyle.Regular)
-
-            ' Resetting the datasource clears name and path, so keep them
-            Dim multiPalletName As String = MultiPallet.Name
-            Dim multiPalletPath As String = MultiPallet.FilePath
-            dgv.DataSource = Nothing
-
-            ' Restore name and path
-            MultiPallet.Name = multiPalletName
-            MultiPallet.FilePath = multiPalletPath
-            ' Dropping all columns lets the new data source generate fresh columns, including a
-            ' plain StartOffset column that is swapped for the combobox below.
-            dgv.ColumnCount = 0
-            dgv.ClearSelection()
-
-            ' Cleared here and re-added below so the name box never carries two bindings.
-            TbMultiPalletName.DataBindings.Clear()
-            If source.Count > 0 Then
-                ' set the datasource to the DGV
-                dgv.DataSource = New BindingSource(source, Nothing)
-
-                Dim pallet As ClsPallets = source(source.Count - 1)
-                ' Get column indexes
-                Dim colPalletName As Integer = dgv.Columns("PalletName").Index
-                Dim colAlignment As Integer = dgv.Columns("Alignment").Index
-                Dim colStartOffset As Integer = dgv.Columns("StartOffset").Index
-                Dim colStartCode As Integer = dgv.Columns("StartCode").Index
-
-                ' Set current cell to the requested row
-                Dim curCell = dgv(colPalletName, row)
-                curCell.Selected = True
-                ' Indexes MultiPallet.Pallets by grid row, so source and Pallets must hold the
-                ' same pallets in the same order.
-                MultiPallet.CurPallet = MultiPallet.Pallets(curCell.RowIndex)
-
-                Dim dtRow As DataGridViewRow = DgvRow(dgvMessauftragListenPalettenlauf, "Barcode_Liste")
-                ' Set column visibility and read-only properties
-                For Each dtColumn As DataGridViewColumn In dgv.Columns
-                    If dtColumn.Index = colStartCode Then
-                        dtColumn.Visible = True
-                    ElseIf dtColumn.Index = colAlignment Then
-                        dtColumn.Visible = True
-                        dtColumn.ReadOnly = True
-                    Else ' show only the pallet name column
-                        dtColumn.Visible = dtColumn.Index = colPalletName
-                    End If
-                Next
+                    .Font = New Drawing.Font("Open Sans", 9.75, FontStyle.Regular)
+                    .ColumnHeadersDefaultCellStyle.Font = New Drawing.Font("Open Sans", 10.25, FontStyle.Bold)
+                    .DefaultCellStyle.Font = New Drawing.Font("Open Sans", 9.75, FontStyle.Regular)
+                    .RowsDefaultCellStyle.Font = New Drawing.Font("Open Sans", 9.75, FontStyle.Regular)
+                    .RowTemplate.DefaultCellStyle.Font = New Drawing.Font("Open Sans", 9.75, FontStyle.Regular)
 
 
-                ' Configure StartOffset column as a DataGridViewComboBoxColumn with values from DefinedOffset
-                Dim cmbStartOffset As New DataGridViewComboBoxColumn With {
-                    .DataSource = MultiPallet.DefinedOffset,
-                    .DataPropertyName = "ID", ' to fill the combobox
-                    .DisplayMember = "ID",
-                    .Name = "StartOffset",
-                    .FlatStyle = FlatStyle.Standard,
-                    .DisplayStyle = DataGridViewComboBoxDisplayStyle.DropDownButton,
-                    .DisplayStyleForCurrentCellOnly = True
-                    }
-                ' Inserted at the same index so colStartOffset and the other column indexes stay
-                ' valid. The name "StartOffset" keeps the lookup in EditingControlShowing working.
-                dgv.Columns.RemoveAt(colStartOffset)
-                dgv.Columns.Insert(colStartOffset, cmbStartOffset)
-                dgv.Columns(colStartOffset).Visible = MultiPallet.UseDefinedOffset
+                    ' Name and FilePath are saved before unbinding and written back after it, so
+                    ' the values in place before the DataSource is cleared survive the unbinding.
+                    Dim name As String = MultiPallet.Name
+                    Dim filePath As String = MultiPallet.FilePath
+                    .DataSource = Nothing
+                    MultiPallet.Name = name
+                    MultiPallet.FilePath = filePath
+                    .ColumnCount = Nothing
+                    .ClearSelection()
+                    ' The text box binding is removed here and added again further down, because
+                    ' adding a second binding for the same Text property would throw.
+                    TbMultiPalletName.DataBindings.Clear()
 
-                ' Configure columns properties
-                ' Alignment column
-                dgv.Columns(colAlignment).MinimumWidth = 150
-                dgv.Columns(colAlignment).HeaderText = Lng.Menu(37)
-                dgv.Columns(colAlignment).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
-                ' PalletName column
-                dgv.Columns(colPalletName).MinimumWidth = 200
-                dgv.Columns(colPalletName).HeaderText = Lng.Registerkarten(61)
-                dgv.Columns(colPalletName).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
-                ' StartOffset column
-                dgv.Columns(colStartOffset).MinimumWidth = 200
-                dgv.Columns(colStartOffset).HeaderText = Lng.Menu(36)
-                ' StartCode column
-                dgv.Columns(colStartCode).MinimumWidth = 200
-                dgv.Columns(colStartCode).HeaderText = Lng.Registerkarten(8)
-                dgv.Columns(colStartCode).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+                    If source.Count > 0 Then
+                        .DataSource = New BindingSource(source, Nothing)
 
-                If Not dgv.Columns(colStartOffset).Visible AndAlso
-                    Not dgv.Columns(colStartCode).Visible Then
-                    dgv.Columns(colPalletName).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-                End If
+                        Dim indexNameSp As Integer = .Columns("PalletName").Index
+                        Dim indexAlignSp As Integer = .Columns("Alignment").Index
+                        Dim indexOffsetSp As Integer = .Columns("StartOffset").Index
+                        Dim indexStartCodeSp As Integer = .Columns("StartCode").Index
 
-                If MultiPallet.UseDefinedOffset Then
-                    ' Select the correct combobox values for the datasource
-                    Dim cmbsStartOffset() As String = MultiPallet.Pallets.Select(Function(x) x.StartOffset.ID).ToArray
-                    ' Blank IDs are left out, so a pallet with a blank ID counts as unknown.
-                    Dim listOfOffsets As String() = MultiPallet.DefinedOffset _
-                        .Where(Function(x) Not String.IsNullOrWhiteSpace(x.ID)) _
-                        .Select(Function(x) x.ID) _
-                        .ToArray
+                        Dim varCell = .Item(indexNameSp, row)
+                        varCell.Selected = True
+                        ' The selected row's index is used directly as an index into
+                        ' MultiPallet.Pallets, so source and Pallets must hold the pallets in the
+                        ' same order.
+                        MultiPallet.CurPallet = MultiPallet.Pallets(varCell.RowIndex)
+                        DgvRow(dgvMessauftragListenPalettenlauf, "Barcode_Liste")
 
-                    ' IDs already assigned to earlier rows, in row order; the fallback below
-                    ' searches them.
-                    Dim listOfApplied As New List(Of String)
-                    For i As Integer = 0 To source.Count - 1
-                        Dim curStartOffsetID As String = cmbsStartOffset(i)
-                        ' CurPallet is moved to each row in turn because ChangeStartOffset and the
-                        ' alignment combobox below read it. After the loop it points at the last
-                        ' pallet, not the row selected above. The start offset boxes and
-                        ' APPSetting then hold the last row's values.
-                        MultiPallet.CurPallet = MultiPallet.Pallets(i)
-                        Dim cellStartOffset As DataGridViewComboBoxCell = dgv(colStartOffset, i)
-                        If cellStartOffset IsNot Nothing Then
-
-                            cellStartOffset.DisplayMember = "ID"
-                            cellStartOffset.DataSource = MultiPallet.DefinedOffset
-                            ' Change combo box style
-                            cellStartOffset.FlatStyle = FlatStyle.Flat
-                            ' Trigger change event to override INI
-                            Dim noInstar As Boolean = False
-                            If MultiPallet.PresetDefinedOffset Then ' preset offset True
-                                If Not String.IsNullOrEmpty(curStartOffsetID) AndAlso listOfOffsets.Contains(curStartOffsetID) Then
-                                    Dim originStartOffset As ClsStartOffset = MultiPallet.CurPallet.StartOffset
-                                    Dim definedOffset As Cls_StartOffset = MultiPallet.DefinedOffset.
-                                        FirstOrDefault(Function(so) originStartOffset.ID.Equals(so?.ID)) ' Defined Offset
-
-                                    ' The ID is kept only when X, Y and Z in the pallet still
-                                    ' equal the defined offset with the same ID. For example,
-                                    ' defined "P1" = (10, 0, 5) and a pallet holding "P1" = (10,
-                                    ' 0, 6) clears the cell and marks it red.
-                                    If originStartOffset.ID.Equals(definedOffset?.ID) AndAlso
-                                        originStartOffset.X = definedOffset?.X AndAlso
-                                        originStartOffset.Y = definedOffset?.Y AndAlso
-                                        originStartOffset.Z = definedOffset?.Z Then
-                                        ' defined offset ID is found in list and not changed from CSV file
-                                        cellStartOffset.Value = curStartOffsetID
-                                        listOfApplied.Add(curStartOffsetID)
-                                    Else
-                                        cellStartOffset.Value = Nothing
-                                        cellStartOffset.Style.BackColor = Drawing.Color.Red
-                                    End If
-                                Else
-                                    ' Fallback for a pallet without a valid ID: takes the first
-                                    ' non-blank defined offset whose ID contains any ID already
-                                    ' applied to an earlier row. This is a substring test, not
-                                    ' equality. With applied {"A1"} and defined offsets in the
-                                    ' order "A10", "A1", the result is "A10". While nothing has
-                                    ' been applied yet, no offset is found and the cell turns red.
-                                    Dim cellOffset As Cls_StartOffset = MultiPallet.DefinedOffset.
-                                                            Where(Function(x) Not String.IsNullOrWhiteSpace(x.ID)).
-                                                            FirstOrDefault(Function(x) listOfApplied.FirstOrDefault(
-                                                            Function(y) x.ID.Contains(y)) IsNot Nothing)
-
-                                    ' Take over an applied defined offset when the pallet has none
-                                    If cellOffset IsNot Nothing AndAlso
-                                        source(i).StartOffset.ID Is Nothing Then
-                                        source(i).StartOffset.ID = cellOffset.ID
-                                        source(i).StartOffset.X = cellOffset.X
-                                        source(i).StartOffset.Y = cellOffset.Y
-                                        source(i).StartOffset.Z = cellOffset.Z
-                                        cellStartOffset.Value = cellOffset.ID
-                                        listOfApplied.Add(cellOffset.ID)
-                                        ' Makes ChangeStartOffset show DefinedOffset(i) for this
-                                        ' row instead of the pallet's own values.
-                                        noInstar = True
-                                    Else
-                                        cellStartOffset.Style.BackColor = Drawing.Color.Red
-                                    End If
-                                End If
-                            Else
-                                ' Without preset, the stored ID is shown as is and marked red when
-                                ' it is blank or not among the defined offsets.
-                                cellStartOffset.Value = curStartOffsetID
-                                If String.IsNullOrWhiteSpace(curStartOffsetID) OrElse
-                                     Not listOfOffsets.Contains(curStartOffsetID) Then
-                                    cellStartOffset.Style.BackColor = Drawing.Color.Red
-                                Else
-                                    cellStartOffset.Style.BackColor = dgv.BackgroundColor
-                                End If
+                        ' Setup blanket(s)
+                        For Each column As DataGridViewColumn In .Columns
+                            ' Only the start code, the alignment (read-only) and the pallet name
+                            ' stay visible; every other generated column, including the plain
+                            ' StartOffset column, is hidden.
+                            If column.Index = indexStartCodeSp Then
+                                column.Visible = True
+                                Continue For
                             End If
-                            ChangeStartOffset(MultiPallet.CurPallet, i, noInstar) ' changes UI If Not the value is Nothing from ini
+                            If column.Index = indexAlignSp Then
+                                column.Visible = True
+                                column.ReadOnly = True
+                                Continue For
+                            End If
+                            column.Visible = column.Index = indexNameSp
+                        Next
+
+                        ' ComboBox(e) specific(s)
+                        Dim cmbo As New DataGridViewComboBoxColumn With {
+                            .DataSource = MultiPallet.DefinedOffset,
+                            .DataPropertyName = "ID",
+                            .DisplayMember = "ID",
+                            .Name = "StartOffset",
+                            .FlatStyle = FlatStyle.Standard,
+                            .DisplayStyle = DataGridViewComboBoxDisplayStyle.DropDownButton,
+                            .DisplayStyleForCurrentCellOnly = True
+                        }
+
+                        ' The generated StartOffset column is swapped for the combo column at the
+                        ' same position and under the same name, so the indices taken above stay
+                        ' valid and the lookup by "StartOffset" in the editing handler still finds
+                        ' it.
+                        .Columns.RemoveAt(indexOffsetSp)
+                        .Columns.Insert(indexOffsetSp, cmbo)
+                        .Columns(indexOffsetSp).Visible = MultiPallet.UseDefinedOffset
+
+                        ' Column-Name(s), Width(s) & HeaderText(s)
+                        .Columns(indexAlignSp).MinimumWidth = 150
+                        .Columns(indexAlignSp).HeaderText = Lng.Menu(37)
+                        .Columns(indexAlignSp).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
+
+                        .Columns(indexNameSp).MinimumWidth = 200
+                        .Columns(indexNameSp).HeaderText = Lng.Registerkarten(61)
+                        .Columns(indexNameSp).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
+
+                        .Columns(indexOffsetSp).MinimumWidth = 200
+                        .Columns(indexOffsetSp).HeaderText = Lng.Menu(36)
+
+                        .Columns(indexStartCodeSp).MinimumWidth = 200
+                        .Columns(indexStartCodeSp).HeaderText = Lng.Registerkarten(8)
+                        .Columns(indexStartCodeSp).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+
+                        If .Columns(indexOffsetSp).Visible = False AndAlso .Columns(indexStartCodeSp).Visible = False Then
+                            .Columns(indexNameSp).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
                         End If
-                        ' Set the selected alignment combobox index
-                        Dim cbbAlithment As ComboBox = cbx_ListeDerExtAusrichtungen
-                        ' Detached while syncing so the programmatic change does not run the
-                        ' handler. An alignment not in the list gives IndexOf -1 and clears the
-                        ' selection.
-                        RemoveHandler cbbAlithment.SelectedIndexChanged, AddressOf Cbx_ListeDerExtAusrichtungen_SelectedIndexChanged
-                        cbbAlithment.SelectedIndex = cbbAlithment.Items.IndexOf(MultiPallet.CurPallet.Alignment)
-                        AddHandler cbbAlithment.SelectedIndexChanged, AddressOf Cbx_ListeDerExtAusrichtungen_SelectedIndexChanged
-                    Next
+
+                        If (MultiPallet.UseDefinedOffset) Then
+                            Dim cache As List(Of String)
+                            Dim preSetValue As String
+                            ' The pallets' offset IDs are taken once before the loop; poolIds
+                            ' holds only the non-blank IDs of the defined offsets.
+                            Dim ids As String() = (From x In MultiPallet.Pallets Select x.StartOffset.ID).ToArray()
+                            Dim poolIds As String() = (From x In MultiPallet.DefinedOffset Where Not String.IsNullOrWhiteSpace(x.ID) Select x.ID).ToArray()
+
+                            ' cache collects the IDs already given to earlier rows in this pass,
+                            ' so an automatic assignment never picks an ID that an earlier row
+                            ' already holds.
+                            cache = New List(Of String)
+                            For index As Integer = 0 To source.Count - 1
+                                preSetValue = ids(index)
+                                ' CurPallet is moved to each row in turn, so after the loop it
+                                ' points to the last pallet, not to the row selected above.
+                                MultiPallet.CurPallet = MultiPallet.Pallets(index)
+                                Dim cell = CType(.Item(indexOffsetSp, index), DataGridViewComboBoxCell)
+
+                                If cell IsNot Nothing Then
+                                    cell.DisplayMember = "ID"
+                                    cell.DataSource = MultiPallet.DefinedOffset
+                                    cell.FlatStyle = FlatStyle.Flat
+
+                                    Dim checkOffset As Boolean = False
+
+                                    ' With PresetDefinedOffset, a stored ID counts only if a
+                                    ' defined offset has the same ID and the same X, Y and Z. For
+                                    ' example, a pallet holding ID A with X = 10 against a defined
+                                    ' A with X = 12 finds no match, so its cell is cleared and
+                                    ' turns red.
+                                    If MultiPallet.PresetDefinedOffset Then
+
+                                        If Not String.IsNullOrEmpty(preSetValue) AndAlso poolIds.Contains(preSetValue) Then
+                                            Dim valueFound As Cls_StartOffset = MultiPallet.CurPallet.StartOffset
+                                            Dim selVal = (From x In MultiPallet.DefinedOffset Where x.ID.Equals(valueFound.ID) AndAlso x.X = valueFound.X AndAlso x.Y = valueFound.Y AndAlso x.Z = valueFound.Z).FirstOrDefault
+
+                                            ' selVal is Nothing when nothing matched;
+                                            ' ID.Equals(Nothing) is then False and the remaining
+                                            ' comparisons are skipped.
+                                            If valueFound.ID.Equals(selVal?.ID) AndAlso
+                                               valueFound.X = selVal?.X AndAlso
+                                               valueFound.Y = selVal?.Y AndAlso
+                                               valueFound.Z = selVal?.Z Then
+                                                cell.Value = preSetValue
+                                                ' A confirmed preset jumps past the red marking, so
+                                                ' the cell keeps its normal colour.
+                                                cache.Add(preSetValue) : GoTo CELL_UPDATED
+                                            End If
+                                            cell.Value = Nothing
+                                        Else
+                                            ' No usable preset: the first non-blank defined offset
+                                            ' not yet in cache is offered. For example, with
+                                            ' defined offsets A, B and C, where row 0 kept A, a
+                                            ' row 1 whose ID is Nothing receives B.
+                                            Dim baseOffset = (From x In MultiPallet.DefinedOffset Where Not String.IsNullOrWhiteSpace(x.ID)).FirstOrDefault(Function(x) Not cache.Contains(x.ID))
+                                            If baseOffset IsNot Nothing Then
+                                                ' Only an ID that is Nothing is filled in; an empty
+                                                ' string or an ID outside the pool keeps its value
+                                                ' and the cell falls through to red.
+                                                If source(index).StartOffset.ID Is Nothing Then
+                                                    source(index).StartOffset.ID = baseOffset.ID
+                                                    source(index).StartOffset.X = baseOffset.X
+                                                    source(index).StartOffset.Y = baseOffset.Y
+                                                    source(index).StartOffset.Z = baseOffset.Z
+
+                                                    cell.Value = baseOffset.ID
+                                                    cache.Add(baseOffset.ID)
+                                                    ' checkOffset makes ChangeStartOffset show the
+                                                    ' defined offset's coordinates instead of the
+                                                    ' pallet's own.
+                                                    checkOffset = True : GoTo CELL_UPDATED
+                                                End If
+                                            End If
+                                        End If
+                                    Else
+                                        ' Without PresetDefinedOffset the stored ID is shown as it
+                                        ' is, and only membership in the pool is checked, not the
+                                        ' coordinates.
+                                        cell.Value = preSetValue
+
+                                        If Not String.IsNullOrWhiteSpace(preSetValue) AndAlso poolIds.Contains(preSetValue) Then
+                                            cell.Style.BackColor = .BackgroundColor
+                                        Else
+                                            cell.Style.BackColor = Drawing.Color.Red
+                                        End If
+                                        GoTo CELL_UPDATED
+                                    End If
+
+                                    ' Reached only when the preset branch neither confirmed a
+                                    ' stored offset nor assigned a free one.
+                                    cell.Style.BackColor = Drawing.Color.Red
+CELL_UPDATED:
+                                    ChangeStartOffset(MultiPallet.CurPallet, index, checkOffset)
+                                End If
+
+                                ' Start Alignment
+                                With cbx_ListeDerExtAusrichtungen
+                                    ' The handler is detached while SelectedIndex is set from
+                                    ' code, so the change is not treated as a user choice; IndexOf
+                                    ' returns -1 for an unknown alignment, which clears the
+                                    ' selection. Because this runs per row, the box ends up
+                                    ' showing the last pallet's alignment.
+                                    RemoveHandler .SelectedIndexChanged, AddressOf Cbx_ListeDerExtAusrichtungen_SelectedIndexChanged
+                                    .SelectedIndex = .Items.IndexOf(MultiPallet.CurPallet.Alignment)
+                                    AddHandler .SelectedIndexChanged, AddressOf Cbx_ListeDerExtAusrichtungen_SelectedIndexChanged
+                                End With
+
+                            Next
+                        End If
+                    Else
+                        ' An empty source leaves no current pallet and no name, so the name box
+                        ' re-bound below shows an empty name.
+                        MultiPallet.CurPallet = Nothing
+                        MultiPallet.Name = Nothing
+                    End If
+
+                    ' The assignment grid and the save button are offered only when there are
+                    ' pallet rows.
+                    dgvFictureAssignment.Visible = source.Count > 0
+                    TbMultiPalletName.DataBindings.Add("Text", MultiPallet, "Name", True, DataSourceUpdateMode.OnPropertyChanged)
+                    PbSaveMultiPallet.Enabled = .RowCount > 0
+                    butStartPalletRun.Visible = ShowPlayButton()
+                    PbEnabledState(TlpMultiPallet, PbLoadMultiPallet)
+
+                    .Visible = True
+                    .ResumeLayout()
                 End If
-            Else
-                ' FilePath is kept here, unlike when the last row is deleted.
-                MultiPallet.CurPallet = Nothing
-                MultiPallet.Name = Nothing
-            End If
-
-            ' The assignment grid is shown only when there are pallets.
-            dgvFictureAssignment.Visible = source.Count > 0
-            ' Bind the multi pallet name
-            With TbMultiPalletName
-                ' OnPropertyChanged writes every change in the box straight to MultiPallet.Name.
-                .DataBindings.Add("Text", MultiPallet, "Name", True, DataSourceUpdateMode.OnPropertyChanged)
-            End With
-            PbSaveMultiPallet.Enabled = dgv.RowCount > 0
-            butStartPalletRun.Visible = ShowPlayButton()
-            PbEnabledState(TlpMultiPallet, PbLoadMultiPallet)
-
-
-            dgv.Visible = True
-            dgv.ResumeLayout()
-
-        Catch ex As Exception
-            Mdl_ErrorLog.WriteError(ex.StackTrace, True, True)
-        End Try
+            Catch ex As Exception
+                WriteError(ex.StackTrace, True, True)
+            End Try
+        End With
     End Sub
 
     ''' <summary>

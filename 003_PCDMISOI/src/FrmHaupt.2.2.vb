@@ -240,46 +240,16 @@ Partial Public Class FrmHaupt
 #End Region
 
 #Region "EventsMenu"
-    Private Sub Add_Handler()
-        ' Errors while walking the menu do not abort. Execution continues with the next statement.
-        On Error Resume Next
-
-        For Each mi As ToolStripMenuItem In MenuLeiste.Items
-            ' The barcode reading item gets no hover colouring itself, but its drop-down items
-            ' still do.
-            If mi IsNot MenueBarcodeFileReadingActivate Then
-                AddHandler mi.MouseEnter, AddressOf Menu_MouseEnter
-                AddHandler mi.MouseLeave, AddressOf Menu_MouseLeave
-            End If
-            For Each smi As ToolStripMenuItem In mi.DropDownItems
-                AddHandler smi.MouseEnter, AddressOf Menu_MouseEnter
-                AddHandler smi.MouseLeave, AddressOf Menu_MouseLeave
-                Dim isSMISprache = smi Is SpracheMenu
-                For Each ssmi As ToolStripMenuItem In smi.DropDownItems
-                    AddHandler ssmi.MouseEnter, AddressOf Menu_MouseEnter
-                    AddHandler ssmi.MouseLeave, AddressOf Menu_MouseLeave
-                    ' Only items directly below SpracheMenu switch the language. Items deeper than
-                    ' three levels get no handlers.
-                    If isSMISprache Then AddHandler ssmi.Click, AddressOf ChangeLanguage
-                Next
-            Next
-        Next
-        On Error GoTo 0
-
-    End Sub
 
 #Region "hider"
     Private Sub AddKeyDown()
         Try
-            Dim Forms = Me.GetType().Assembly.GetTypes()
-            For Each Form In Forms
-                If Form.BaseType.Name = "Form" Then
-                    Dim f = CType(System.Activator.CreateInstance(Form), Form)
-                    f.KeyPreview = True
+            For Each t As Type In Me.GetType().Assembly.GetTypes()
+                If t.BaseType.Name = "Form" Then
+                    CType(Activator.CreateInstance(t), Form).KeyPreview = True
                 End If
             Next
         Catch ex As Exception
-
         End Try
     End Sub
 #End Region

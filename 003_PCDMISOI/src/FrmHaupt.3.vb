@@ -27,24 +27,6 @@ Partial Public Class FrmHaupt
 #Region "Menues"
 
     ''' <summary>
-    ''' Rebuilds the single-program list through EinzellprogrammListe. Any exception only has its
-    ''' stack trace passed to WriteError, so a failure never leaves this click handler.
-    ''' </summary>
-    Private Sub NeuToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NeuMenue.Click
-
-        Try
-
-            EinzellprogrammListe()
-
-        Catch ex As Exception
-
-            WriteError(ex.StackTrace, True, False)
-
-        End Try
-
-    End Sub
-
-    ''' <summary>
     ''' Runs when the Info menu is pressed, before its dropdown is shown, so MnuChanges is enabled
     ''' only if the language-specific readme exists at that moment. The language check uses ToUpper,
     ''' so "german" and "Deutsch" both select LiesMich.txt, and every other language selects
@@ -77,28 +59,18 @@ Partial Public Class FrmHaupt
 
     End Sub
 
-    ''' <summary>
-    ''' Calls AllLicenseInformations with a Nothing argument and stores the result in the form field
-    ''' MSGBOXCommentsApplicationInformations. It then hands that record to
-    ''' License.ShowLicenseInformations.
-    ''' </summary>
     Private Sub LizenzinToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LizenzinfoMenu.Click
-
         Try
+            Dim objlicence As New License
+            Dim MyResult As Boolean = False
+            MSGBOXCommentsApplicationInformations = AllLicenseInformations(New License.MSGBoxComments_ApplicationInformations)
+            MyResult = CBool(objlicence.ShowLicenseInformations(MSGBOXCommentsApplicationInformations))
 
-            Dim lic As New Engine_PCDLRN.License
-            Dim mSGBoxComments_ApplicationInformations As Engine_PCDLRN.License.MSGBoxComments_ApplicationInformations = Nothing
-            MSGBOXCommentsApplicationInformations = AllLicenseInformations(mSGBoxComments_ApplicationInformations)
-            lic.ShowLicenseInformations(MSGBOXCommentsApplicationInformations)
-            ' Makes the main form visible again once the licence display call has returned.
+            ' Shows the main form again after the licence dialog closes.
             Me.Show()
-
         Catch ex As Exception
-
-            WriteError(ex.StackTrace, True, False)
-
+            Mdl_ErrorLog.WriteError(ex.StackTrace, True)
         End Try
-
     End Sub
 
     ''' <summary>
@@ -110,27 +82,17 @@ Partial Public Class FrmHaupt
 
     End Sub
 
-    ''' <summary>
-    ''' Builds the same information record as the licence menu but passes it to
-    ''' ShowApplicationInfos. Both handlers overwrite the shared field, so it always holds the
-    ''' record from the handler that ran last.
-    ''' </summary>
     Private Sub MnuAbout_Click(sender As Object, e As EventArgs) Handles MnuAbout.Click
-
         Try
+            Dim objlicence As New License
+            Dim MyResult As Boolean = False
+            MSGBOXCommentsApplicationInformations = AllLicenseInformations(New License.MSGBoxComments_ApplicationInformations)
+            MyResult = CBool(objlicence.ShowApplicationInfos(MSGBOXCommentsApplicationInformations))
 
-            Dim lic As New Engine_PCDLRN.License
-            Dim mSGBoxComments_ApplicationInformations As Engine_PCDLRN.License.MSGBoxComments_ApplicationInformations = Nothing
-            MSGBOXCommentsApplicationInformations = AllLicenseInformations(mSGBoxComments_ApplicationInformations)
-            lic.ShowApplicationInfos(MSGBOXCommentsApplicationInformations)
             Me.Show()
-
         Catch ex As Exception
-
-            WriteError(ex.StackTrace, True, False)
-
+            Mdl_ErrorLog.WriteError(ex.StackTrace, True)
         End Try
-
     End Sub
 
     ''' <summary>
@@ -161,29 +123,6 @@ Partial Public Class FrmHaupt
         Catch ex As Exception
 
             WriteError(ex.StackTrace, True, False)
-
-        End Try
-
-    End Sub
-
-    ''' <summary>
-    ''' Reacts only to the left mouse button. Exceptions are caught and dropped without WriteError,
-    ''' so a failed browser launch shows nothing to the operator.
-    ''' </summary>
-    Private Sub MnuIdeaCenter_MouseDown(sender As Object, e As MouseEventArgs) Handles MnuIdeaCenter.MouseDown
-
-        Try
-            If e.Button = MouseButtons.Left Then
-
-
-                Dim URL2IdeaCenter As String = "https://nexus.hexagon.com/community/public/pc-dmis/pc-dmis-solution-modules/i/solution_modules_idea-center#pifragment-18345category=3&pifragment-18345status="
-
-                ' UseShellExecute makes the shell open the address in the default browser.
-                Process.Start(New ProcessStartInfo(URL2IdeaCenter) With {.UseShellExecute = True})
-
-            End If
-
-        Catch ex As Exception
 
         End Try
 
@@ -234,71 +173,33 @@ Partial Public Class FrmHaupt
 
 #Region "Sprache"
 
-    ' Sprache Wechseln
     Private Sub ChangeLanguage(sender As Object, e As EventArgs)
-
-        ' deklaration der Veriable
-        Dim selectedToolStripMenuItem As ToolStripMenuItem
-        ' Stays Nothing when the sender matches none of the six language items, and Nothing is
-        ' then passed to LoadLanguage. A sender that is not a ToolStripMenuItem makes the CType
-        ' throw, and the Catch below handles it.
-        Dim myLanguageTag As String = Nothing
-
         Try
-            ' Cast the Sender of the Event to its real type  
-            selectedToolStripMenuItem = CType(sender, ToolStripMenuItem)
+            ' The sender must be a ToolStripMenuItem. Any other item leaves language as Nothing.
+            Dim selectedToolStripMenuItem As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
+            Dim language As String = Nothing
 
-            ' Select the Language Tag
             Select Case True
-                ' Select Case True with Is compares object references, so only these exact menu
-                ' item instances match. The tag is always the English language name, whatever text
-                ' the menu shows.
                 Case selectedToolStripMenuItem Is MenuDeutsch
-                    ' German
-                    myLanguageTag = "German"
+                    language = "German"
                 Case selectedToolStripMenuItem Is MenuEnglisch
-                    ' English - United States
-                    myLanguageTag = "English"
+                    language = "English"
                 Case selectedToolStripMenuItem Is MenuPolnisch
-                    '  Polish (Poland)
-                    myLanguageTag = "Polish"
+                    language = "Polish"
                 Case selectedToolStripMenuItem Is MenuSpanisch
-                    '  Spanish
-                    myLanguageTag = "Spanish"
+                    language = "Spanish"
                 Case selectedToolStripMenuItem Is MenuFranzoesisch
-                    '  French
-                    myLanguageTag = "French"
+                    language = "French"
                 Case selectedToolStripMenuItem Is MenuNiederlaendisch
-                    '  Dutch (Netherlands)
-                    myLanguageTag = "Dutch"
+                    language = "Dutch"
             End Select
 
-            ' Call the Sub for loading the resources
-            LoadLanguage(myLanguageTag)
-
-            ' pruefen ob Updater initiiert worden ist
-            If Not updater Is Nothing Then
-
-                ' Abfrage ob eine Aktuallisierung verfuegbar ist!
-                If updater.UpdateAvailable Then
-
-                    ' umwandeln und nur die Versionsnummer aus dem Downloadstring Extrahieren eigentlich wird die Vs. nummer aus dem Updater Extrahiert
-                    Dim downloadversi As String = updater.DownloadVersion.ToString.Substring(updater.DownloadVersion.ToString.IndexOf(".") + 1)
-
-                    ' aktuallisieren der Versionsnummer im LbUpdate
-                    LbUpdate.Text = LbUpdate.Text.Replace("{0}", downloadversi)
-
-                End If
-            End If
-
-            ' Pfadangabe Programm Teile ermitteln
+            LoadLanguage(language)
             ProgrammPfadBestandsteileErmitteln()
 
-
         Catch ex As Exception
-            WriteError(ex.StackTrace, True, False)
+            Mdl_ErrorLog.WriteError(ex.StackTrace, True)
         End Try
-
     End Sub
 
 #End Region
@@ -975,49 +876,5 @@ Partial Public Class FrmHaupt
 
     End Sub
 
-
-    Private Sub GridPalettenlaufChkVariablenFormatieren()
-
-        Try
-
-            ' Unlike the sections grid, this sets ColumnCount itself and cuts the rows to one
-            ' blank row. Both columns get half the width minus 2: a 320 group box gives a 300 grid
-            ' and two columns of 148.
-            With dgvMessauftragPalettenlaufVariablenShow
-
-                .RowCount = 1
-                .ColumnCount = 2
-
-                ' Festlegen der Spaltennamen und Eigenschaften
-
-                .Columns(0).Name = "Variablen"
-                .Columns(1).Name = "VariablenWerte"
-
-
-                ' setzen der Headertexte
-                .Columns("Variablen").HeaderText = lng.Menu(26)
-                .Columns("VariablenWerte").HeaderText = lng.Menu(27)
-
-                .Rows(0).Cells("Variablen").Value = ""
-                .Rows(0).Cells("VariablenWerte").Value = ""
-
-                ' Setzen der Breite.
-
-                .Width = grb_VariablenTabelle.Width - 20
-                .Columns("Variablen").Width = CInt(.Width * 0.5 - 2)
-                .Columns("VariablenWerte").Width = CInt(.Width * 0.5 - 2)
-
-                ' Legt fest dass die Access der Scrollbalken aucf Automatisch gestellt wird!
-                .ScrollBars = ScrollBars.Both
-
-            End With
-
-        Catch ex As Exception
-
-            WriteError(ex.StackTrace, True, False)
-
-        End Try
-
-    End Sub
 
 End Class

@@ -35,35 +35,55 @@ Partial Public Class FrmHaupt
 
     End Sub
 
+    ''' <summary>
+    ''' Calls AllLicenseInformations with a Nothing argument and stores the result in the form field
+    ''' MSGBOXCommentsApplicationInformations. It then hands that record to
+    ''' License.ShowLicenseInformations.
+    ''' </summary>
     Private Sub LizenzinToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LizenzinfoMenu.Click
-        Try
-            Dim objlicence As New License
-            Dim MyResult As Boolean = False
-            MSGBOXCommentsApplicationInformations = AllLicenseInformations(New License.MSGBoxComments_ApplicationInformations)
-            MyResult = CBool(objlicence.ShowLicenseInformations(MSGBOXCommentsApplicationInformations))
 
-            ' Shows the main form again after the licence dialog closes.
+        Try
+
+            Dim lic As New Engine_PCDLRN.License
+            Dim mSGBoxComments_ApplicationInformations As Engine_PCDLRN.License.MSGBoxComments_ApplicationInformations = Nothing
+            MSGBOXCommentsApplicationInformations = AllLicenseInformations(mSGBoxComments_ApplicationInformations)
+            lic.ShowLicenseInformations(MSGBOXCommentsApplicationInformations)
+            ' Makes the main form visible again once the licence display call has returned.
             Me.Show()
+
         Catch ex As Exception
-            Mdl_ErrorLog.WriteError(ex.StackTrace, True)
+
+            WriteError(ex.StackTrace, True, False)
+
         End Try
+
     End Sub
 
     Private Sub MnuManual_Click(sender As Object, e As EventArgs) Handles MnuManual.Click
         OpenManual()
     End Sub
 
+    ''' <summary>
+    ''' Builds the same information record as the licence menu but passes it to
+    ''' ShowApplicationInfos. Both handlers overwrite the shared field, so it always holds the
+    ''' record from the handler that ran last.
+    ''' </summary>
     Private Sub MnuAbout_Click(sender As Object, e As EventArgs) Handles MnuAbout.Click
-        Try
-            Dim objlicence As New License
-            Dim MyResult As Boolean = False
-            MSGBOXCommentsApplicationInformations = AllLicenseInformations(New License.MSGBoxComments_ApplicationInformations)
-            MyResult = CBool(objlicence.ShowApplicationInfos(MSGBOXCommentsApplicationInformations))
 
+        Try
+
+            Dim lic As New Engine_PCDLRN.License
+            Dim mSGBoxComments_ApplicationInformations As Engine_PCDLRN.License.MSGBoxComments_ApplicationInformations = Nothing
+            MSGBOXCommentsApplicationInformations = AllLicenseInformations(mSGBoxComments_ApplicationInformations)
+            lic.ShowApplicationInfos(MSGBOXCommentsApplicationInformations)
             Me.Show()
+
         Catch ex As Exception
-            Mdl_ErrorLog.WriteError(ex.StackTrace, True)
+
+            WriteError(ex.StackTrace, True, False)
+
         End Try
+
     End Sub
 
     Private Sub MnuChanges_Click(sender As Object, e As EventArgs) Handles MnuChanges.Click
@@ -118,33 +138,71 @@ Partial Public Class FrmHaupt
         End Try
     End Sub
 
+    ' Sprache Wechseln
     Private Sub ChangeLanguage(sender As Object, e As EventArgs)
-        Try
-            ' The sender must be a ToolStripMenuItem. Any other item leaves language as Nothing.
-            Dim selectedToolStripMenuItem As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
-            Dim language As String = Nothing
 
+        ' deklaration der Veriable
+        Dim selectedToolStripMenuItem As ToolStripMenuItem
+        ' Stays Nothing when the sender matches none of the six language items, and Nothing is
+        ' then passed to LoadLanguage. A sender that is not a ToolStripMenuItem makes the CType
+        ' throw, and the Catch below handles it.
+        Dim myLanguageTag As String = Nothing
+
+        Try
+            ' Cast the Sender of the Event to its real type  
+            selectedToolStripMenuItem = CType(sender, ToolStripMenuItem)
+
+            ' Select the Language Tag
             Select Case True
+                ' Select Case True with Is compares object references, so only these exact menu
+                ' item instances match. The tag is always the English language name, whatever text
+                ' the menu shows.
                 Case selectedToolStripMenuItem Is MenuDeutsch
-                    language = "German"
+                    ' German
+                    myLanguageTag = "German"
                 Case selectedToolStripMenuItem Is MenuEnglisch
-                    language = "English"
+                    ' English - United States
+                    myLanguageTag = "English"
                 Case selectedToolStripMenuItem Is MenuPolnisch
-                    language = "Polish"
+                    '  Polish (Poland)
+                    myLanguageTag = "Polish"
                 Case selectedToolStripMenuItem Is MenuSpanisch
-                    language = "Spanish"
+                    '  Spanish
+                    myLanguageTag = "Spanish"
                 Case selectedToolStripMenuItem Is MenuFranzoesisch
-                    language = "French"
+                    '  French
+                    myLanguageTag = "French"
                 Case selectedToolStripMenuItem Is MenuNiederlaendisch
-                    language = "Dutch"
+                    '  Dutch (Netherlands)
+                    myLanguageTag = "Dutch"
             End Select
 
-            LoadLanguage(language)
+            ' Call the Sub for loading the resources
+            LoadLanguage(myLanguageTag)
+
+            ' pruefen ob Updater initiiert worden ist
+            If Not updater Is Nothing Then
+
+                ' Abfrage ob eine Aktuallisierung verfuegbar ist!
+                If updater.UpdateAvailable Then
+
+                    ' umwandeln und nur die Versionsnummer aus dem Downloadstring Extrahieren eigentlich wird die Vs. nummer aus dem Updater Extrahiert
+                    Dim downloadversi As String = updater.DownloadVersion.ToString.Substring(updater.DownloadVersion.ToString.IndexOf(".") + 1)
+
+                    ' aktuallisieren der Versionsnummer im LbUpdate
+                    LbUpdate.Text = LbUpdate.Text.Replace("{0}", downloadversi)
+
+                End If
+            End If
+
+            ' Pfadangabe Programm Teile ermitteln
             ProgrammPfadBestandsteileErmitteln()
 
+
         Catch ex As Exception
-            Mdl_ErrorLog.WriteError(ex.StackTrace, True)
+            WriteError(ex.StackTrace, True, False)
         End Try
+
     End Sub
 
     Private Function StartstringErmitteln(ByVal BarcodeString As String) As String
@@ -609,5 +667,90 @@ Partial Public Class FrmHaupt
         Catch ex As Exception
             Mdl_ErrorLog.WriteError(ex.StackTrace, True)
         End Try
+    End Sub
+
+    Private Sub GridPalettenlaufChkVariablenFormatieren()
+
+        Try
+
+            ' Unlike the sections grid, this sets ColumnCount itself and cuts the rows to one
+            ' blank row. Both columns get half the width minus 2: a 320 group box gives a 300 grid
+            ' and two columns of 148.
+            With dgvMessauftragPalettenlaufVariablenShow
+
+                .RowCount = 1
+                .ColumnCount = 2
+
+                ' Festlegen der Spaltennamen und Eigenschaften
+
+                .Columns(0).Name = "Variablen"
+                .Columns(1).Name = "VariablenWerte"
+
+
+                ' setzen der Headertexte
+                .Columns("Variablen").HeaderText = lng.Menu(26)
+                .Columns("VariablenWerte").HeaderText = lng.Menu(27)
+
+                .Rows(0).Cells("Variablen").Value = ""
+                .Rows(0).Cells("VariablenWerte").Value = ""
+
+                ' Setzen der Breite.
+
+                .Width = grb_VariablenTabelle.Width - 20
+                .Columns("Variablen").Width = CInt(.Width * 0.5 - 2)
+                .Columns("VariablenWerte").Width = CInt(.Width * 0.5 - 2)
+
+                ' Legt fest dass die Access der Scrollbalken aucf Automatisch gestellt wird!
+                .ScrollBars = ScrollBars.Both
+
+            End With
+
+        Catch ex As Exception
+
+            WriteError(ex.StackTrace, True, False)
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Rebuilds the single-program list through EinzellprogrammListe. Any exception only has its
+    ''' stack trace passed to WriteError, so a failure never leaves this click handler.
+    ''' </summary>
+    Private Sub NeuToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NeuMenue.Click
+
+        Try
+
+            EinzellprogrammListe()
+
+        Catch ex As Exception
+
+            WriteError(ex.StackTrace, True, False)
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Reacts only to the left mouse button. Exceptions are caught and dropped without WriteError,
+    ''' so a failed browser launch shows nothing to the operator.
+    ''' </summary>
+    Private Sub MnuIdeaCenter_MouseDown(sender As Object, e As MouseEventArgs) Handles MnuIdeaCenter.MouseDown
+
+        Try
+            If e.Button = MouseButtons.Left Then
+
+
+                Dim URL2IdeaCenter As String = "https://nexus.hexagon.com/community/public/pc-dmis/pc-dmis-solution-modules/i/solution_modules_idea-center#pifragment-18345category=3&pifragment-18345status="
+
+                ' UseShellExecute makes the shell open the address in the default browser.
+                Process.Start(New ProcessStartInfo(URL2IdeaCenter) With {.UseShellExecute = True})
+
+            End If
+
+        Catch ex As Exception
+
+        End Try
+
     End Sub
 End Class

@@ -111,14 +111,10 @@ Partial Public Class FrmHaupt
         End Try
 
     End Sub
-    ''' <summary>
-    ''' Public handler that closes the temporary context form as the mouse enters a control, so only
-    ''' one picture preview is open at a time.
-    ''' </summary>
-    Public Sub Control_MouseEnter(ByVal sender As Object,
-            ByVal e As System.EventArgs)
-        ' Close Bildansichtformular wenn man in Bildaswahl wechselt
-        CloseTempFormForPB(My.Forms.FrmContext, Pic_Gruppe)
+    Public Sub Control_MouseEnter(sender As Object,
+                      e As EventArgs)
+
+        CloseTempFormForPB(FrmContext, Pic_Gruppe)
     End Sub
     ''' <summary>
     ''' If frm is the My.Forms default instance held in m_FrmContext, it is closed through

@@ -17,10 +17,14 @@ Partial Public Class FrmHaupt
 
 #Region "Panel"
 
-    Public Sub Control_MouseEnter(sender As Object,
-                      e As EventArgs)
-
-        CloseTempFormForPB(FrmContext, Pic_Gruppe)
+    ''' <summary>
+    ''' Public handler that closes the temporary context form as the mouse enters a control, so only
+    ''' one picture preview is open at a time.
+    ''' </summary>
+    Public Sub Control_MouseEnter(ByVal sender As Object,
+            ByVal e As System.EventArgs)
+        ' Close Bildansichtformular wenn man in Bildaswahl wechselt
+        CloseTempFormForPB(My.Forms.FrmContext, Pic_Gruppe)
     End Sub
 
     Private Sub CloseTempFormForPB(frm As Form, pb As PictureBox)

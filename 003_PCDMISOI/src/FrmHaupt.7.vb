@@ -8,13 +8,6 @@ Partial Public Class FrmHaupt
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' A System.Timers.Timer, so its Elapsed event runs on a thread-pool thread rather than the UI
-    ''' thread. No SynchronizingObject is set in this code. Because the field is WithEvents,
-    ''' assigning a new instance moves the Handles binding to that instance.
-    ''' </summary>
-    Private WithEvents TimerEndProgram As System.Timers.Timer
-
-    ''' <summary>
     ''' Builds a list of file-name suffixes for the current run type and passes it to DeleteMrData,
     ''' which removes the working copies next to the program. For single and multiple runs, routine
     ''' takes the place of ProgrammVerzeichnis as the base path. Errors are logged and never
@@ -204,24 +197,21 @@ Partial Public Class FrmHaupt
 
 #Region "Timer"
 
-    ''' <summary>
-    ''' Closes the process window, using Invoke when called off the UI thread, as happens from
-    ''' TimerEndProgram. Nothing happens if the window's handle was never created, and any error is
-    ''' ignored.
-    ''' </summary>
     Private Sub ClosePrcForm()
         Try
-            Dim prcForm As FrmAnzeigeDerProzesse = My.Forms.FrmAnzeigeDerProzesse
-            ' If prcForm is Nothing, the null-conditional gives Nothing, which If treats as False.
-            If prcForm?.IsHandleCreated Then
-                If prcForm.InvokeRequired Then
-                    prcForm.Invoke(Sub() prcForm.Close())
-                Else
-                    prcForm.Close()
+            With FrmAnzeigeDerProzesse
+                ' Without a handle the form was never shown, so there is nothing to close.
+                If .IsHandleCreated Then
+                    If .InvokeRequired Then
+                        ' Close must run on the thread that owns the form, and this method is also
+                        ' called from the thread pool timer.
+                        .Invoke(New MethodInvoker(Sub() .Close()))
+                    Else
+                        .Close()
+                    End If
                 End If
-            End If
+            End With
         Catch ex As Exception
-
         End Try
     End Sub
 

@@ -547,22 +547,22 @@ Partial Public Class FrmHaupt
     End Sub
 
     ''' <summary>
-    ''' Wenn der Programmabbruch erkannt wird, wird es sofort abgefragt ob die Inspaction geröffnet werden soll.
-    ''' Vorher war es im Menu integriert und führte zu Problemem
+    ''' One-shot: stops itself, shows the abort form and drops the pallet place queue. The log line
+    ''' therefore always reports "Nothing".
     ''' </summary>
-    Private Sub TimerProgrammAbbruchStarten_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerProgrammAbbruchStarten.Tick
-        Dim MethodName As String = New StackTrace().GetFrame(0).GetMethod().Name
+    Private Sub TimerProgrammAbbruchStarten_Tick(sender As Object, e As EventArgs) Handles TimerProgrammAbbruchStarten.Tick
+        Dim ProcName As String = New StackTrace().GetFrame(0).GetMethod.Name
         Try
-            ' The timer is stopped first, so the abort dialog is shown once per start.
+            ' --- Ausdruck anzeigen, Formular öffnen und anzeigen
             TimerSetzen(TimerProgrammAbbruchStarten, False)
-            My.Forms.FrmBeimPPAbbruch.Show()
+            FrmBeimPPAbbruch.Show()
 
-            'New name template of part and rrs files when pallet run
+            ' --- Wenn nur ein Spannplatz, dann darf es keine PalettenSpannplatz geben
             PalletPlaces = Nothing
 
-            If DebugMode Then
-                WriteLogFile($"PRC: {MethodName}; Pallet Places = {If(PalletPlaces IsNot Nothing, String.Join("; ", PalletPlaces), "Nothing")}", "TimerProgrammAbbruchStarten_Tick")
-            End If
+            If DebugMode Then WriteLogFile($"PRC: {ProcName}; Pallet Places = {If(Not IsNothing(PalletPlaces), String.Join("; ", PalletPlaces), "Nothing")}", "TimerProgrammAbbruchStarten_Tick")
+
+
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try

@@ -398,25 +398,21 @@ Partial Public Class FrmHaupt
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Rebuilds the grid from the text boxes and gives every cell the free or blocked picture
-    ''' according to ChkAllPlaces. The optional col and row arguments say which dimension the caller
-    ''' changed, and -1 means unchanged.
-    ''' </summary>
-    Private Sub CreateFictureAssignmentDGV(Optional col As Integer = -1, Optional row As Integer = -1)
+    Private Sub CreateFictureAssignmentDGV(Optional col As Integer = -1 ,Optional row As Integer = -1)
         With dgvFictureAssignment
             Try
-                ' When called from another thread, the method re-invokes itself on the UI thread
-                ' with the same arguments and returns.
+                ' The grid may only be changed on the thread that created it, so the call is
+                ' repeated there and this one returns.
                 If .InvokeRequired Then
-                    .Invoke(Sub() CreateFictureAssignmentDGV(col, row))
-                    Return
+                    .Invoke(Sub()
+                                Call CreateFictureAssignmentDGV(col,row)
+                            End Sub)
+                    Exit Sub
                 End If
-                Dim positionsIcon As DataGridViewImageColumn
-                ' Both conversions run before anything is cleared, so non-numeric text throws
-                ' here, is logged, and leaves the old grid in place.
-                Dim spaltenAnzahl As Integer = CInt(tbx_SpannplatzRichtungAnzahlDerVersaetze.Text)
-                Dim zeilenAnzahl As Integer = CInt(tbx_ReihenRichtungAnzahlDerVersaetze.Text)
+                Dim CellImage As DataGridViewImageColumn
+                Dim Spannplätze = CInt(tbx_SpannplatzRichtungAnzahlDerVersaetze.Text)
+                Dim Reihen      = CInt(tbx_ReihenRichtungAnzahlDerVersaetze.Text)
+
                 .SuspendLayout()
                 .ClearSelection()
                 .Columns.Clear()
@@ -430,52 +426,69 @@ Partial Public Class FrmHaupt
                 .MultiSelect = False
                 .ScrollBars = ScrollBars.None
                 .RowTemplate.Resizable = DataGridViewTriState.False
-                For i As Integer = 0 To spaltenAnzahl - 1
-                    positionsIcon = New DataGridViewImageColumn
-                    .Columns.Add(positionsIcon)
-                    positionsIcon.Resizable = DataGridViewTriState.False
-                    positionsIcon.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-                    positionsIcon.SortMode = DataGridViewColumnSortMode.NotSortable
-                    ' Column headers are numbered 1 to n from left to right.
-                    positionsIcon.HeaderText = (i + 1).ToString
-                Next
-                Dim Icon As String = "FreeForMeasure"
-                If Not Me.ChkAllPlaces.Checked Then Icon = "BlockedForMeasure"
-                ' Rows are added after the columns, so each new row gets one image cell per
-                ' column.
-                .RowCount = zeilenAnzahl
+
+                For SpannplatzDurchphase = 0 To (Spannplätze - 1)
+
+                    CellImage = New DataGridViewImageColumn()
+                    .Columns.Add(CellImage)
+
+                    CellImage.Resizable = DataGridViewTriState.False
+                    CellImage.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+
+                    CellImage.SortMode = DataGridViewColumnSortMode.NotSortable
+                    CellImage.HeaderText = (SpannplatzDurchphase + 1).ToString()
+
+                Next SpannplatzDurchphase
+
+                ' Every cell starts with the same state picture, chosen by the all places
+                ' checkbox.
+                Dim imgFileTyp As String = "FreeForMeasure"
+                If Not ChkAllPlaces.Checked Then imgFileTyp = "BlockedForMeasure"
+
+                ' Columns are added before RowCount is set, so every new row gets an image cell in
+                ' each column.
+                .RowCount = Reihen
+
                 .ColumnHeadersDefaultCellStyle.Font = New Font("Open Sans", 12, FontStyle.Bold)
                 .RowHeadersDefaultCellStyle.Font = New Font("Open Sans", 12, FontStyle.Bold)
                 .ColumnHeadersDefaultCellStyle.ForeColor = Color.Yellow
                 .RowHeadersDefaultCellStyle.ForeColor = Color.Yellow
-                For i As Integer = 0 To zeilenAnzahl - 1
-                    .Rows(i).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
-                    ' Row headers count from the bottom: with 4 rows, row 0 shows "4" and row 3
-                    ' shows "1", matching place 1 in the bottom row.
-                    .Rows(i).HeaderCell.Value = (zeilenAnzahl - i).ToString
-                    For j As Integer = 0 To spaltenAnzahl - 1
-                        ' All cells get the same status here, and SetSettings later overwrites
-                        ' them per place from the file.
-                        SetPictureInFictureBox(i, j, Icon)
-                    Next
-                Next
-                ' The places are recalculated only when no routine is loaded, multi-pallet mode is
-                ' in use, the caller flagged a changed dimension, and the current pallet's stored
-                ' count differs from the new one. PalletNumber - 1 is passed as the zero-based
-                ' pallet index.
-                If Not RoutineIsLoaded AndAlso MultiPallet.Use Then
-                    Dim pallet As PalletRun.Multi.ClsPallets = MultiPallet.CurPallet
-                    If pallet IsNot Nothing Then
-                        If col > -1 AndAlso pallet.Columns.Count <> spaltenAnzahl Then
-                            pallet.Place = PalletRun.Mdl_MultiPalletHelper.CalculatedPlaces(dgvFictureAssignment, pallet.PalletNumber - 1)
-                        ElseIf row > -1 AndAlso pallet.Rows.Count <> zeilenAnzahl Then
-                            pallet.Place = PalletRun.Mdl_MultiPalletHelper.CalculatedPlaces(dgvFictureAssignment, pallet.PalletNumber - 1)
+
+                For ReihenDurchphase As Integer = 0 To (Reihen - 1)
+
+                    .Rows(ReihenDurchphase).HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
+                    ' Header text counts from the bottom, so the bottom row is row 1, matching
+                    ' place 1 of the serpentine.
+                    .Rows(ReihenDurchphase).HeaderCell.Value = (Reihen - ReihenDurchphase).ToString()
+
+                    For SpannplatzDurchphase = 0 To (Spannplätze - 1)
+
+                        Call SetPictureInFictureBox(ReihenDurchphase,SpannplatzDurchphase,imgFileTyp)
+
+                    Next SpannplatzDurchphase
+                Next ReihenDurchphase
+
+                ' Multi-pallet places are recalculated only outside a loaded routine. The call
+                ' must also come from a column or row change (col or row above -1) where the
+                ' pallet's stored size differs from the textbox.
+                If Not RoutineIsLoaded Then
+
+                    If MultiPallet.Use Then
+                        Dim Pallet = MultiPallet.CurPallet
+                        If Not Pallet Is Nothing Then
+                            If col > -1 AndAlso Not Pallet.Columns.Count = Spannplätze Then
+                                ' PalletNumber is 1-based and is passed as PalletNumber - 1.
+                                Pallet.Place = CalculatedPlaces(dgvFictureAssignment,Pallet.PalletNumber - 1)
+                            ElseIf row > -1 AndAlso Not Pallet.Rows.Count = Reihen Then
+                                Pallet.Place = CalculatedPlaces(dgvFictureAssignment,Pallet.PalletNumber - 1)
+                            End If
                         End If
                     End If
+
                 End If
                 .ResumeLayout()
             Catch ex As Exception
-                WriteError(ex.StackTrace, True, False)
+                Call WriteError(ex.StackTrace,True,False)
             End Try
         End With
     End Sub
@@ -530,78 +543,60 @@ Partial Public Class FrmHaupt
         End With
     End Sub
 
-    ''' <summary>
-    ''' Does the reverse of MeasurePlace: it returns the release status of the place at a given
-    ''' cell, using the same serpentine walk. It returns True when no cell matches or an error
-    ''' occurs.
-    ''' </summary>
-    Private Function MyMeasurePlace(Row As Integer,
-                                    Col As Integer) As Boolean
-        Dim forTestReleasedListFile As String
-        Dim passendeHead, passendePosition As String
-        Dim passendeSpaltenAnzahl, passendeZeilenAnzahl As Integer
-        Dim r_c As Boolean
-        Dim testRichtungSpalte As String
-        Dim spalteGemesseneRichtung As Integer
-        Dim zeilenAnzahl As Integer
-
+    Private Function MyMeasurePlace(Row As Integer,Col As Integer) As Boolean
         Try
             curPlace = 0
+            Dim Path = IO.Path.Combine(APPSetting.FolderAlleUserEinstellungen,"ForTestReleasedList.ini")
 
-            forTestReleasedListFile = IO.Path.Combine(APPSetting.FolderAlleUserEinstellungen, "ForTestReleasedList.ini")
+            Dim ColumnCount = IniRead("Settings" ,"ColumnCount" ,"" ,Path)
+            Dim Col_1       = IniRead("Position" ,    "Col_1"   ,"" ,Path)
 
-            passendeHead = IniRead("Settings", "ColumnCount", "", forTestReleasedListFile)
-            passendePosition = IniRead("Position", "Col_1", "", forTestReleasedListFile)
-            ' The file is rewritten when it is missing, has no ColumnCount, or has no position for
-            ' place 1. Or evaluates all three tests.
-            If Not IO.File.Exists(forTestReleasedListFile) Or passendeHead = "" Or passendePosition = "" Then
-                WriteForTestReleasedIni()
+            ' The settings file is rewritten from the grid when it is missing or lacks the column
+            ' count or the first position key.
+            If (Not IO.File.Exists(Path) Or ColumnCount = "" Or Col_1 = "") Then
+                Call WriteForTestReleasedIni()
             End If
 
-            passendeSpaltenAnzahl = Math.Max(1, IniRead("Settings", "RowCount", 1, forTestReleasedListFile))
-            passendeZeilenAnzahl = Math.Max(1, IniRead("Settings", "ColumnCount", 1, forTestReleasedListFile))
+            Dim RowCount            = CInt(IniRead("Settings" ,"RowCount"    ,1,Path))
+            Dim ColCount            = CInt(IniRead("Settings" ,"ColumnCount" ,1,Path))
 
-            testRichtungSpalte = "Plus"
+            Dim Richtung        = "Plus"
+            Dim ColStartRowUp   = -1
+            Dim RowStartColUp   = RowCount - 1
 
-            spalteGemesseneRichtung = -1
-
-            zeilenAnzahl = passendeSpaltenAnzahl - 1
-
-            For spalte As Integer = passendeSpaltenAnzahl - 1 To 0 Step -1
-                For zeile As Integer = 0 To passendeZeilenAnzahl - 1
-
+            For RowDownDurchphase = (RowCount - 1) To 0 Step -1
+                For ColDurchphase = 0 To (ColCount - 1)
                     curPlace += 1
-
-                    Select Case testRichtungSpalte
+                    Select Case Richtung
                         Case "Plus"
-                            spalteGemesseneRichtung += 1
+                            ColStartRowUp   += 1
                         Case "Minus"
-                            spalteGemesseneRichtung -= 1
+                            ColStartRowUp  -= 1
                     End Select
-
-                    ' The matched cell's status is read under curPlace as the key, and a missing
-                    ' key defaults to True.
-                    If Row = zeilenAnzahl And Col = spalteGemesseneRichtung Then
-                        r_c = CBool(IniRead("ReleaseStatus", curPlace, True,
-                             forTestReleasedListFile))
-                        Return r_c
-                    End If
+                    Select Case True
+                        ' Same serpentine as MeasurePlace. Here RowStartColUp is the row index and
+                        ' ColStartRowUp the column index.
+                        Case Row         = RowStartColUp        And Col       = ColStartRowUp
+                            ' Returns the stored release state of that place. A missing key counts
+                            ' as released.
+                            Return IniRead("ReleaseStatus",curPlace,True,Path)
+                    End Select
                 Next
-                zeilenAnzahl -= 1
-                Select Case testRichtungSpalte
+                RowStartColUp  -= 1
+
+                Select Case Richtung
                     Case "Plus"
-                        testRichtungSpalte = "Minus"
-                        spalteGemesseneRichtung = passendeZeilenAnzahl
+                        Richtung        = "Minus"
+                        ColStartRowUp   = ColCount
                     Case "Minus"
-                        testRichtungSpalte = "Plus"
-                        spalteGemesseneRichtung = -1
+                        Richtung        = "Plus"
+                        ColStartRowUp = -1
                 End Select
-            Next
+            Next RowDownDurchphase
         Catch ex As Exception
-            WriteError(ex.StackTrace, True, False)
+            Call WriteError(ex.StackTrace,True,False)
         End Try
-        ' This is reached for a cell outside the stored grid or after an error, and such a place
-        ' counts as released.
+        ' A position outside the grid, or a failure, also counts as released.
         Return True
     End Function
 End Class

@@ -184,107 +184,137 @@ Partial Public Class FrmHaupt
 
 
     ''' <summary>
-    ''' Has no return value: an exception is logged and swallowed, so a failure partway leaves
-    ''' earlier paths rewritten and later ones unchanged.
+    ''' Rewrites stored paths that still point to the old settings folder so they point to
+    ''' FolderAlleUserEinstellungen. The list files are updated as well.
     ''' </summary>
     Private Sub RenameOldProgramDataSettings()
-
         Dim PRC As String = New StackTrace().GetFrame(0).GetMethod().Name
-
         Try
 
             With APPSetting
-
-                ' Replace swaps the old folder prefix for the current one and is case-sensitive;
-                ' paths not containing the old folder stay as they are. For example, with old
-                ' "C:\ProgramData\Foo\" and current "C:\Users\Public\Documents\Hexagon\Foo\",
-                ' "C:\ProgramData\Foo\Codes.txt" becomes
-                ' "C:\Users\Public\Documents\Hexagon\Foo\Codes.txt".
+                ' Replace all user settings to ProgramData
                 .BarcodeFileForReading = .BarcodeFileForReading.Replace(.OldFolderAlleUserEinstellungen, .FolderAlleUserEinstellungen)
-
                 .FolderAlleEinstellungen = .FolderAlleEinstellungen.Replace(.OldFolderAlleUserEinstellungen, .FolderAlleUserEinstellungen)
-                ' Changes only when this folder still contains the old folder path.
+
                 .FolderAlleUserEinstellungen = .FolderAlleUserEinstellungen.Replace(.OldFolderAlleUserEinstellungen, .FolderAlleUserEinstellungen)
+
                 .FolderForErgebnisKonverterInfos = .FolderForErgebnisKonverterInfos.Replace(.OldFolderAlleUserEinstellungen, .FolderAlleUserEinstellungen)
                 .ProgrammDefaultPath = .ProgrammDefaultPath.Replace(.OldFolderAlleUserEinstellungen, .FolderAlleUserEinstellungen)
                 .ProgrammkopiePfad = .ProgrammkopiePfad.Replace(.OldFolderAlleUserEinstellungen, .FolderAlleUserEinstellungen)
+            End With
 
-                'changes all user settings folder names for list content
 
-                If File.Exists(.FolderAlleUserEinstellungen & "CmdsList.set") Then
-                    ' The list file itself is rewritten first, then read again line by line. Each
-                    ' line's second ";"-separated field is treated as a file path, and that file
-                    ' is rewritten too. For "A;C:\x\Msg.txt;B" the field is "C:\x\Msg.txt"; lines
-                    ' without ";" are skipped. Reading after the rewrite means those fields
-                    ' already carry the new folder.
-                    ReplaceTheOldProgramDataFolderInsideOfList(.FolderAlleUserEinstellungen & "CmdsList.set")
+            ' Datei verfügbar, die geöffnet und geändert werden kann
+            ' cmdlist.set könnte vorhanden sein, die auch verändert wird
+            ' wird mitgeändert.
+            If IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "CmdsList.set") Then
+                ' The file is rewritten at its new location, so FolderAlleUserEinstellungen must
+                ' already hold the new folder, with a trailing backslash.
+                ReplaceTheOldProgramDataFolderInsideOfList(APPSetting.FolderAlleUserEinstellungen & "CmdsList.set")
+                Dim FF As Integer
+                FF = FreeFile()
+                Dim strArr As List(Of String)
+                strArr = New List(Of String)()
+                FileOpen(FF, APPSetting.FolderAlleUserEinstellungen & "CmdsList.set", OpenMode.Input, OpenAccess.Default, OpenShare.Default)
+                Do While Not EOF(FF) ' Bis zum Dateiende wiederholen.
+                    strArr.Add(LineInput(FF)) ' Daten aus der Datei lesen und an das Listenfeld Übergabe.
+                Loop
+                Dim dumystring As String = ""
+                FileClose(FF)
+                Dim i As Integer
+                Dim strArrS As List(Of String)
+                strArrS = New List(Of String)()
+                Dim dumystringmodifi As String = ""
+                For i = 0 To strArr.Count - 1
+                    If Split(strArr(i), ";").Length > 1 Then
+                        dumystringmodifi = Split(strArr(i), ";")(1)
+                        ReplaceTheOldProgramDataFolderInsideOfList(dumystringmodifi)
+                    End If
+                Next
+            End If
+            If IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "EinzellaufEinrichtung.ini") Then
+                ReplaceTheOldProgramDataFolderInsideOfList(APPSetting.FolderAlleUserEinstellungen & "EinzellaufEinrichtung.ini")
+            End If
+            If IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "ListenListe.ini") Then
+                ReplaceTheOldProgramDataFolderInsideOfList(APPSetting.FolderAlleUserEinstellungen & "ListenListe.ini")
+            End If
+            If IO.File.Exists(APPSetting.FolderAlleUserEinstellungen & "PalettenprogrammeListe.ini") Then
+                ReplaceTheOldProgramDataFolderInsideOfList(APPSetting.FolderAlleUserEinstellungen & "PalettenprogrammeListe.ini")
+            End If
 
-                    ' FreeFile supplies an unused file number that FileClose releases once all
-                    ' lines are read.
-                    Dim FiNr As Integer = FreeFile()
-                    Dim lstZeilen As New List(Of String)
-                    FileOpen(FiNr, .FolderAlleUserEinstellungen & "CmdsList.set", OpenMode.Input)
-                    Do While Not EOF(FiNr)
-                        lstZeilen.Add(LineInput(FiNr))
-                    Loop
-                    FileClose(FiNr)
 
-                    Dim CmdOIMsgFilePath As String = String.Empty
+            ' This points to ProgramData\<AssemblyName>\, not the Public Documents folder used by
+            ' MoveAllUserSettingsFolder. Paths under it are moved to FolderAlleUserEinstellungen,
+            ' so "C:\ProgramData\OI\x.ini" becomes FolderAlleUserEinstellungen & "x.ini".
+            Dim destFolder = System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData).ToString & "\" & My.Application.Info.AssemblyName & "\"
 
-                    For i As Integer = 0 To lstZeilen.Count - 1
-                        If Split(lstZeilen.Item(i), ";").Length > 1 Then
-                            CmdOIMsgFilePath = Split(lstZeilen.Item(i), ";")(1)
-                            ReplaceTheOldProgramDataFolderInsideOfList(CmdOIMsgFilePath)
-                        End If
-                    Next
+            With APPSetting
+                ' Dieses Parameter werden mitgeändert.
 
+                If Not IsNothing(PfadImportGUIMehrlauf) Then
+                    ' String.Replace is case-sensitive, so a stored path that differs only in
+                    ' letter case is left unchanged.
+                    PfadImportGUIMehrlauf = PfadImportGUIMehrlauf.Replace(destFolder, .FolderAlleUserEinstellungen)
                 End If
 
-                ' The remaining list files are rewritten only when they exist.
-                If File.Exists(.FolderAlleUserEinstellungen & "EinzellaufEinrichtung.ini") Then
-                    ReplaceTheOldProgramDataFolderInsideOfList(.FolderAlleUserEinstellungen & "EinzellaufEinrichtung.ini")
-                End If
-                If File.Exists(.FolderAlleUserEinstellungen & "ListenListe.ini") Then
-                    ReplaceTheOldProgramDataFolderInsideOfList(.FolderAlleUserEinstellungen & "ListenListe.ini")
-                End If
-                If File.Exists(.FolderAlleUserEinstellungen & "PalettenprogrammeListe.ini") Then
-                    ReplaceTheOldProgramDataFolderInsideOfList(.FolderAlleUserEinstellungen & "PalettenprogrammeListe.ini")
+
+                If Not IsNothing(PfadImportGUIEinzelllauf) Then
+                    PfadImportGUIEinzelllauf = PfadImportGUIEinzelllauf.Replace(destFolder, .FolderAlleUserEinstellungen)
                 End If
 
-                ' A second pass maps paths still under CommonApplicationData\<assembly name>\ onto
-                ' the current folder. This prefix differs from OldFolderAlleUserEinstellungen, so
-                ' both passes are needed.
-                Dim ProgramDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData).ToString & "\" & My.Application.Info.AssemblyName & "\"
+                If Not IsNothing(.BarcodeFileForReading) Then
+                    .BarcodeFileForReading = .BarcodeFileForReading.Replace(destFolder, .FolderAlleUserEinstellungen)
+                End If
 
-                With APPSetting
+                ' Only the list entries are checked for Nothing. GeladeneListe and Mehrfachlauf
+                ' themselves must exist, or the catch is reached.
+                If Not IsNothing(.GeladeneListe.Einzellauf) Then
+                    .GeladeneListe.Einzellauf = .GeladeneListe.Einzellauf.Replace(destFolder, .FolderAlleUserEinstellungen)
+                End If
 
-                    ' Values that are Nothing are skipped. Names without a leading dot are form
-                    ' members rather than APPSetting properties.
-                    If Not IsNothing(PfadImportGUIMehrlauf) Then PfadImportGUIMehrlauf = PfadImportGUIMehrlauf.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(PfadImportGUIEinzelllauf) Then PfadImportGUIEinzelllauf = PfadImportGUIEinzelllauf.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(.BarcodeFileForReading) Then .BarcodeFileForReading = .BarcodeFileForReading.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(.GeladeneListe.Einzellauf) Then .GeladeneListe.Einzellauf = .GeladeneListe.Einzellauf.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(.GeladeneListe.Mehrfachlauf.Messauftrag) Then .GeladeneListe.Mehrfachlauf.Messauftrag = .GeladeneListe.Mehrfachlauf.Messauftrag.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(PfadBildEinzelllauf) Then PfadBildEinzelllauf = PfadBildEinzelllauf.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(.ProgrammDefaultPath) Then .ProgrammDefaultPath = .ProgrammDefaultPath.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(.ProgrammkopiePfad) Then .ProgrammkopiePfad = .ProgrammkopiePfad.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(.RunExternalApplication.AplicationFullName) Then .RunExternalApplication.AplicationFullName = .RunExternalApplication.AplicationFullName.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(.StartProgrammNameEinfachlauf) Then .StartProgrammNameEinfachlauf = .StartProgrammNameEinfachlauf.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
-                    If Not IsNothing(.StartProgrammNamePalettenlauf) Then .StartProgrammNamePalettenlauf = .StartProgrammNamePalettenlauf.Replace(ProgramDataPath, .FolderAlleUserEinstellungen)
+                If Not IsNothing(.GeladeneListe.Mehrfachlauf.Messauftrag) Then
+                    .GeladeneListe.Mehrfachlauf.Messauftrag = .GeladeneListe.Mehrfachlauf.Messauftrag.Replace(destFolder, .FolderAlleUserEinstellungen)
+                End If
 
-                End With
+                If Not IsNothing(PfadBildEinzelllauf) Then
+                    PfadBildEinzelllauf = PfadBildEinzelllauf.Replace(destFolder, .FolderAlleUserEinstellungen)
+                End If
+
+                If Not IsNothing(.ProgrammDefaultPath) Then
+                    .ProgrammDefaultPath = .ProgrammDefaultPath.Replace(destFolder, .FolderAlleUserEinstellungen)
+                End If
+
+                If Not IsNothing(.ProgrammkopiePfad) Then
+                    .ProgrammkopiePfad = .ProgrammkopiePfad.Replace(destFolder, .FolderAlleUserEinstellungen)
+                End If
+
+                ' RunExternalApplication must exist, because only its AplicationFullName is
+                ' checked for Nothing.
+                If Not IsNothing(.RunExternalApplication.AplicationFullName) Then
+                    .RunExternalApplication.AplicationFullName = .RunExternalApplication.AplicationFullName.Replace(destFolder, .FolderAlleUserEinstellungen)
+                End If
+
+                If Not IsNothing(.StartProgrammNameEinfachlauf) Then
+                    .StartProgrammNameEinfachlauf = .StartProgrammNameEinfachlauf.Replace(destFolder, .FolderAlleUserEinstellungen)
+                End If
+
+                If Not IsNothing(.StartProgrammNamePalettenlauf) Then
+                    .StartProgrammNamePalettenlauf = .StartProgrammNamePalettenlauf.Replace(destFolder, .FolderAlleUserEinstellungen)
+                End If
 
             End With
 
-            ' Reached only when every rewrite above completed without an exception.
-            If DebugMode Then WriteLogFile(String.Format("PRC: {0}; RenameOldProgramDataSettings = done", PRC), "RenameOldProgramDataSettings")
+            If DebugMode Then
+                WriteLogFile($"PRC: {PRC}; RenameOldProgramDataSettings = done", NameOf(RenameOldProgramDataSettings))
+            End If
+
 
         Catch ex As Exception
-            ' Logged when any step above throws; the rewrites done before the failure are kept.
-            If DebugMode Then WriteLogFile(String.Format("PRC: {0}; RenameOldProgramDataSettings = FALSE", PRC), "RenameOldProgramDataSettings")
+            If DebugMode Then
+                WriteLogFile($"PRC: {PRC}; RenameOldProgramDataSettings = FALSE", NameOf(RenameOldProgramDataSettings))
+            End If
             WriteError(ex.StackTrace, True, False)
         End Try
-
     End Sub
 
 End Class

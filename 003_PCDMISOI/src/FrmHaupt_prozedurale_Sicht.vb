@@ -91,21 +91,24 @@ Partial Public Class FrmHaupt
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Closes the process window, using Invoke when called off the UI thread, as happens from
+    ''' TimerEndProgram. Nothing happens if the window's handle was never created, and any error is
+    ''' ignored.
+    ''' </summary>
     Private Sub ClosePrcForm()
         Try
-            With FrmAnzeigeDerProzesse
-                ' Without a handle the form was never shown, so there is nothing to close.
-                If .IsHandleCreated Then
-                    If .InvokeRequired Then
-                        ' Close must run on the thread that owns the form, and this method is also
-                        ' called from the thread pool timer.
-                        .Invoke(New MethodInvoker(Sub() .Close()))
-                    Else
-                        .Close()
-                    End If
+            Dim prcForm As FrmAnzeigeDerProzesse = My.Forms.FrmAnzeigeDerProzesse
+            ' If prcForm is Nothing, the null-conditional gives Nothing, which If treats as False.
+            If prcForm?.IsHandleCreated Then
+                If prcForm.InvokeRequired Then
+                    prcForm.Invoke(Sub() prcForm.Close())
+                Else
+                    prcForm.Close()
                 End If
-            End With
+            End If
         Catch ex As Exception
+
         End Try
     End Sub
 
@@ -418,4 +421,11 @@ Partial Public Class FrmHaupt
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' A System.Timers.Timer, so its Elapsed event runs on a thread-pool thread rather than the UI
+    ''' thread. No SynchronizingObject is set in this code. Because the field is WithEvents,
+    ''' assigning a new instance moves the Handles binding to that instance.
+    ''' </summary>
+    Private WithEvents TimerEndProgram As System.Timers.Timer
 End Class

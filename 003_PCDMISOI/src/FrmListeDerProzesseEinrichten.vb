@@ -1,4 +1,4 @@
-Public Class FrmListeDerProzesseEinrichten
+Partial Public Class FrmListeDerProzesseEinrichten
 
     ''' <summary>
     ''' ListeWirdGeladen stays True while the rows are filled. It is set back to False only after

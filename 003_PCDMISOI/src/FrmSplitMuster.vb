@@ -5,7 +5,7 @@ Imports PCDMIS_OI.CustControl
 ''' copies the stored pattern into the grid, and OK copies the grid back. While the user edits, the
 ''' other handlers keep the assigned numbers consistent.
 ''' </summary>
-Public Class FrmSplitMuster
+Partial Public Class FrmSplitMuster
     ''' <summary>
     ''' True while Load fills the controls, so that the CheckedChanged and TextChanged handlers skip
     ''' their work; Load sets it back to False as its last step.

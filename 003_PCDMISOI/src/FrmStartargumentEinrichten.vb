@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports System.IO
 
-Public NotInheritable Class FrmStartargumentEinrichten
+Partial Public NotInheritable Class FrmStartargumentEinrichten
 
     ''' <summary>
     ''' Every way of closing this dialog ends here, whether by Abbrechen, by Übernehmen after a save

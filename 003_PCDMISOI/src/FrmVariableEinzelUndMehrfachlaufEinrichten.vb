@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Engine
 
-Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
+Partial Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
 
 #Region "Globale Klassen"
 

@@ -20,7 +20,7 @@ Imports PCDMIS_OI.Utils
 ''' closes with OK, while Set Default writes one pallet's file and copies it beside the routine as
 ''' .default.
 ''' </summary>
-Public Class FrmVariablesMultiPallet
+Partial Public Class FrmVariablesMultiPallet
     ''' <summary>
     ''' Runs only the designer setup. The Load handler reads possiblePallets and rect, which only
     ''' the overload below assigns.
@@ -991,26 +991,36 @@ Public Class FrmVariablesMultiPallet
     ''' while the default is loaded, and the label shows in that state.
     ''' </summary>
     Private Function ValContent(valDefault As String, loadDefault As Boolean) As Dictionary(Of String, String)
-        Dim sTrace As New StackTrace
-        Dim m = sTrace.GetFrame(0).GetMethod().Name
+        Dim methodName As String = New StackTrace().GetFrame(0).GetMethod().Name
         Try
-            Dim val = selectedPallet.TempValFile.Content
-            Dim bLoadDefault = loadDefault AndAlso File.Exists(valDefault)
-            BtnLoadDefault.Visible = File.Exists(valDefault)
-            BtnLoadDefault.Enabled = Not bLoadDefault
+            Dim content As String() = selectedPallet.TempValFile.Content
+
+            '. "Default" wird in diesem Falle geladen, ganz egal, was "Content" (noch) enthält
+            Dim isDefault As Boolean = loadDefault AndAlso IO.File.Exists(valDefault)
+            ' The load button is shown only when a .default file exists, and is disabled right
+            ' after that file has been loaded. The label appears exactly when the button is
+            ' visible but disabled.
+            BtnLoadDefault.Visible = IO.File.Exists(valDefault)
+            BtnLoadDefault.Enabled = Not isDefault
             LbDefaultLoaded.Visible = BtnLoadDefault.Visible And Not BtnLoadDefault.Enabled
-            If bLoadDefault Then val = GetFileContent(m, valDefault, Nothing)
-            If val.Length > 0 Then
-                ' Each line is split at its first '=': "Value0_1=12.5" gives key "Value0_1" and
-                ' value "12.5", and an "=" inside the value is kept. A line without '=', such as a
-                ' section header, becomes both key and value. A duplicate key makes ToDictionary
-                ' throw, and the caught error leads to an empty dictionary.
-                Return val.ToDictionary(Function(x) x.Split("="c)(0), Function(v) v.Substring(v.IndexOf(New String("="c)) + 1))
+
+            ' When loading the default, the cached content of the temp file is ignored completely.
+            If isDefault Then content = GetFileContent(methodName, valDefault, Nothing)
+
+            If content.Length > 0 Then
+                ' Each line splits at its first "=" only, so "Value0_1=a=b" gives key "Value0_1"
+                ' and value "a=b". A line with no "=" becomes both key and value, so section
+                ' headers such as "[Areas settings]" end up as entries too. A repeated key makes
+                ' ToDictionary throw, which falls through to the empty dictionary below.
+                Dim s = content.ToDictionary(Function(x) x.Split("="c)(0), Function(x) x.Substring(x.IndexOf("=") + 1))
+                Return s
             End If
+
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
-        Return New Dictionary(Of String, String)
+        Return New Dictionary(Of String, String)() '. Return nichts
+
     End Function
 
     ''' <summary>

@@ -1114,24 +1114,6 @@ Module MdlDGV
         End If
     End Sub
 
-    Public Function ListChanged(dgv As DataGridView) As Boolean
-        Dim bb As Boolean = True
-        Try
-            Dim myPath As String = Nothing
-            Select Case APPSetting.APPEinstellungenPfadWaehlbar
-                Case Not bb
-                    myPath = APPSetting.FolderAlleUserEinstellungen
-                Case bb
-                    myPath = APPSetting.FolderAlleEinstellungen
-            End Select
-
-        Catch ex As Exception
-
-        End Try
-
-        Return False
-
-    End Function
 #End Region
 #End Region
 

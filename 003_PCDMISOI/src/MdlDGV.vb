@@ -10,7 +10,7 @@ Imports System.Runtime.CompilerServices
 ''' handler apply. Every routine that edits a list ends in ResetLoadedList, and most wrap their work
 ''' in SuspendLayout/ResumeLayout and log exceptions through Mdl_ErrorLog instead of rethrowing.
 ''' </summary>
-Module MdlDGV
+Partial Module MdlDGV
 
     ''' <summary>
     ''' Pixel width of the multi-run check column, also subtracted from the room left over for the
@@ -1194,6 +1194,25 @@ Module MdlDGV
             End Select
         End If
     End Sub
+
+    Public Function ListChanged(dgv As DataGridView) As Boolean
+        Dim bb As Boolean = True
+        Try
+            Dim myPath As String = Nothing
+            Select Case APPSetting.APPEinstellungenPfadWaehlbar
+                Case Not bb
+                    myPath = APPSetting.FolderAlleUserEinstellungen
+                Case bb
+                    myPath = APPSetting.FolderAlleEinstellungen
+            End Select
+
+        Catch ex As Exception
+
+        End Try
+
+        Return False
+
+    End Function
 
 #End Region
 

@@ -5,11 +5,6 @@ Imports PCDMIS_OI.PalletRun
 Imports Engine_PCDLRN
 Module MdlDeclarations
     ''' <summary>
-    ''' Sleep blocks the calling thread for the whole wait. Called from the UI thread, the forms
-    ''' stop repainting and reacting until it returns.
-    ''' </summary>
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
-    ''' <summary>
     ''' PCD_ is a structure, so copying PCD into a local copies the handles. Setting App or Part on
     ''' that copy leaves this global unchanged.
     ''' </summary>
@@ -21,7 +16,6 @@ Module MdlDeclarations
     Public RoutineSourcePath As String
     Public ProgrammVerzeichnis As String
     Public MessauftragLaeuft As Boolean
-    Public SpracheAusPCDMIS As Boolean
     Public ListeDerNichtGeschlossenenProzesse As String
     Public GestartetMitCommandZeile As Boolean
     Public APPAdresse As String
@@ -92,10 +86,6 @@ Module MdlDeclarations
     Public ListePfadListe()
     Public GewaehlteZeile As Integer
     Public ListeAenderungStand As Boolean
-    Public Ausfuehrungsfenster As Boolean
-    Public ProgrammHauptAuswaehlen As Boolean
-    Public ProgrammFensterBeiExeqAngezeigt As Boolean
-    Public ProgrammFensterImTextmodusAnzeigen As Boolean
     Public KeineSchaltflaechen As Boolean
     Public APP_WirdGeschlossen As Boolean
     Public EinstellungenAktuelleQuelle As Boolean
@@ -115,9 +105,6 @@ Module MdlDeclarations
     ''' </summary>
     Public GesetztBereiche As New List(Of String) ' Bereiche und definierte Variablen
     Public DateienSammlung As New List(Of String)
-    Public Const KodiernummerFuerSchluessel As Integer = 100
-    Public Const StringsLaenge As Integer = 50
-    Public Const KodiernummerFuerAnfrageSchluessel As Integer = 10
     ''' <summary>
     ''' This defaults to 0 until set. Loops from 1 to this count then do not run at all.
     ''' </summary>
@@ -134,8 +121,6 @@ Module MdlDeclarations
     Public MessauftragWirdAusgefuehrt As String
     Public MessauftragWurdeUnterbrochen As String
 
-    Public Programmfenster As Boolean
-    Public ReportFenster As Boolean
     Public PPIn As Integer
     Public ListeGeladen As Boolean
     Public Listenpfad As String
@@ -289,7 +274,6 @@ Module MdlDeclarations
         Public BarcodeFileForReading As String
 
         Public FolderAlleUserEinstellungen As String
-        Public RemotePanel As TabPage
         Public UsedCPU As String
         Public ProgrammAuswahlSperren As Boolean
 

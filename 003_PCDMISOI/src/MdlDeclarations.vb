@@ -10,7 +10,12 @@ Imports Engine_PCDLRN.CAI
 ''' as long as the process. Field initialisers run once, in declaration order, when the module is
 ''' first used.
 ''' </summary>
-Module MdlDeclarations
+Partial Module MdlDeclarations
+    ''' <summary>
+    ''' Sleep blocks the calling thread for the whole wait. Called from the UI thread, the forms
+    ''' stop repainting and reacting until it returns.
+    ''' </summary>
+    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
     ''' <summary>
     ''' Section name used with MainKey for SaveSetting and the settings readers. Mdl_Settings sets
     ''' it to "\Settings\" before each read and write, rather than relying on its previous value.
@@ -52,6 +57,7 @@ Module MdlDeclarations
     Public RoutineSourcePath As String 'Die Quelle von wo die Messprogramme aufgerufen werden sollen.
     Public ProgrammVerzeichnis As String
     Public MessauftragLaeuft As Boolean 'Wenn ein Messauftrag läuft dann auf True
+    Public SpracheAusPCDMIS As Boolean
     Public ListeDerNichtGeschlossenenProzesse As String
     Public GestartetMitCommandZeile As Boolean
     Public APPAdresse As String
@@ -107,6 +113,10 @@ Module MdlDeclarations
     Public ListePfadListe() As Object
     Public GewaehlteZeile As Integer
     Public ListeAenderungStand As Boolean
+    Public Ausfuehrungsfenster As Boolean
+    Public ProgrammHauptAuswaehlen As Boolean
+    Public ProgrammFensterBeiExeqAngezeigt As Boolean
+    Public ProgrammFensterImTextmodusAnzeigen As Boolean
     Public KeineSchaltflaechen As Boolean 'Wenn True dann nicht laden
     ''' <summary>
     ''' In registry mode it suppresses the list reload after saving. In INI mode it suppresses the
@@ -135,6 +145,9 @@ Module MdlDeclarations
     ''' Also created empty at start and grows only as entries are added.
     ''' </summary>
     Public DateienSammlung As New List(Of String) 'Die Dateien speichern
+    Public Const KodiernummerFuerSchluessel As Integer = 100
+    Public Const StringsLaenge As Integer = 50
+    Public Const KodiernummerFuerAnfrageSchluessel As Integer = 10
     ''' <summary>
     ''' Two-dimensional and Nothing until dimensioned with ReDim; GetUpperBound on it before then
     ''' throws.
@@ -154,6 +167,8 @@ Module MdlDeclarations
     Public MessauftragErgfolgreich As String
     Public MessauftragWirdAusgefuehrt As String
     Public MessauftragWurdeUnterbrochen As String
+    Public Programmfenster As Boolean
+    Public ReportFenster As Boolean
     Public PPIn As Integer 'Nummer eines PP für die Ausgabe
     Public ListeGeladen As Boolean 'True=Liste geladen, False=nicht geladen
     Public Listenpfad As String 'Der Pfad wo die Liste abteglegt ist
@@ -260,6 +275,7 @@ Module MdlDeclarations
         ''' after that default has been taken, and only when it is not empty.
         ''' </summary>
         Public FolderAlleUserEinstellungen As String 'der Pfad wo alle Einstellungen gespeichert werden.
+        Public RemotePanel As TabPage
         Public UsedCPU As String   'Die CPU an welcher das programm gestartet wird
 
         Public ProgrammAuswahlSperren As Boolean 'Legt fest ob der benutzer das Programm vor dem start auuswählen darf oder nicht. Vor allem wichtig beim Einzellauf

@@ -655,25 +655,6 @@ Module MdlPreparePallet
     End Sub
 
     ''' <summary>
-    ''' Sets the right side of the assignment in PCD.Cmd, which the caller must have set. A value
-    ''' already enclosed in double quotes is kept as is; anything else is wrapped, so 1.24 is
-    ''' written as "1.24".
-    ''' </summary>
-    Public Sub DoIt(ByVal GesuchteVariable As String, ByVal ErsetzeDurch As String)
-        Try
-            Dim ci As Char
-            ci = Chr(34)
-            If ErsetzeDurch.StartsWith(ci) AndAlso ErsetzeDurch.EndsWith(ci) Then
-                PCD.Cmd.FlowControlCommand.SetRightSideOfAssignment(ErsetzeDurch)
-            Else
-                PCD.Cmd.FlowControlCommand.SetRightSideOfAssignment(String.Format("{0}{1}{2}", ci, ErsetzeDurch, ci))
-            End If
-        Catch ex As Exception
-            WriteError(ex.StackTrace, True, False)
-        End Try
-    End Sub
-
-    ''' <summary>
     ''' Copies dX, dY, dZ into both the offsets and the measured values of HP2. Does nothing when
     ''' HP2 is not found or is not an offset point.
     ''' </summary>

@@ -10,7 +10,7 @@ Imports PCDMIS_OI.PcDmisCommands
 ''' Calling the writer or the per-run replacement without a successful scan first leaves pcdStruktur
 ''' Nothing or stale.
 ''' </summary>
-Module MdlPreparePallet
+Partial Module MdlPreparePallet
     ''' <summary>
     ''' Written both as the ID of the inserted label and as the target of the inserted GOTO.
     ''' PalettenVariablenImProgrammErsetzen compares against it to confirm it found that GOTO, so
@@ -976,6 +976,25 @@ Module MdlPreparePallet
         Catch ex As Exception
             ' Ansonsten allgemeine Ausnahme dokumentieren, Dialog anzeigen
             Debugger.Break()
+            WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sets the right side of the assignment in PCD.Cmd, which the caller must have set. A value
+    ''' already enclosed in double quotes is kept as is; anything else is wrapped, so 1.24 is
+    ''' written as "1.24".
+    ''' </summary>
+    Public Sub DoIt(ByVal GesuchteVariable As String, ByVal ErsetzeDurch As String)
+        Try
+            Dim ci As Char
+            ci = Chr(34)
+            If ErsetzeDurch.StartsWith(ci) AndAlso ErsetzeDurch.EndsWith(ci) Then
+                PCD.Cmd.FlowControlCommand.SetRightSideOfAssignment(ErsetzeDurch)
+            Else
+                PCD.Cmd.FlowControlCommand.SetRightSideOfAssignment(String.Format("{0}{1}{2}", ci, ErsetzeDurch, ci))
+            End If
+        Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
     End Sub

@@ -1,4 +1,4 @@
-Public Class FrmAnzeigeBildPalette
+Partial Public Class FrmAnzeigeBildPalette
     Private Sub FrmAnzeigeBildPalette_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Try

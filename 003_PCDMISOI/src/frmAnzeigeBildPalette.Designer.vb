@@ -22,8 +22,14 @@ Partial Class FrmAnzeigeBildPalette
     'Das Bearbeiten ist mit dem Code-Editor nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Me.pic_Anzeige = New System.Windows.Forms.PictureBox()
+        Me.BtnZurueck = New System.Windows.Forms.Button()
+        Me.LblCurrentHdrText = New System.Windows.Forms.Label()
+        Me.panz = New System.Windows.Forms.PictureBox()
+        Me.Timer1Anzeigebildpalette = New System.Windows.Forms.Timer(Me.components)
         CType(Me.pic_Anzeige, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.panz, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'pic_Anzeige
@@ -39,12 +45,47 @@ Partial Class FrmAnzeigeBildPalette
         Me.pic_Anzeige.TabIndex = 2
         Me.pic_Anzeige.TabStop = False
         '
+        'BtnZurueck
+        '
+        Me.BtnZurueck.Location = New System.Drawing.Point(12, 14)
+        Me.BtnZurueck.Name = "BtnZurueck"
+        Me.BtnZurueck.Size = New System.Drawing.Size(75, 30)
+        Me.BtnZurueck.TabIndex = 0
+        Me.BtnZurueck.Text = "<<"
+        Me.BtnZurueck.UseVisualStyleBackColor = True
+        Me.BtnZurueck.Visible = False
+        '
+        'LblCurrentHdrText
+        '
+        Me.LblCurrentHdrText.AutoSize = True
+        Me.LblCurrentHdrText.Location = New System.Drawing.Point(100, 14)
+        Me.LblCurrentHdrText.Name = "LblCurrentHdrText"
+        Me.LblCurrentHdrText.Size = New System.Drawing.Size(0, 15)
+        Me.LblCurrentHdrText.TabIndex = 3
+        Me.LblCurrentHdrText.Visible = False
+        '
+        'panz
+        '
+        Me.panz.Location = New System.Drawing.Point(12, 14)
+        Me.panz.Name = "panz"
+        Me.panz.Size = New System.Drawing.Size(16, 16)
+        Me.panz.TabIndex = 5
+        Me.panz.TabStop = False
+        Me.panz.Visible = False
+        '
+        'Timer1Anzeigebildpalette
+        '
+        Me.Timer1Anzeigebildpalette.Interval = 1000
+        '
         'frmAnzeigeBildPalette
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(19, Byte), Integer), CType(CType(46, Byte), Integer), CType(CType(53, Byte), Integer))
         Me.ClientSize = New System.Drawing.Size(927, 678)
+        Me.Controls.Add(Me.BtnZurueck)
+        Me.Controls.Add(Me.LblCurrentHdrText)
+        Me.Controls.Add(Me.panz)
         Me.Controls.Add(Me.pic_Anzeige)
         Me.Font = New System.Drawing.Font("Open Sans", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
@@ -55,9 +96,15 @@ Partial Class FrmAnzeigeBildPalette
         Me.TopMost = True
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         CType(Me.pic_Anzeige, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.panz, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
+        Me.PerformLayout()
 
     End Sub
 
     Friend WithEvents pic_Anzeige As System.Windows.Forms.PictureBox
+    Friend WithEvents BtnZurueck As System.Windows.Forms.Button
+    Friend WithEvents LblCurrentHdrText As System.Windows.Forms.Label
+    Friend WithEvents panz As System.Windows.Forms.PictureBox
+    Friend WithEvents Timer1Anzeigebildpalette As System.Windows.Forms.Timer
 End Class

@@ -88,10 +88,14 @@ Partial Public Class FrmHaupt
     End Sub
 
 
-    Private Sub Grt_MessauftragPalettenlaufVariablenShow_DoubleClick(sender As Object, e As EventArgs) _
-        Handles dgvMessauftragPalettenlaufVariablenShow.DoubleClick
-        Exit Sub
-
+    ''' <summary>
+    ''' Event zum ändern der Variablen werte von den bereitgestellten Variablen im Palettnlauf
+    ''' </summary>
+    Private Sub Grt_MessauftragPalettenlaufVariablenShow_DoubleClick(sender As Object, e As EventArgs) Handles dgvMessauftragPalettenlaufVariablenShow.DoubleClick
+        Try
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
+        End Try
     End Sub
 
     ''' <summary>
@@ -210,70 +214,82 @@ Partial Public Class FrmHaupt
 #Region "Funktionen im Programm, Variblen und Bereichen "
 
     ''' <summary>
-    ''' Builds the target as default path + base name + "." + Extention. For example,
-    ''' "D:\Progs\Teil1.PRG", "C:\Default\" and "val" give "C:\Default\Teil1.val", so the default
-    ''' path must end with a backslash. Returns False only when UserPermission refuses or an
-    ''' exception occurs; an unknown Lauftyp copies nothing and returns True.
+    ''' Kopiert die im PP eigerichteten Dateien in das Bereitstellungsverzeichnis
     ''' </summary>
-    Private Function CopyFile(ByVal PartProgramName As String, ByVal PartProgramDefaultPath As String,
-                              ByVal Extention As String, ByVal Lauftyp As String) As Boolean
-
-
+    ''' <remarks></remarks>
+    Private Function CopyFile(PartProgramName As String, PartProgramDefaultPath As String, Extention As String, Lauftyp As String) As Boolean
         Try
+            ' The target is built by plain concatenation, so PartProgramDefaultPath must end with
+            ' a separator. For example "C:\Prg\" and "D:\Src\Teil.PRG" with "CAD" gives
+            ' "C:\Prg\Teil.CAD".
+            Dim PartProgramNameDefaultPath = PartProgramDefaultPath & System.IO.Path.GetFileNameWithoutExtension(PartProgramName) & "." & Extention
 
 
-            Dim sourceFileName As String
+            ' If the source already is the target (compared case-insensitively), nothing is copied
+            ' and True is returned.
+            If PartProgramName.ToUpper <> PartProgramNameDefaultPath.ToUpper Then
 
-            sourceFileName = PartProgramDefaultPath & Path.GetFileNameWithoutExtension(PartProgramName) & "." & Extention
-            ' The comparison ignores case through ToUpper; when source and target are the same
-            ' file, nothing is copied and True is returned.
-            If PartProgramName.ToUpper <> sourceFileName.ToUpper Then
-                If UserPermission(sourceFileName, "FileCopy", 5000) Then
+                Dim usercheck = New Engine.UserAccessRights(PartProgramNameDefaultPath)
+
+
+                ' Without copy rights the method returns False before any file is touched. An
+                ' unknown Lauftyp copies nothing but returns True.
+                If (usercheck.DirectoryPermissionsExist(APPSetting.FolderAlleUserEinstellungen, PartProgramNameDefaultPath, "FileCopy", Nothing)) = True Then
+
+
                     Select Case Lauftyp
-                        ' In a single run the part program file itself is copied to the target
-                        ' name, and only when handover is enabled; any existing target is deleted
-                        ' first.
                         Case "Einfachlauf"
-                            If APPSetting.UebergebenImEinzelllauf Then
-                                If File.Exists(sourceFileName) Then File.Delete(sourceFileName)
-                                FileCopy(PartProgramName, sourceFileName)
-                            End If
-                        ' Multiple runs always overwrite the target, with no setting checked.
-                        Case "Mehrfachlauf"
-                            If File.Exists(sourceFileName) Then Kill(sourceFileName)
-                            FileCopy(PartProgramName, sourceFileName)
-                        Case "Palettenlauf"
-                            If APPSetting.UebergebenImPalettenlauf Then
-                                Dim varFn As String = ""
-                                ' The pallet target gets an underscore before the extension, e.g.
-                                ' "C:\Default\Teil1_.val". The source is the same-named companion
-                                ' beside the part program, e.g. "D:\Progs\Teil1.val".
-                                varFn = PartProgramDefaultPath & Path.GetFileNameWithoutExtension(sourceFileName) & "_." & Extention
-                                Dim PPSourceFileName As String = Path.GetDirectoryName(PartProgramName)
-                                ' GetDirectoryName returns no trailing backslash except for a
-                                ' drive root such as "C:\"; this check avoids a doubled separator.
-                                If Strings.Right(PPSourceFileName, 1) <> "\" Then PPSourceFileName = PPSourceFileName & "\"
-                                PPSourceFileName = PPSourceFileName & Path.GetFileNameWithoutExtension(PartProgramName) & "." & Extention
-                                ' The old underscore file is removed even when no companion source
-                                ' exists to replace it.
-                                If File.Exists(varFn) Then
-                                    Kill(varFn)
-                                End If
-                                If File.Exists(PPSourceFileName) Then FileCopy(PPSourceFileName, varFn)
 
+                            If APPSetting.UebergebenImEinzelllauf = True Then   '--- Palettenlauf kompatiblilität
+                                If System.IO.File.Exists(PartProgramNameDefaultPath) = True Then System.IO.File.Delete(PartProgramNameDefaultPath)
+                                FileCopy(PartProgramName, PartProgramNameDefaultPath)
                             End If
+
+                        Case "Mehrfachlauf"
+                            If System.IO.File.Exists(PartProgramNameDefaultPath) Then Kill(PartProgramNameDefaultPath)
+                            FileCopy(PartProgramName, PartProgramNameDefaultPath)
+
+                        Case "Palettenlauf"
+
+                            '--- Prüfen auf PP für Palettenlauf
+                            If APPSetting.UebergebenImPalettenlauf = True Then
+
+                                Dim PartProgramNameDefaultPathPrgUnterstrich = ""
+                                ' In a pallet run the target gets an underscore before the
+                                ' extension. For example "C:\Prg\" with "D:\Src\Teil.PRG" and
+                                ' "CAD" gives "C:\Prg\Teil_.CAD".
+                                PartProgramNameDefaultPathPrgUnterstrich = PartProgramDefaultPath & System.IO.Path.GetFileNameWithoutExtension(PartProgramNameDefaultPath) & "_." & Extention
+
+                                Dim PartProgramNameUnterstrich As String = System.IO.Path.GetDirectoryName(PartProgramName)
+                                ' GetDirectoryName returns no trailing separator except for a
+                                ' drive root, so one is added only when absent.
+                                If Strings.Right(PartProgramNameUnterstrich, 1) <> "\" Then PartProgramNameUnterstrich &= "\"
+
+                                PartProgramNameUnterstrich &= System.IO.Path.GetFileNameWithoutExtension(PartProgramName) & "." & Extention
+
+                                If System.IO.File.Exists(PartProgramNameDefaultPathPrgUnterstrich) Then Kill(PartProgramNameDefaultPathPrgUnterstrich)
+                                ' The source is the routine's own folder with the extension
+                                ' swapped, e.g. "D:\Src\Teil.CAD". If it is missing, the old
+                                ' underscore file is still deleted and True is returned.
+                                If System.IO.File.Exists(PartProgramNameUnterstrich) Then FileCopy(PartProgramNameUnterstrich, PartProgramNameDefaultPathPrgUnterstrich)
+                            End If
+
                     End Select
+
                 Else
                     Return False
                 End If
+
             End If
 
             Return True
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
-            Return False
 
         End Try
+
+        ' This is reached only after an exception, which has already been logged.
+        Return False
     End Function
 
     ''' <summary>

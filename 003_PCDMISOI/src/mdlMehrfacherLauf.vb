@@ -1,4 +1,4 @@
-Module mdlMehrfacherLauf
+Partial Module mdlMehrfacherLauf
 
 #Region "Declarations"
     ''' <summary>

@@ -9,7 +9,7 @@
 ''' barcode, image path, release flag. Each row's release state lives only in its text colour
 ''' between loading and saving.
 ''' </summary>
-Module mdlPalettenLauf
+Partial Module mdlPalettenLauf
 
 	''' <summary>
 	''' Scratch colour shared by the list loader and the row inserter; it holds the colour chosen

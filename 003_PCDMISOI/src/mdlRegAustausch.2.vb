@@ -3,6 +3,8 @@ Imports System.Drawing.Color
 
 Partial Module mdlRegAustausch
 
+    Private ReadOnly NameInidatei As String = String.Concat(Application.ProductName.ToString, ".ini")
+
     ''' <summary>
     ''' Reads every station setting from one INI file, FolderAlleEinstellungen &amp; NameInidatei,
     ''' into APPSetting, PfadBildEinzelllauf and BarcodeSplitParameter. Each IniRead passes the

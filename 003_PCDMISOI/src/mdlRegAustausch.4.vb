@@ -21,14 +21,6 @@ Partial Module mdlRegAustausch
         End Try
     End Sub
 
-    Function ProductVersionString() As String
-        Try
-            Return Split(Application.ProductVersion, ".")(0) & ".XXXX.X." & Split(Application.ProductVersion, ".")(3)
-        Catch ex As Exception
-            WriteError(ex.StackTrace, True, True)
-        End Try
-        Return String.Empty
-    End Function
 
     Sub LokaleVariableSpeichern()
         ' The method name is taken before the Try so the catch block can put it in the log.

@@ -1,4 +1,12 @@
 Partial Module mdlRegAustausch
+    Function ProductVersionString() As String
+        Try
+            Return Split(Application.ProductVersion, ".")(0) & ".XXXX.X." & Split(Application.ProductVersion, ".")(3)
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, True)
+        End Try
+        Return String.Empty
+    End Function
 
 #Region "Einstellungen lokal"
     ''' <summary>

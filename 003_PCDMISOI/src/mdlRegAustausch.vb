@@ -22,8 +22,6 @@ Partial Module mdlRegAustausch
     Private Function GetPrivateProfileSectionNames(ByVal lpszReturnBuffer As IntPtr, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
     End Function
 
-    Private ReadOnly NameInidatei As String = String.Concat(Application.ProductName.ToString, ".ini")
-
     '---------------------------------------------------------------------
     Public Sub EinstellungenLesen()
         Dim Load_FilelistPicture As Boolean = True
