@@ -469,7 +469,7 @@ Partial Public Class FrmHaupt
             AddOnIsRunning = True
             ' A False result clears the scan and stops the method, so no tab branch runs. With
             ' DebugMode on, the result is also logged.
-            Dim RunAddOnsTextBox As Boolean = RunAddOns(APPSetting.UseAddOns.UseAddOnAfterReceivedDataFromBarCodeReaderForTextBox.Use, APPSetting.UseAddOns.UseAddOnAfterReceivedDataFromBarCodeReader.ListOfUsedMethod, Lng.KommentareFuerMSGBOX(97), "After received data from barcode reader for the text box")
+            Dim RunAddOnsTextBox As Boolean = RunAddOns(APPSetting.UseAddOns.UseAddOnAfterReceivedDataFromBarCodeReaderForTextBox.Use, APPSetting.UseAddOns.UseAddOnAfterReceivedDataFromBarCodeReaderForTextBox.ListOfUsedMethod, Lng.KommentareFuerMSGBOX(97), "After received data from barcode reader for the text box")
             AddOnIsRunning = False
 
             If RunAddOnsTextBox = False Then

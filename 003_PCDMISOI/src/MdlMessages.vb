@@ -1,4 +1,4 @@
-Module MdlMessages
+Partial Module MdlMessages
     ''' <summary>
     ''' Built once when the module is first used, so the product name and AppVersion are fixed for
     ''' the whole run. Several dialogs use it as their caption instead of a localized title.

@@ -7,7 +7,7 @@ Imports System.Drawing
 ''' column. Choosing an entry then runs the matching action on that row. The grid and cell are held
 ''' in module fields between these steps, so only one menu context exists at a time.
 ''' </summary>
-Module mdlContext
+Partial Module mdlContext
 
     ''' <summary>
     ''' Grid of the last cell click; GetItems and ItemClick read it.

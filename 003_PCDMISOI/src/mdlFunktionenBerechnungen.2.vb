@@ -449,24 +449,6 @@ Module mdlFunktionenBerechnungen
         End Try
     End Sub
 
-    Public Function ProcesseGeschlossen(ProzesID As String) As Boolean
-        Try
-            Dim PrzID() As Process = Process.GetProcessesByName(ProzesID)
-            ' GetProcessesByName expects the name without ".exe". Kill only requests termination
-            ' and does not wait for it. Failures for single processes are ignored, so True does
-            ' not mean all are gone.
-            For Each prc In PrzID
-                Try
-                    prc.Kill()
-                Catch
-                End Try
-            Next
-            Return True
-        Catch ex As Exception
-            WriteError(ex.StackTrace, True, False)
-        End Try
-        Return False
-    End Function
 
 #End Region
 
@@ -662,69 +644,68 @@ Module mdlFunktionenBerechnungen
     End Function
 
     Public Function RunningPCDMIS() As Boolean
-        Try
-            ' Three paths: window and process present means attach to the running instance. Either
-            ' one missing means try to start PC-DMIS.
-            If WindowPcd() > 0 Then    ' Gibt es eine pcdmis Fenster-ID ?
-                If ProzesGestartet("PCDLRN") = True Then
-                    Try
-                        ' Attaching to the running instance fails when the two programs run at
-                        ' different elevation levels, which is what the message below tells the
-                        ' user.
-                        PCD.App = GetObject("", "PCDLRN.Application")   ' Bei Bedarf auch ApplicationVR
-                        PCD.App.WaitUntilReady(100)
 
-                        Return True
-                    Catch
-                        PCD.App = Nothing
-                        MessageBox.Show(New Form With {.TopMost = True}, "PC-DMIS can't be detected." & vbCrLf & "Possibly are both applications started with different user rights!" & vbCrLf & "Please start both applications with the same user privileges!", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    End Try
-                Else
-                    Return StartPcd()
-                End If
+
+        Try
+
+            ' If a PC-DMIS main window exists, the automation object is attached only when
+            ' EqualUserPrivileg of the WinAPI helper built for PCDLRN is True; otherwise False is
+            ' returned without attaching. With no window, StartPcd decides the result, including
+            ' the case where auto-start is off.
+            If New Engine_PCDLRN.LORROTIX.WinAPI().FindApplicationWindow("WilcoxAssociatesIncPC-DMISWndClass", Nothing) Then
+
+                Dim result As Boolean = New Engine_PCDLRN.LORROTIX.WinAPI("PCDLRN", True).EqualUserPrivileg
+
+                If result Then PCD.App = CType(GetObject("", "PCDLRN.Application"), PCDLRN.Application)
+
+                Return result
+
             Else
                 Return StartPcd()
             End If
+
+
         Catch ex As Exception
-            WriteError(ex.StackTrace, True, False)
+
+            WriteError(ex.StackTrace, True)
+
         End Try
+
         Return False
+
     End Function
 
+    ''' <summary>
+    ''' Ends a running PC-DMIS process that has no main window title
+    ''' </summary>
     Public Function IsPcdReleased() As Boolean
-        Dim processID As String = New StackTrace().GetFrame(0).GetMethod.Name
-        Dim prc As Process()
+
+        ' Kills PCDLRN and returns True when its first process has an empty main window title;
+        ' only p(0) is examined. Every other case, and any error, returns False.
+        Dim StrFunctionName As String = (New StackTrace).GetFrame(0).GetMethod().Name
 
         Try
-            prc = Process.GetProcessesByName("PCDLRN")
 
-            ' prc(0) throws when PCDLRN is not running. The empty Catch then turns that into
-            ' False.
-            Dim curPrcVal As String = prc(0).MainWindowTitle
-            ' An instance with no main window title is treated as unusable. Every PCDLRN process
-            ' found is killed.
-            If curPrcVal.ToString = "" Then
+            Dim p As Process() = Process.GetProcessesByName("PCDLRN")
 
-                Dim i As Integer = 0
-                ' At most 11 rounds of 100 ms, about 1.1 s, are spent waiting for the processes to
-                ' disappear. True is returned even if they are still listed afterwards.
-                Do Until Not ProzesGestartet("PCDLRN") Or i > 10
-                    Thread.Sleep(100)
-                    i += 1
-                    For Each task In prc
-                        Try
-                            task.Kill()
-                        Catch
-                        End Try
-                    Next
-                Loop
-                If DebugMode Then WriteLogFile($"PRC: {processID}; PCD from Task Manager removed", NameOf(IsPcdReleased))
-                Return True
+            If p.Length > 0 Then
+
+                If String.IsNullOrEmpty(p(0).MainWindowTitle) Then
+
+                    Dim w As New Engine_PCDLRN.LORROTIX.WinAPI()
+                    w.KillProcess("PCDLRN")
+
+                    Return True
+
+                End If
+
             End If
+
         Catch
         End Try
 
         Return False
+
     End Function
 
     Private Function GetPcdExecutableFromRegistry() As String

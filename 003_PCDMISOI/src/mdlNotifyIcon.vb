@@ -8,7 +8,7 @@ Imports System.Windows.Forms
 ''' with the same Lng.Context entries, so captions and comparisons must stay in step. Failures are
 ''' written to the error log.
 ''' </summary>
-Friend Module mdlNotifyIcon
+Partial Friend Module mdlNotifyIcon
 
     ''' <summary>
     ''' Properties, Variables and Settings for NotifyIcons

@@ -1,4 +1,4 @@
-Module mdlPfadErmitteln
+Partial Module mdlPfadErmitteln
 
     Sub ProgrammPfadBestandsteileErmitteln()
         ' Frame 0 is this method, so Error_PRC holds its own name for the debug log in the

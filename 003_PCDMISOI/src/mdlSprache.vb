@@ -16,7 +16,7 @@ Imports PCDMIS_OI.FrmHaupt
 ''' functions turn LicenseValid into texts from the InfoUeber block, each storing its text in the
 ''' shared field cUeber before returning it.
 ''' </summary>
-Module mdlSprache
+Partial Module mdlSprache
 
 #Region "Deklarationen (Dim)"
 

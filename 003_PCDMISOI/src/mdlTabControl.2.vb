@@ -52,79 +52,7 @@ Module mdlTabControl
         End Try
     End Sub
 
-    ''' <summary>
-    ''' enabled oder disabled Reiter, welche in den Einstellungen nicht ausgewählt worden sind
-    ''' </summary>
-    Public Sub ShowUsedOptions(tlp As TableLayoutPanel, options As String(), Optional checkRunPage As Boolean = False, Optional runLabel As Label = Nothing)
-        Try
-            Dim shownLabels As New Dictionary(Of Label, Integer)
-            Dim optionen As New ClsUse
 
-            ' Only row 0 of the panel is searched for labels; other rows are left alone.
-            For col As Integer = 0 To tlp.ColumnCount - 1
-                Dim lbl As Label = TryCast(tlp.GetControlFromPosition(col, 0), Label)
-                If lbl IsNot Nothing Then
-
-                    ' The three-character name prefix is dropped and the rest must match an option
-                    ' name.
-                    Dim tabtext As String = lbl.Name.Substring(3)
-
-                    ' Labels whose name is not a known option keep their current visibility.
-                    If optionen.Options.Contains(tabtext) Then
-                        If options.Contains(tabtext) Then
-                            lbl.Visible = True
-                            shownLabels.Add(lbl, col)
-                        Else
-                            lbl.Visible = False
-                        End If
-                    End If
-
-                    AddHandler lbl.Click, AddressOf LblTabs_Click
-
-                    AddHandler lbl.MouseMove, AddressOf Mdl_Handler.Control_MouseMove
-                    AddHandler lbl.MouseLeave, AddressOf Mdl_Handler.Control_MouseLeave
-
-                End If
-            Next
-
-            ' If the run page's label is hidden, the main tab control jumps to the column of the
-            ' first label shown.
-            If checkRunPage AndAlso shownLabels.Count > 0 Then
-                If Not shownLabels.Keys.Contains(runLabel) Then
-                    FrmHaupt.RegisterKarten.SelectedIndex = shownLabels.Values(0)
-                End If
-            End If
-        Catch ex As Exception
-            WriteError(ex.StackTrace, True, False)
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' ändert die Farbe der Schriften oben
-    ''' </summary>
-    Public Sub SetLabelColor(tc As TabControl, tlp As TableLayoutPanel)
-        Try
-            ' Nothing is recoloured while no page is selected (-1).
-            If tc.SelectedIndex > -1 AndAlso tlp IsNot Nothing Then
-                For col As Integer = 0 To tlp.ColumnCount - 1
-                    Dim lbl As Label = TryCast(tlp.GetControlFromPosition(col, 0), Label)
-
-                    ' White bold marks the selected column and dark grey regular marks the others,
-                    ' so column order must match page order.
-                    If col = tc.SelectedIndex Then
-                        lbl.ForeColor = Color.White
-                        lbl.Font = New Font(lbl.Font, FontStyle.Bold)
-                    Else
-                        lbl.ForeColor = Color.DarkGray
-                        lbl.Font = New Font(lbl.Font, FontStyle.Regular)
-                    End If
-
-                Next
-            End If
-        Catch ex As Exception
-            WriteError(ex.StackTrace, True, False)
-        End Try
-    End Sub
 
     Public Sub TabControl_DrawItem(sender As Object, e As DrawItemEventArgs)
         Try

@@ -8,7 +8,7 @@ Imports Engine_PCDLRN.License
 ''' sets fixed English messages and pulls localized texts from Lng. Last it sets the main form, the
 ''' images and the window position. Any exception is logged and the function returns Nothing.
 ''' </summary>
-Module mdllnformations
+Partial Module mdllnformations
 
     Public Function AllLicenseInformations(ByRef infos As MSGBoxComments_ApplicationInformations) As MSGBoxComments_ApplicationInformations
         Try

@@ -59,4 +59,69 @@ Public Module Mdl_Handler
 
 End Module
 
+Public Module Mdl_JsonHandling
+
+    ''' <summary>
+    ''' Returns a new T when the file is missing, empty or throws. Exceptions are logged with their
+    ''' stack trace only.
+    ''' </summary>
+    Public Function ReadJsonFile(Of T As New)(sFile As String) As T
+        Try
+            If File.Exists(sFile) Then
+                Using sr As StreamReader = New StreamReader(sFile)
+                    Dim data As Object = sr.ReadToEnd
+                    If data.ToString.Length = 0 Then Return New T
+                    Dim settings As New JsonSerializerSettings()
+                    ' Marking every deserialization error as handled lets parsing skip bad members
+                    ' instead of failing the whole read.
+                    AddHandler settings.Error, Sub(se As Object, ev As Serialization.ErrorEventArgs)
+                                                   ev.ErrorContext.Handled = True
+                                               End Sub
+                    Return JsonConvert.DeserializeObject(Of T)(data, settings)
+                End Using
+            End If
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
+        End Try
+        Return New T
+    End Function
+
+    ''' <summary>
+    ''' Writes indented JSON. An empty or Nothing path writes nothing, and append adds the text
+    ''' after the file's existing content.
+    ''' </summary>
+    Public Sub WriteJsonFile(Of T As New)(sFile As String, objToWrite As T, Optional append As Boolean = False)
+        Try
+            If Not String.IsNullOrEmpty(sFile) Then
+                Using sw As StreamWriter = New StreamWriter(sFile, append)
+                    sw.Write(JsonConvert.SerializeObject(objToWrite, Formatting.Indented))
+                End Using
+            End If
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
+
+    Public Sub ModifyJsonFile(sFile As String, pallet As Multi.ClsPallets)
+        Try
+            ' The file is only rewritten if it already exists.
+            If File.Exists(sFile) Then
+                ' Places not in use have their Result reset to NotDefined before saving, while
+                ' places in use keep their Result.
+                For Each p In pallet.Place
+                    p.Result = If(p.Use, p.Result, Multi.ClsPlace.EResult.NotDefined)
+                Next
+
+                Dim JRoot = New Root With {.MultiPallet = MultiPallet}
+                Using sw As StreamWriter = New StreamWriter(sFile)
+                    sw.Write(JsonConvert.SerializeObject(JRoot, Formatting.Indented))
+                End Using
+            End If
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
+
+End Module
+
 End Namespace

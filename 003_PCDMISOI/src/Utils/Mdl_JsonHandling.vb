@@ -49,7 +49,7 @@ Public Module Mdl_JsonHandling
             For Each itm As ClsPlace In pallet.Place
                 ' Places not in use lose their result, and this also changes the caller's pallet
                 ' objects.
-                itm.Result = If(itm.Use, itm.Result, ClsPlace.EResult.None)
+                itm.Result = If(itm.Use, itm.Result, ClsPlace.EResult.Undefined)
             Next
             Dim pn As PalletRun.Root = New PalletRun.Root With {.MultiPallet = MultiPallet}
 
