@@ -42,9 +42,9 @@ namespace PCDOIAddOn_AfterReceivedDataFromBarCodeReader
 
                 }
 
-                objScript.WindowState = 1;
+                NewLateBinding.LateSet(objScript, null, "WindowState", new object[] { 1 }, null, null);
                 Interaction.MsgBox("The AddOn you are using is empty", MsgBoxStyle.Information | MsgBoxStyle.SystemModal, new AssemblyInfo(System.Reflection.Assembly.GetExecutingAssembly()).ProductName);
-                objScript.WindowState = Window1Window_original_WindowState;
+                NewLateBinding.LateSet(objScript, null, "WindowState", new object[] { Window1Window_original_WindowState }, null, null);
 
             }
             catch (Exception ex)
