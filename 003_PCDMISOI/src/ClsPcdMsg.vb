@@ -23,5 +23,13 @@ Public Class ClsPcdMsg
     ''' Get the Native Collision Warning
     ''' </summary>
     Public Property MsgCollisChk As String
+    ''' <summary>
+    ''' Get the Native Probe Not Calibrated Message
+    ''' </summary>
+    Public Property MsgPrbNotCalibrated As String
+    ''' <summary>
+    ''' Get the Native Probe Not Calibrated Recently Message
+    ''' </summary>
+    Public Property MsgPrbNotCalibratedRecently As String
 
 End Class

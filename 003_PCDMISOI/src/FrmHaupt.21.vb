@@ -431,7 +431,7 @@ Partial Public Class FrmHaupt
                     PP_Fortschritt.Maximum = progMax
                     Me.BeginInvoke(Sub()
                                        Try
-                                           ProgressBarZeit.Value = progValue
+                                           PP_Fortschritt.Value = progValue
                                        Catch
                                        End Try
                                    End Sub)

@@ -198,8 +198,9 @@ Partial Public Class FrmHaupt
 
     ''' <summary>
     ''' This returns True also when no application is attached. False comes only from an exception.
+    ''' With saveRoutine the routine is saved under its own name before it is closed.
     ''' </summary>
-    Public Function CloseRoutine() As Boolean
+    Public Function CloseRoutine(Optional saveRoutine As Boolean = False) As Boolean
 
         Try
 
@@ -217,6 +218,9 @@ Partial Public Class FrmHaupt
                     If visible = False Then PCD.App.Minimize()
 
                     Dim strName As String = PCD.Part.Name
+                    If saveRoutine Then
+                        PCD.Part.SaveAs3(PCD.Part.FullName, PCD.Part.GetAvailableSchemasForSaveAs(True)(0), False)
+                    End If
                     PCD.Part.Close()
 
                     ' This polls at most 51 times with 100 ms pauses, about 5.1 s, until the

@@ -80,6 +80,13 @@ Partial Public Class FrmHaupt
                 ' "Barcode_Liste" on the pallet-run list grid.
                 TbStartCode.Visible = DgvRow(dgvMessauftragListenPalettenlauf, "Barcode_Liste") IsNot Nothing
 
+                ' A USB scanner types into the form; BarcodeScanned puts each scan into TbStartCode.
+                If scanner Is Nothing Then
+                    scanner = New UsbBarcodeScanner.BarcodeScanner(Me)
+                    AddHandler scanner.BarcodeScanned, AddressOf BarcodeScanned
+                End If
+                scanner.Start()
+
                 'MultiPallet
                 PalletRun.Mdl_MultiPalletHelper.PbEnabledState(TlpMultiPallet, PbLoadMultiPallet)
                 ' Pallets?.Count yields Nothing when the list is Nothing, and Nothing > 0 gives a
@@ -135,6 +142,7 @@ Partial Public Class FrmHaupt
             Else
                 TbStartCode.Visible = False
                 TlpMultiPallet.Visible = False
+                scanner?.Stop()
 
                 ' Cleanup runs only for a bound pallet grid; the label is reset to "...", and zero
                 ' columns and rows collapse the image grid before it is hidden.

@@ -406,6 +406,7 @@ Partial Module MdlDeclarations
         Public OriginAfterAbortPallet As Boolean 'Soll nach einem Abbruch, entweder vom Bediener oder von Maschine ausgelöst wurde, eine Origin gemacht werden oder nicht Bei True Origin nach Stop Pallet
         Public IgnorePcdMsg As IgnorePcdMsg_ 'Speichert welche MSG-Meldungen ausgelassen werden sollen
         Public UseOptions As String 'Legt fest, welche Einstellungen benutzt werden sollen
+        Public UpdateRootUrl As String 'Die Adresse der Seite, auf der nach einem neuen Setup gesucht wird
 
 
         Public MultiplePallet As Multiple_Pallet '* to calibrate different palettes into prg

@@ -1,6 +1,8 @@
 Imports LORROTIX
 
 Module MdlUpdater
+	Public Const UpdateRootUrlDefault As String = "https://downloads.example/PC-DMIS_Solution_Modules"
+
 	Public Sub ShowUpdateAvailable(
 	ByVal updater As LORROTIX.Updater,
 	ByVal lbUpdate As Label,
@@ -63,9 +65,9 @@ Module MdlUpdater
 		Try
 			'// Updater in Hintergrund-Thread ausfuehren
 			'//  - ConfigureAwait(False): Wir sind nicht sicher im UI-Thread, daher kein Kontextwechsel zurueck
-			Dim rootUrl = "https://downloads.example/PC-DMIS_Solution_Modules"
+			Dim rootUrl = APPSetting.UpdateRootUrl
 			Dim appName = "PC-DMIS_Operator_Interface"
-			Dim updateurl = String.Format("{0}/{1}", rootUrl, appName)
+			Dim updateurl = String.Format("{0}/{1}/", rootUrl, appName)
 			updater = New LORROTIX.Updater(updateurl)
 			Dim hasUpdate = Await Task.Run(Function() updater.CheckForUpdateAsync()).ConfigureAwait(False)
 			updater.UpdateAvailable = hasUpdate

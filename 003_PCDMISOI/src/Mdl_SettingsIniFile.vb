@@ -356,6 +356,7 @@ Module Mdl_SettingsIniFile
         ' UseOptions yields that full option list.
         Dim optionsList As ClsUse = New ClsUse
         .UseOptions = IniRead("AppSettings", "UseOptions", String.Join(",", optionsList.Options), inidatei)
+        .UpdateRootUrl = IniRead("AppSettings", "UpdateRootUrl", UpdateRootUrlDefault, inidatei)
 
         ' These keys live in their own MultiPallet section. The same names under AppSettings would
         ' not be found.
@@ -604,6 +605,7 @@ Module Mdl_SettingsIniFile
         IniWrite("AppSettings", "UseAddOns.UseAddOnAfterClosingOfPictureForm.ListOfUsedMethod", .UseAddOns.UseAddOnAfterClosingOfPictureForm.ListOfUsedMethod, inidatei)
 
         IniWrite("AppSettings", "UseOptions", .UseOptions, inidatei)
+        IniWrite("AppSettings", "UpdateRootUrl", .UpdateRootUrl, inidatei)
 
         IniWrite("MultiPallet", "InitialDir", .MultiplePallet.InitDir, inidatei)
         IniWrite("MultiPallet", "Enabled", .MultiplePallet.Enabled, inidatei)

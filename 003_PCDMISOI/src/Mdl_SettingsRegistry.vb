@@ -560,6 +560,7 @@ Module Mdl_SettingsRegistry
                 ' The default is the Options of a freshly built ClsUse joined with commas. It is
                 ' only written when no non-empty UseOptions value exists yet.
                 .UseOptions = RegKey("UseOptions", String.Join(",", useSettings.Options))
+                .UpdateRootUrl = RegKey("UpdateRootUrl", UpdateRootUrlDefault)
 
                 ' The multiple-pallet values use short generic names such as "Enabled" and
                 ' "InitialDir" inside the current section. Another setting that used those names
@@ -695,6 +696,7 @@ Module Mdl_SettingsRegistry
 
             ' UseOptions is written back as the same comma-joined text it was read as.
             SaveSetting(MainKey, CStr(SubKey), "UseOptions", CStr(APPSetting.UseOptions))
+            SaveSetting(MainKey, CStr(SubKey), "UpdateRootUrl", APPSetting.UpdateRootUrl)
 
             ' These names match the short names read in ReadSettingsFromRegistry, so the section
             ' passed here should be the one that method read from.
