@@ -701,7 +701,7 @@ Public Class FrmConfigurator
     Private Sub UpdateWriteAssignmentsUi(current As Integer, total As Integer)
         Text = baseTitle & " - " & Lng.PalettenlaufKonfigurieren(10) & $" ({current}/{total})"
         Me.Refresh()
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub RestoreConfiguratorTitle()
@@ -717,7 +717,7 @@ Public Class FrmConfigurator
     Private Function WaitForPartProgramReady(timeoutMs As Integer,
                                              Optional expectedRoutine As String = Nothing) As PCDLRN.PartProgram
         For elapsed As Integer = 0 To timeoutMs Step 50
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
 
             Dim activePartProgram As PCDLRN.PartProgram = Nothing
             Try
@@ -886,7 +886,7 @@ Public Class FrmConfigurator
             WriteLogFile($"PRC: BtSendAssignmentsToPrg_Click; Timeout while sending assignments. Routine='{routineFile}'",
                          "SendAssignmentsToPrg")
             MessageBox.Show(ex.Message,
-                            $"{Application.ProductName} {AppVersion}",
+                            $"{System.Windows.Forms.Application.ProductName} {AppVersion}",
                             MessageBoxButtons.OK,
                             MessageBoxIcon.Warning)
         Catch ex As Exception
@@ -998,7 +998,7 @@ Public Class FrmConfigurator
             WriteLogFile($"PRC: BtGetAssignmentsFromPrg_Click; Timeout while reading assignments. Routine='{routineFile}'",
                          "GetAssignmentsFromPrg")
             MessageBox.Show(ex.Message,
-                            $"{Application.ProductName} {AppVersion}",
+                            $"{System.Windows.Forms.Application.ProductName} {AppVersion}",
                             MessageBoxButtons.OK,
                             MessageBoxIcon.Warning)
         Catch ex As Exception

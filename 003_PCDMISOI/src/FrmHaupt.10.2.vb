@@ -396,8 +396,8 @@ Partial Public Class FrmHaupt
                 WriteForTestReleasedIni()
             End If
 
-            passendeSpaltenAnzahl = Math.Max(1, IniRead("Settings", "RowCount", 1, forTestReleasedListFile))
-            passendeZeilenAnzahl = Math.Max(1, IniRead("Settings", "ColumnCount", 1, forTestReleasedListFile))
+            passendeSpaltenAnzahl = Math.Max(1, CInt(IniRead("Settings", "RowCount", 1, forTestReleasedListFile)))
+            passendeZeilenAnzahl = Math.Max(1, CInt(IniRead("Settings", "ColumnCount", 1, forTestReleasedListFile)))
 
             testRichtungSpalte = "Plus"
 

@@ -321,7 +321,7 @@ Partial Public Class FrmHaupt
                                 ' is C triggers StartOffsetMissing and nothing starts.
                                 Dim offset = (From x As PalletRun.Cls_StartOffset In MultiPallet.DefinedOffset
                                               Where Not String.IsNullOrWhiteSpace(x.ID)).Select(Function(x) x.ID).ToArray()
-                                If MultiPallet.Pallets.Any(Function(y) Not offset.Contains(y.StartOffset)) Then
+                                If MultiPallet.Pallets.Any(Function(y) Not offset.Contains(y.StartOffset.ID)) Then
                                     StartOffsetMissing()
                                     Exit Sub
                                 End If

@@ -130,7 +130,7 @@ Partial Public Class FrmHaupt
                     MdlDeclarations.APPSetting.UsedCPU = "x64"
             End Select
             MdlDeclarations.MainKey = "PCDMIS-OI\"
-            MdlDeclarations.APPAdresse = Application.StartupPath & "\"
+            MdlDeclarations.APPAdresse = System.Windows.Forms.Application.StartupPath & "\"
             ' The old location under CommonApplicationData is recorded first so that
             ' MoveAllUserSettingsFolder can carry its contents over to the new folder returned by
             ' the engine.
@@ -140,7 +140,7 @@ Partial Public Class FrmHaupt
             ' If moving the settings folder fails, the form exits before any rights check or
             ' settings read.
             If Not MoveAllUserSettingsFolder() Then
-                Application.Exit()
+                System.Windows.Forms.Application.Exit()
                 Exit Sub
             End If
             MdlDeclarations.AppAsAdmin = mdlFunktionenBerechnungen.IsAdmin()
@@ -158,29 +158,29 @@ Partial Public Class FrmHaupt
                 ' active while StarteinstellungenHauptForm sets up the form.
                 RegisterKarten.SelectedIndex = -1
                 Mdl_Settings.EinstellungenLesen()
-                SaveSetting("PCDMIS-OI", "Startup", "Path", Application.StartupPath)
+                SaveSetting("PCDMIS-OI", "Startup", "Path", System.Windows.Forms.Application.StartupPath)
                 SaveSetting("PCDMIS-OI", "Startup", "Name", My.Application.Info.AssemblyName)
-                SaveSetting("PCDMIS-OI", "Startup", "WindowText", String.Format("{0} {1}", Application.ProductName, MdlDeclarations.AppVersion))
+                SaveSetting("PCDMIS-OI", "Startup", "WindowText", String.Format("{0} {1}", System.Windows.Forms.Application.ProductName, MdlDeclarations.AppVersion))
                 ' The Ready status is stored as the string "False" at this point.
                 SaveSetting("PCDMIS-OI", "Status", "Ready", CStr(False))
                 ' The product code must be set before StarteinstellungenHauptForm and the licence
                 ' check below use the License object.
                 MdlDeclarations.License.gintProductCode = 180464
                 StarteinstellungenHauptForm()
-                ' An invalid licence stops the process with End right after Application.Exit, so
+                ' An invalid licence stops the process with End right after System.Windows.Forms.Application.Exit, so
                 ' nothing after this line runs.
                 If Not CBool(mdlFunktionenBerechnungen.LicenseValid.Valid) Then
-                    Application.Exit()
+                    System.Windows.Forms.Application.Exit()
                     End
                 End If
             Else
-                Application.Exit()
+                System.Windows.Forms.Application.Exit()
                 End
             End If
             EinstellungenMenu.Enabled = MdlDeclarations.Freigabe
             mdlNotifyIcon.NotifyHandler(NotifyIcon1)
             If MdlDeclarations.APPSetting.IsBETAVersion Then
-                Dim iconPath As String = Path.Combine(Application.StartupPath, "OI_BETA.ico")
+                Dim iconPath As String = Path.Combine(System.Windows.Forms.Application.StartupPath, "OI_BETA.ico")
                 If File.Exists(iconPath) Then
                     Icon = New System.Drawing.Icon(iconPath)
                 End If
@@ -195,7 +195,7 @@ Partial Public Class FrmHaupt
             Me.DoubleBuffered = True
             ' FormIsLoaded is set only after the whole startup succeeded.
             FormIsLoaded = True
-            AddHandler Application.Idle, AddressOf Application_Idle
+            AddHandler System.Windows.Forms.Application.Idle, AddressOf Application_Idle
             ' Without Freigabe, the tooltip text gets a 🛇 prefix to mark the feature as locked.
             ' For example, entry 59 of Registerkarten becomes "🛇 " followed by that text.
             ToolTipFirst.SetToolTip(PbSaveMultiPallet, If(MdlDeclarations.Freigabe, MdlDeclarations.Lng.Registerkarten(59), String.Format("🛇 {0}", MdlDeclarations.Lng.Registerkarten(59))))
@@ -225,7 +225,7 @@ Partial Public Class FrmHaupt
             MdlDeclarations.SubKey = "\Settings\"
             MdlDeclarations.APPSetting.APPEinstellungenPfadWaehlbar = CBool(Mdl_SettingsRegistry.RegKey("APPEinstellungenPfadWaehlbar", CStr(True)))
             MdlDeclarations.APPSetting.FolderAlleEinstellungen = Mdl_SettingsRegistry.RegKey("FolderAlleEinstellungen", MdlDeclarations.APPSetting.FolderAlleUserEinstellungen)
-            MdlDeclarations.DefaultSettingsFile = Path.Combine(MdlDeclarations.APPSetting.FolderAlleUserEinstellungen, String.Format("{0}.ini", Application.ProductName))
+            MdlDeclarations.DefaultSettingsFile = Path.Combine(MdlDeclarations.APPSetting.FolderAlleUserEinstellungen, String.Format("{0}.ini", System.Windows.Forms.Application.ProductName))
             Dim folders As List(Of String)
             Dim rights As Engine.UserAccessRights
             Dim regKeys, permissions As List(Of String)
@@ -270,7 +270,7 @@ Partial Public Class FrmHaupt
                 MdlDeclarations.APPSetting.FolderAlleEinstellungen = MdlDeclarations.APPSetting.FolderAlleUserEinstellungen
                 SaveSetting(MdlDeclarations.MainKey, "\Settings\", "FolderAlleEinstellungen", MdlDeclarations.APPSetting.FolderAlleEinstellungen)
             End If
-            iniFile = Application.ProductName.ToString() & ".ini"
+            iniFile = System.Windows.Forms.Application.ProductName.ToString() & ".ini"
             With MdlDeclarations.APPSetting.UseAddOns.UseAddOnStartOfOperatorInterface
                 ' Where the add-on switches come from follows the same choice as the settings
                 ' path. With a selectable path they are read from the product's ini file in

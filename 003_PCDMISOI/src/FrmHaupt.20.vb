@@ -255,8 +255,8 @@ Partial Public Class FrmHaupt
             ' The grid size is taken from ForTestReleasedList.ini, falling back to the APPSetting
             ' counts and clamped to at least 1. For example, a stored RowCount of 0 is written as
             ' 1.
-            Dim rows As Integer = Math.Max(1, IniRead("Settings", "RowCount", APPSetting.ReihenRichtungAnzahlDerVersaetze, releaseIni))
-            Dim cols As Integer = Math.Max(1, IniRead("Settings", "ColumnCount", APPSetting.SpannplatzRichtungAnzahlDerVersaetze, releaseIni))
+            Dim rows As Integer = Math.Max(1, CInt(IniRead("Settings", "RowCount", APPSetting.ReihenRichtungAnzahlDerVersaetze, releaseIni)))
+            Dim cols As Integer = Math.Max(1, CInt(IniRead("Settings", "ColumnCount", APPSetting.SpannplatzRichtungAnzahlDerVersaetze, releaseIni)))
             IniWrite("ReleaseStatus settings", "RowCount", rows, valFile)
             IniWrite("ReleaseStatus settings", "ColumnCount", cols, valFile)
             ' Each place is written under its own key, such as Place3, next to the grid size.
@@ -284,8 +284,8 @@ Partial Public Class FrmHaupt
             If Not PalletReleaseStatus.HasAnySavedPlaceStatusInVal(valFile) Then
                 Return
             End If
-            Dim rows As Integer = Math.Max(1, IniRead("ReleaseStatus settings", "RowCount", APPSetting.ReihenRichtungAnzahlDerVersaetze, valFile))
-            Dim cols As Integer = Math.Max(1, IniRead("ReleaseStatus settings", "ColumnCount", APPSetting.SpannplatzRichtungAnzahlDerVersaetze, valFile))
+            Dim rows As Integer = Math.Max(1, CInt(IniRead("ReleaseStatus settings", "RowCount", APPSetting.ReihenRichtungAnzahlDerVersaetze, valFile)))
+            Dim cols As Integer = Math.Max(1, CInt(IniRead("ReleaseStatus settings", "ColumnCount", APPSetting.SpannplatzRichtungAnzahlDerVersaetze, valFile)))
             ' The places are numbered 1 to rows times columns. For example, 2 rows and 3 columns
             ' restore Place1 to Place6.
             Dim places As Integer = rows * cols

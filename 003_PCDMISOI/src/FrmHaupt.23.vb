@@ -705,11 +705,11 @@ Partial Public Class FrmHaupt
 
                 Select Case i
                     Case 0
-                        original = RegKey("GeladeneListe.Einzellauf")
+                        original = RegKey("GeladeneListe.Einzellauf", "")
                     Case 1
-                        original = RegKey("GeladeneListe.Mehrfachlauf.Liste")
+                        original = RegKey("GeladeneListe.Mehrfachlauf.Liste", "")
                     Case 2
-                        original = RegKey("GeladeneListe.Palettenlauf")
+                        original = RegKey("GeladeneListe.Palettenlauf", "")
 
                 End Select
             End If

@@ -127,7 +127,7 @@ Partial Public Class FrmHaupt
             Else
                 ' Command returns the command-line arguments; upper-casing them makes "alllists"
                 ' match as well.
-                Select Case Command.ToString.ToUpper
+                Select Case Interaction.Command.ToString.ToUpper
                     Case "ALLLISTS"
                     Case Else
 
@@ -161,7 +161,7 @@ Partial Public Class FrmHaupt
         Try
             ' Removed first so that the idle handler cannot run against objects being cleared
             ' below.
-            RemoveHandler Application.Idle, AddressOf Application_Idle
+            RemoveHandler System.Windows.Forms.Application.Idle, AddressOf Application_Idle
             If NotifyIcon1 IsNot Nothing Then
                 With NotifyIcon1
                     ' The icon is cleared before Dispose and messages are pumped, so the tray icon
@@ -169,7 +169,7 @@ Partial Public Class FrmHaupt
                     .Icon = Nothing
                     .Dispose()
                     NotifyIcon1 = Nothing
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                 End With
             End If
             LicenseValid = Nothing
@@ -225,7 +225,7 @@ Partial Public Class FrmHaupt
                 End Try
             End If
 
-            ' A close requested through Application.Exit skips APPSchliessen, so lists and
+            ' A close requested through System.Windows.Forms.Application.Exit skips APPSchliessen, so lists and
             ' settings are not saved in that case. Every other close reason saves them.
             If e.CloseReason <> CloseReason.ApplicationExitCall Then
                 APPSchliessen()

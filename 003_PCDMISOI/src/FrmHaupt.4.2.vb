@@ -26,7 +26,7 @@ Partial Public Class FrmHaupt
                     filename = "ReadMe.txt"
             End Select
 
-            filepath = Path.Combine(Application.StartupPath, ".Docs", filename)
+            filepath = Path.Combine(System.Windows.Forms.Application.StartupPath, ".Docs", filename)
             'Disable menu item if missing
             MnuChanges.Enabled = File.Exists(filepath)
         Catch ex As Exception
@@ -98,7 +98,7 @@ Partial Public Class FrmHaupt
                     filename = "ReadMe.txt"
             End Select
 
-            filepath = Path.Combine(Application.StartupPath, ".Docs", filename)
+            filepath = Path.Combine(System.Windows.Forms.Application.StartupPath, ".Docs", filename)
             If File.Exists(filepath) Then
                 ' Dispose only releases the process handle. The opened document stays open.
                 Process.Start(filepath).Dispose()

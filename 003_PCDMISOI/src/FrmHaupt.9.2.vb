@@ -751,4 +751,15 @@ Partial Public Class FrmHaupt
 
 #End Region
 
+    ''' <summary>
+    ''' Keeps the tab labels above the tab control coloured for the selected tab.
+    ''' </summary>
+    Private Sub RegisterMenu_SelectedIndexChanged(sender As Object, e As EventArgs)
+        Try
+            mdlTabControl.SetLabelColor(RegisterKarten, RegisterKarten.Parent)
+        Catch ex As Exception
+            WriteError(ex.Message, False, False)
+        End Try
+    End Sub
+
 End Class

@@ -308,11 +308,11 @@ Partial Public Class FrmHaupt
                                 End Select
                             Case False
                                 Select Case APPSetting.Result
-                                    Case PalettenEinstellung.Status.Gut
+                                    Case EnumResult.Good
                                         relPath += "green.png"
-                                    Case PalettenEinstellung.Status.Warnung
+                                    Case EnumResult.Critical
                                         relPath += "yellow.png"
-                                    Case PalettenEinstellung.Status.Schlecht
+                                    Case EnumResult.OOT
                                         relPath += "red.png"
                                 End Select
                         End Select
@@ -335,7 +335,7 @@ Partial Public Class FrmHaupt
 
                     ProgrammVerzeichnis = ""
                     AktuelleWerteUebernahme()
-                    mdlRegAustausch.LokaleVariableSpeichern()
+                    Mdl_SettingsRegistry.LokaleVariableSpeichern()
                 End If
                 ValueSetzen(PP_Fortschritt, 0)
                 If DebugMode Then Mdl_ErrorLog.WriteLogFile($"PRC: {method}; Pallet Places = {If(PalletPlaces IsNot Nothing, String.Join("; ", PalletPlaces), "Nothing")}", NameOf(TimerProzesseGeschlossenPalettenlauf_Tick))

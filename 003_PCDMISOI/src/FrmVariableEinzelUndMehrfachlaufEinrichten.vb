@@ -1028,4 +1028,33 @@ Partial Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
 
 #End Region
 
+#Region "Letzte Eingaben"
+    ''' <summary>
+    ''' Writes the entries of both grids into valFile in the layout ValDateiLesen reads back: one
+    ''' clamping place, each area as 1 (checked) or 0, and each variable value under Value{n}_0.
+    ''' Only the rows of declared areas and variables count, not the empty placeholder row.
+    ''' </summary>
+    Private Sub LetzteEingabenSpeichern(valFile As String)
+        Try
+            Dim areaCount As Integer = Math.Min(If(PalettenDeklarierteBereiche Is Nothing, 0, PalettenDeklarierteBereiche.Length), grt_MessauftragBereiche.RowCount)
+            Dim valueCount As Integer = Math.Min(If(PalettenDeklarierteVariablen Is Nothing, 0, PalettenDeklarierteVariablen.Length), grt_MessauftragVariablen.RowCount)
+
+            IniWrite("File settings", "Number of clamping places", "1", valFile)
+            IniWrite("File settings", "Number of areas", CStr(areaCount), valFile)
+            IniWrite("File settings", "Number of values", CStr(valueCount), valFile)
+
+            For i As Integer = 0 To areaCount - 1
+                Dim chk As Boolean = CBool(If(grt_MessauftragBereiche.Rows(i).Cells("BereicheWahl").Value, False))
+                IniWrite("Areas settings", "Area" & i, If(chk, "1", "0"), valFile)
+            Next
+
+            For i As Integer = 0 To valueCount - 1
+                IniWrite("Values settings", "Value" & i & "_0", CStr(grt_MessauftragVariablen.Rows(i).Cells("VariablenWerte").Value), valFile)
+            Next
+        Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
+#End Region
+
 End Class

@@ -1785,11 +1785,11 @@ Public Class FrmVariablePalettenlaufEinrichten
                     tlpRowCol = New Utils.TlpHelper With {.Row = New List(Of Utils.TlpCells), .Col = New List(Of Utils.TlpCells)}
 
                     For pos As Integer = 0 To .ColumnCount - 1
-                        tlpRowCol.Col.Add(New Utils.TlpCells With {.Index = pos, .Original = CInt(.ColumnStyles(pos).Width), .Show = (CInt(.ColumnStyles(pos).Width) > 0)})
+                        tlpRowCol.Col.Add(New Utils.TlpCells With {.Index = pos, .Original = CInt(TlpPaletEinrichten.ColumnStyles(pos).Width), .Show = (CInt(TlpPaletEinrichten.ColumnStyles(pos).Width) > 0)})
                     Next
 
                     For pos As Integer = 0 To .RowCount - 1
-                        tlpRowCol.Row.Add(New Utils.TlpCells With {.Index = pos, .Original = CInt(.RowStyles(pos).Height), .Show = (CInt(.RowStyles(pos).Height) > 0)})
+                        tlpRowCol.Row.Add(New Utils.TlpCells With {.Index = pos, .Original = CInt(TlpPaletEinrichten.RowStyles(pos).Height), .Show = (CInt(TlpPaletEinrichten.RowStyles(pos).Height) > 0)})
                     Next
 
                 End If
@@ -1836,5 +1836,71 @@ Public Class FrmVariablePalettenlaufEinrichten
         Me.Close()
     End Sub
 
+
+    ''' <summary>
+    ''' Writes both grids into the routine's .val file, or with asDefault into the .default file
+    ''' beside it, in the layout ValDateiLesen reads back: one clamping place per value column,
+    ''' each area as 1 (checked) or 0, and the value of variable n at place p under Value{n}_{p}.
+    ''' </summary>
+    Private Sub LetzteEingabenSpeichern(valFile As String, asDefault As Boolean)
+        Try
+            Dim target As String = If(asDefault, ValDefault, valFile)
+            If String.IsNullOrEmpty(target) Then Exit Sub
+
+            Dim placeCount As Integer = Math.Max(dgvVariablePalettenlaufEinrichten.ColumnCount - 1, 0)
+            Dim areaCount As Integer = Math.Min(If(PalettenDeklarierteBereiche Is Nothing, 0, PalettenDeklarierteBereiche.Length), dgvMessauftragPalettenlaufBereiche.RowCount)
+            Dim valueCount As Integer = Math.Min(If(PalettenDeklarierteVariablen Is Nothing, 0, PalettenDeklarierteVariablen.Length), dgvVariablePalettenlaufEinrichten.RowCount)
+
+            IniWrite("File settings", "Number of clamping places", CStr(placeCount), target)
+            IniWrite("File settings", "Number of areas", CStr(areaCount), target)
+            IniWrite("File settings", "Number of values", CStr(valueCount), target)
+
+            For i As Integer = 0 To areaCount - 1
+                Dim chk As Boolean = CBool(If(dgvMessauftragPalettenlaufBereiche.Rows(i).Cells("BereicheWahl").Value, False))
+                IniWrite("Areas settings", "Area" & i, If(chk, "1", "0"), target)
+            Next
+
+            For i As Integer = 0 To valueCount - 1
+                For place As Integer = 0 To placeCount - 1
+                    IniWrite("Values settings", "Value" & i & "_" & place, CStr(dgvVariablePalettenlaufEinrichten.Rows(i).Cells("VariablenWerte" & (place + 1)).Value), target)
+                Next
+            Next
+        Catch ex As Exception
+            Mdl_ErrorLog.WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Stores the shown entries as the last used ones in LastUsedValues.dat, keyed by the shown
+    ''' text of each variable and area, which EintraegeDarstellen proposes again. A variable takes
+    ''' the value of the first visible place. With asDefault the grid counts as showing the
+    ''' defaults, so a rebuild does not put last used values over them.
+    ''' </summary>
+    Private Sub SaveLastUsedValues(asDefault As Boolean)
+        Try
+            Dim lastUsedFile As String = APPSetting.FolderAlleUserEinstellungen & "LastUsedValues.dat"
+            Dim col As Integer = If(FirstVisibleColumn > 0, FirstVisibleColumn, 1)
+
+            With dgvVariablePalettenlaufEinrichten
+                Dim valueCount As Integer = Math.Min(If(PalettenDeklarierteVariablen Is Nothing, 0, PalettenDeklarierteVariablen.Length), .RowCount)
+                If col < .ColumnCount Then
+                    For i As Integer = 0 To valueCount - 1
+                        IniWrite("Values", CStr(.Rows(i).Cells("Variablen").Value), CStr(.Rows(i).Cells(col).Value), lastUsedFile)
+                    Next
+                End If
+            End With
+
+            With dgvMessauftragPalettenlaufBereiche
+                Dim areaCount As Integer = Math.Min(If(PalettenDeklarierteBereiche Is Nothing, 0, PalettenDeklarierteBereiche.Length), .RowCount)
+                For i As Integer = 0 To areaCount - 1
+                    IniWrite("Areas", CStr(.Rows(i).Cells("Bereiche").Value), CStr(.Rows(i).Cells("BereicheWahl").Value), lastUsedFile)
+                Next
+            End With
+
+            CanLoadDefault = asDefault
+        Catch ex As Exception
+            Mdl_ErrorLog.WriteError(ex.StackTrace, True, False)
+        End Try
+    End Sub
 
 End Class

@@ -482,6 +482,15 @@ Partial Module MdlDeclarations
     End Enum
 
     ''' <summary>
+    ''' Positions of the process-list texts in Lng.KommentareFuerMSGBOX.
+    ''' </summary>
+    Public Enum ETextlanguageMessageBox As Integer
+        Anzeige_Der_Prozesse = 122
+        Liste_Der_Prozesse_1 = 123
+        Liste_Der_Prozesse_2 = 124
+    End Enum
+
+    ''' <summary>
     ''' Single and pallet runs need only one string, while multi runs keep two values, the list and
     ''' the measurement job, in a nested Liste_.
     ''' </summary>

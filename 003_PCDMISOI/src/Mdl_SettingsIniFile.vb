@@ -669,6 +669,9 @@ Module Mdl_SettingsIniFile
 
       End With
 
+      ' The per-user PCDOI.ini holds the settings password, which OiIniLesen reads back.
+      OiIniSchreiben()
+
     Catch ex As UnauthorizedAccessException
       WriteError(ex.Message, True, True)
     Catch ex As Exception

@@ -427,11 +427,11 @@ Partial Module mdlMehrfacherLauf
                                 End Select
                             Else
                                 Select Case APPSetting.Result
-                                    Case mResult.IO
+                                    Case EnumResult.Good
                                         .Rows(AktuellerLauf - 1).DefaultCellStyle.BackColor = APPSetting.FarbeGemessen_IO 'Farbe Teil gemessen IO
-                                    Case mResult.IO_NIO
+                                    Case EnumResult.Critical
                                         .Rows(AktuellerLauf - 1).DefaultCellStyle.BackColor = APPSetting.FarbeGemessen_Crit
-                                    Case mResult.NIO
+                                    Case EnumResult.OOT
                                         .Rows(AktuellerLauf - 1).DefaultCellStyle.BackColor = APPSetting.FarbeGemessen_NIO 'Farbe Teil gemessen NIO
                                 End Select
                             End If

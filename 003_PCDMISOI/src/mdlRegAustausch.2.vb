@@ -277,9 +277,9 @@ Partial Module mdlRegAustausch
             PfadBildEinzelllauf = IniRead("AppSettings", "PfadBildEinzelllauf", APPSetting.FolderAlleUserEinstellungen, APPSetting.FolderAlleEinstellungen & NameInidatei)
 
             With BarcodeSplitParameter
-                ' Without the key, MusterType is MusterTypes.kein, the TrennString is "-", and the
+                ' Without the key, MusterType is MusterTypes.NachTrennzeichen, the TrennString is "-", and the
                 ' count is 0, so all split arrays stay empty.
-                .MusterType = IniRead("AppSettings", "BarcodeSplitParameter.MusterType", MusterTypes.kein, APPSetting.FolderAlleEinstellungen & NameInidatei)
+                .MusterType = IniRead("AppSettings", "BarcodeSplitParameter.MusterType", MusterTypes.NachTrennzeichen, APPSetting.FolderAlleEinstellungen & NameInidatei)
                 .TrennString = IniRead("AppSettings", "BarcodeSplitParameter.TrennString", "-", APPSetting.FolderAlleEinstellungen & NameInidatei)
                 .VariablenAnzahl = IniRead("AppSettings", "BarcodeSplitParameter.VariablenAnzahl", 0, APPSetting.FolderAlleEinstellungen & NameInidatei)
 

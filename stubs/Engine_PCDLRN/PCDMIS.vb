@@ -123,7 +123,8 @@ Namespace Engine_PCDLRN
         ''' <summary>A named field of a host stand-in command (its field table is not public).</summary>
         Private Shared Function FieldText(cmd As PCDLRN.Command, name As String) As String
             Dim getter = GetType(PCDLRN.Command).GetMethod("Field", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, {GetType(String)}, Nothing)
-            Return If(CStr(getter?.Invoke(cmd, {name})), "")
+            If getter Is Nothing Then Throw New MissingMethodException("PCDLRN.Command", "Field")
+            Return If(CStr(getter.Invoke(cmd, {name})), "")
         End Function
 
     End Class

@@ -111,6 +111,20 @@ Public Class Alignment
     ''' </summary>
     ''' <value>Integer</value>
     Public Property MeasureAll As Integer
+
+    ''' <summary>
+    ''' Get/Set where the recalled alignment comes from (toggle of INTERNAL_EXTERNAL)
+    ''' </summary>
+    ''' <value>AlignmentOrigin</value>
+    Public Property Origin As AlignmentOrigin
+
+    ''' <summary>
+    ''' Origin of a recalled alignment
+    ''' </summary>
+    Public Enum AlignmentOrigin
+        INTERNAL = 1
+        EXTERNAL = 2
+    End Enum
     ''' <summary>
     ''' Collects all variable as one string
     ''' </summary>
