@@ -143,7 +143,7 @@ Partial Public Class FrmHaupt
     ''' overwrite it. Position and size are saved only while the stored state is 0, which is
     ''' FormWindowState.Normal, so a minimised or maximised window keeps the last normal bounds.
     ''' </summary>
-    Private Sub Frm_Haupt_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
+    Private Sub Frm_Haupt_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged, Me.Move
         Try
             If APPSetting.APP_Open Then
                 If Not APPSetting.ProbeDialogExists Then
@@ -401,7 +401,7 @@ Partial Public Class FrmHaupt
     ''' <summary>
     ''' The button background image follows its Enabled state.
     ''' </summary>
-    Private Sub BtLoadRoutine_EnabledChanged(sender As Object, e As EventArgs) Handles BtLoadRoutine.EnabledChanged
+    Private Sub BtLoadRoutine_EnabledChanged(sender As Object, e As EventArgs) Handles BtLoadRoutine.EnabledChanged, but_PPHinzu.EnabledChanged
         Dim UpDown As Button = DirectCast(sender, Button)
         ButtonBackGroundImage(UpDown)
     End Sub

@@ -202,7 +202,7 @@ Partial Public Class FrmHaupt
     ''' program open starts another background attempt. IsBackground keeps this thread from holding
     ''' the process open on exit.
     ''' </summary>
-    Private Sub PCD_Events_OnOpenPartProgram(PartProg As PartProgram)
+    Private Sub PCD_Events_OnOpenPartProgram(PartProg As PartProgram) Handles PCD_Events.OnOpenPartProgram
         Try
             If PcdMsg Is Nothing Then
                 Dim thGetPcdMsg As New Threading.Thread(AddressOf GetPcdMsg) With {
@@ -256,7 +256,7 @@ Partial Public Class FrmHaupt
     ''' execution window, and collects the handles of its child controls into ExecWinAPI for the
     ''' polling timers. Any dialog opened after the start event gets focus.
     ''' </summary>
-    Private Sub PCD_Events_OnOpenRemotePanelDialog(PartProg As PartProgram, DialogId As Integer, hWnd As Integer, Message As String, BtnId1 As Integer, BtnId2 As Integer, BtnId3 As Integer, BtnId4 As Integer, DefaultBtn As Integer)
+    Private Sub PCD_Events_OnOpenRemotePanelDialog(PartProg As PartProgram, DialogId As Integer, hWnd As Integer, Message As String, BtnId1 As Integer, BtnId2 As Integer, BtnId3 As Integer, BtnId4 As Integer, DefaultBtn As Integer) Handles PCD_Events.OnOpenRemotePanelDialog
         Try
             If IsAfterOnStartEvent Then
                 If DialogId = IDD_EXECUTE_OPTIONS Then
@@ -280,7 +280,7 @@ Partial Public Class FrmHaupt
     ''' Handles the five-button form of the dialog event. ExecWinAPI is built only if the first
     ''' event has not already done so.
     ''' </summary>
-    Private Sub PCD_Events_OnOpenRemotePanelDialog2(PartProg As PartProgram, DialogId As Integer, hWnd As Integer, Message As String, BtnId1 As Integer, BtnId2 As Integer, BtnId3 As Integer, BtnId4 As Integer, BtnId5 As Integer, DefaultBtn As Integer)
+    Private Sub PCD_Events_OnOpenRemotePanelDialog2(PartProg As PartProgram, DialogId As Integer, hWnd As Integer, Message As String, BtnId1 As Integer, BtnId2 As Integer, BtnId3 As Integer, BtnId4 As Integer, BtnId5 As Integer, DefaultBtn As Integer) Handles PCD_Events.OnOpenRemotePanelDialog2
         Try
             If IsAfterOnStartEvent Then
                 If DialogId = IDD_EXECUTE_OPTIONS Then

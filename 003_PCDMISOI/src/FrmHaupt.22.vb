@@ -23,7 +23,7 @@ Partial Public Class FrmHaupt
     ''' ObjektTimerMsgBoxUpdate. Both branches do the same thing, so the result is the same from any
     ''' thread.
     ''' </summary>
-    Private Sub Pcd_EventsMaschine_ErrorMsg(ByVal Msg As String, ByVal ErrorType As Integer)
+    Private Sub Pcd_EventsMaschine_ErrorMsg(ByVal Msg As String, ByVal ErrorType As Integer) Handles Pcd_EventsMaschine.ErrorMsg
 
         Try
 
@@ -60,7 +60,7 @@ Partial Public Class FrmHaupt
     ''' remote-panel buttons. Invoke also works when already on the UI thread, so no InvokeRequired
     ''' check is needed here.
     ''' </summary>
-    Private Sub PCD_Events_OnCommentInputDialogClose(ByVal CommentInputDialog As PCDLRN.CommentInputDialog, ByVal PushedBtnID As Integer)
+    Private Sub PCD_Events_OnCommentInputDialogClose(ByVal CommentInputDialog As PCDLRN.CommentInputDialog, ByVal PushedBtnID As Integer) Handles PCD_Events.OnCommentInputDialogClose
 
         Try
 
@@ -82,7 +82,7 @@ Partial Public Class FrmHaupt
 
     End Sub
 
-    Private Sub PCD_Events_OnCloseExecutionDialog(ByVal ExecutionWindow As PCDLRN.ExecutionWindow)
+    Private Sub PCD_Events_OnCloseExecutionDialog(ByVal ExecutionWindow As PCDLRN.ExecutionWindow) Handles PCD_Events.OnCloseExecutionDialog
 
         ' A negative value marks the execution dialog handle as no longer valid before any cleanup
         ' runs, so other code stops using the old handle even if the cleanup throws.
@@ -117,7 +117,7 @@ Partial Public Class FrmHaupt
     ''' the UI thread, then clears the message fields and re-enables the controls. Any termination
     ''' type other than 1 or 2 leaves PartTerminationType at -1 and starts no timer.
     ''' </summary>
-    Private Sub PCD_Events_OnEndExecution(ByVal PartProg As PCDLRN.PartProgram, ByVal TerminationType As Integer)
+    Private Sub PCD_Events_OnEndExecution(ByVal PartProg As PCDLRN.PartProgram, ByVal TerminationType As Integer) Handles PCD_Events.OnEndExecution
 
         ' Always True, so comparing InvokeRequired with it is the same as testing InvokeRequired
         ' directly.
@@ -250,7 +250,7 @@ Partial Public Class FrmHaupt
     ''' Both about-to-execute variants forward to ObjectAboutToExecute. The Arm argument of the
     ''' second one is ignored, so multi-arm events are handled the same way.
     ''' </summary>
-    Private Sub PCD_Events_OnObjectAboutToExecute(ByVal PartProg As PCDLRN.PartProgram, ByVal Cmmd As PCDLRN.Command)
+    Private Sub PCD_Events_OnObjectAboutToExecute(ByVal PartProg As PCDLRN.PartProgram, ByVal Cmmd As PCDLRN.Command) Handles PCD_Events.OnObjectAboutToExecute
 
         Try
 
@@ -263,7 +263,7 @@ Partial Public Class FrmHaupt
 
     End Sub
 
-    Private Sub PCD_Events_OnObjectAboutToExecute2(ByVal PartProg As PCDLRN.PartProgram, ByVal Cmmd As PCDLRN.Command, ByVal Arm As Integer)
+    Private Sub PCD_Events_OnObjectAboutToExecute2(ByVal PartProg As PCDLRN.PartProgram, ByVal Cmmd As PCDLRN.Command, ByVal Arm As Integer) Handles PCD_Events.OnObjectAboutToExecute2
 
         Try
 
@@ -281,7 +281,7 @@ Partial Public Class FrmHaupt
     ''' Restores the visibility of the measuring software's application window from the
     ''' PCDMIS_Unsichtbar setting. Any exception is swallowed without logging.
     ''' </summary>
-    Private Sub PCD_Events_OnCloseRemotePanelDialog(ByVal PartProg As PCDLRN.PartProgram, ByVal DialogId As Integer, ByVal hClosedWnd As Integer, ByVal Message As String, ByVal PushedBtnID As Integer)
+    Private Sub PCD_Events_OnCloseRemotePanelDialog(ByVal PartProg As PCDLRN.PartProgram, ByVal DialogId As Integer, ByVal hClosedWnd As Integer, ByVal Message As String, ByVal PushedBtnID As Integer) Handles PCD_Events.OnCloseRemotePanelDialog
 
         Try
 
@@ -321,7 +321,7 @@ Partial Public Class FrmHaupt
     ''' Moves every ready dialog of the measuring software to a point derived from the app window
     ''' settings and makes it topmost. Dialogs with a zero handle are left alone.
     ''' </summary>
-    Private Sub PCD_Events_OnDialogOpen(ByVal Dialog As PCDLRN.DmisDialog)
+    Private Sub PCD_Events_OnDialogOpen(ByVal Dialog As PCDLRN.DmisDialog) Handles PCD_Events.OnDialogOpen
 
         Dim SWP_NOSIZE As UInteger = &H1
         Dim SWP_SHOWWINDOW As UInteger = &H40
@@ -375,7 +375,7 @@ Partial Public Class FrmHaupt
     ''' Rates each executed dimension against the warn limit and writes the part result into
     ''' APPSetting.Result. Nothing happens when no warn limit is configured.
     ''' </summary>
-    Private Sub PCD_Events_OnObjectExecuted(ByVal PartProg As PCDLRN.PartProgram, ByVal Cmmd As PCDLRN.Command)
+    Private Sub PCD_Events_OnObjectExecuted(ByVal PartProg As PCDLRN.PartProgram, ByVal Cmmd As PCDLRN.Command) Handles PCD_Events.OnObjectExecuted
 
         Dim ProcName As String = New StackTrace().GetFrame(0).GetMethod().Name
 

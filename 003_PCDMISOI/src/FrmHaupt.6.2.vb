@@ -600,6 +600,13 @@ Partial Public Class FrmHaupt
 
 #Region "Change Form to Controls"
 
+    ''' <summary>
+    ''' Creates one picture box of a pallet, 100 x 100 pixels, its image zoomed.
+    ''' </summary>
+    Private Function CreatePB(ByVal name As String) As PictureBox
+        Return New PictureBox With {.Name = name, .Size = New Size(100, 100), .SizeMode = PictureBoxSizeMode.Zoom, .BorderStyle = BorderStyle.FixedSingle}
+    End Function
+
     Private Sub GeneratePalett(ByVal PalettAnzahl As Integer, ByVal TabPage As TabPage)
         Try
 

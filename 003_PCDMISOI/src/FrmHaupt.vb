@@ -49,6 +49,7 @@ Partial Public Class FrmHaupt
     ''' independent of the list above unless code assigns the same instance to both.
     ''' </summary>
     Dim DimenCmds As List(Of ClassDimension)
+    Dim DimenParam As Engine_PCDLRN.PCDMIS
     Dim AddOnIsRunning As Boolean
     Dim PalletComplited As Boolean
     Dim FormIsLoaded As Boolean
