@@ -167,7 +167,7 @@ Partial Public Class FrmHaupt
                 ' check below use the License object.
                 MdlDeclarations.License.gintProductCode = 180464
                 StarteinstellungenHauptForm()
-                ' An invalid licence stops the process with End right after System.Windows.Forms.Application.Exit, so
+                ' An invalid licence stops the process with End right after Application.Exit, so
                 ' nothing after this line runs.
                 If Not CBool(mdlFunktionenBerechnungen.LicenseValid.Valid) Then
                     System.Windows.Forms.Application.Exit()

@@ -225,7 +225,7 @@ Partial Public Class FrmHaupt
                 End Try
             End If
 
-            ' A close requested through System.Windows.Forms.Application.Exit skips APPSchliessen, so lists and
+            ' A close requested through Application.Exit skips APPSchliessen, so lists and
             ' settings are not saved in that case. Every other close reason saves them.
             If e.CloseReason <> CloseReason.ApplicationExitCall Then
                 APPSchliessen()
