@@ -26,11 +26,7 @@ Partial Public Class FrmHaupt
 
             ' A start command named in CmdsList.set puts its list in place of the saved one before
             ' the grids are filled.
-            If StartargumentListeEinsetzen() Then
-                GestartetMitCommandZeile = True
-                StartanzeigeZeit = StartanzeigeZeitMitArgument
-                TimerOIMitArgumentGestartet.Start()
-            End If
+            StartargumentListeEinsetzen(Command().ToString)
 
             ' The saved lists go into their grids. The filter is empty at start, so every row is
             ' shown.
@@ -58,10 +54,6 @@ Partial Public Class FrmHaupt
             End Select
             mdlTabControl.SetLabelColor(RegisterKarten, TlpHome)
 
-            ' The start timer shows the window after Load; a start with an argument uses its own
-            ' display time.
-            TimerStarttimer.Interval = StartanzeigeZeit
-
             ' Every start begins locked; the menus follow Freigabe.
             AlteFreigabe = Freigabe
             FreigabeAnwenden()
@@ -73,6 +65,11 @@ Partial Public Class FrmHaupt
             License.EKLizenzGueltig = ErKoLicenseValid(APPSetting.FolderForErgebnisKonverterInfos)
 
             SchowTitle()
+
+            ' The start timer shows the window once Load has returned; a start with an argument uses
+            ' its own display time. It is started last, after the licence answer is stored.
+            TimerStarttimer.Interval = StartanzeigeZeit
+            TimerStarttimer.Start()
 
             If DebugMode Then WriteLogFile(String.Format("PRC: {0}; StarteinstellungenHauptForm = done", PRC), "StarteinstellungenHauptForm")
         Catch ex As Exception
@@ -87,15 +84,17 @@ Partial Public Class FrmHaupt
     ''' first matching line, the list file (.SIN single run, .SIM list of lists, .SIP pallet run)
     ''' replaces the saved list of its kind, and its tab becomes the run type. Unless the command
     ''' is ALLLISTS, the saved list is kept first as ".copy", which APPSchliessen puts back at the
-    ''' end. Returns True only when a list was put in place.
+    ''' end. When a list was put in place, the start counts as started from the command line:
+    ''' GestartetMitCommandZeile is set and TimerOIMitArgumentGestartet watches for QuitOI.dat.
+    ''' Returns True only then.
     ''' </summary>
-    Private Function StartargumentListeEinsetzen() As Boolean
+    Public Function StartargumentListeEinsetzen(befehl As String) As Boolean
         Dim PRC As String = New StackTrace().GetFrame(0).GetMethod().Name
         Try
             Dim cmdsFile As String = Path.Combine(APPSetting.FolderAlleUserEinstellungen, "CmdsList.set")
-            If Command().ToString.Trim = "" OrElse Not File.Exists(cmdsFile) Then Return False
+            If String.IsNullOrEmpty(befehl) OrElse befehl.Trim = "" OrElse Not File.Exists(cmdsFile) Then Return False
 
-            Dim argumente As List(Of String) = Command().ToString.Split(New Char() {"|"c}).Select(Function(a) a.Trim.Replace("/", "").ToUpper).ToList
+            Dim argumente As List(Of String) = befehl.Split(New Char() {"|"c}).Select(Function(a) a.Trim.Replace("/", "").ToUpper).ToList
 
             For Each zeile As String In GetFileContent(PRC, cmdsFile, Nothing)
                 Dim teile() As String = zeile.Split(";"c)
@@ -129,10 +128,14 @@ Partial Public Class FrmHaupt
                 Dim iniFile As String = Path.Combine(APPSetting.FolderAlleUserEinstellungen, iniName)
                 Dim copyFile As String = Path.ChangeExtension(iniFile, ".copy")
                 ' An existing ".copy" still holds the saved list of an earlier start and is kept.
-                If Not Command().ToString.ToUpper.Equals("ALLLISTS") AndAlso File.Exists(iniFile) AndAlso Not File.Exists(copyFile) Then
+                If Not befehl.Trim.ToUpper.Equals("ALLLISTS") AndAlso File.Exists(iniFile) AndAlso Not File.Exists(copyFile) Then
                     File.Copy(iniFile, copyFile)
                 End If
                 File.Copy(liste, iniFile, True)
+
+                GestartetMitCommandZeile = True
+                StartanzeigeZeit = StartanzeigeZeitMitArgument
+                TimerOIMitArgumentGestartet.Start()
 
                 If DebugMode Then WriteLogFile(String.Format("PRC: {0}; Start argument {1} = {2}", PRC, teile(0), liste), "StartargumentListeEinsetzen")
                 Return True

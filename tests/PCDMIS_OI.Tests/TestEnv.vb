@@ -1,0 +1,52 @@
+Imports PCDMIS_OI
+
+' The program keeps its state in modules and in the default instance of its main window, so the
+' tests run one after the other.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the program has set up when its start has passed the licence check: a settings folder,
+''' the language, the main window created (its Load, which holds the licence check, never runs).
+''' </summary>
+Public Module TestEnv
+
+    ''' <summary>A new empty settings folder, ending with a separator, set as the program's settings folders.</summary>
+    Public Function NewSettingsFolder() As String
+        Dim folder = Path.Combine(Path.GetTempPath(), "oi-test-" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(Path.Combine(folder, "Files", "PalletPictures"))
+        APPSetting.FolderAlleUserEinstellungen = folder
+        APPSetting.FolderAlleEinstellungen = folder
+        Return folder
+    End Function
+
+    ''' <summary>The program's main window as the modules reach it (its default instance), with the English texts loaded.</summary>
+    Public Function MainForm() As FrmHaupt
+        If Lng.Menu Is Nothing OrElse Lng.Menu.Length < 2 Then mdlSprache.LoadLanguage("English")
+        Return PCDMIS_OI.My.MyProject.Forms.FrmHaupt
+    End Function
+
+    ''' <summary>
+    ''' Runs an action of the program and closes each message box it opens (a timer ticks inside
+    ''' the box's own message loop); returns the caption and text of every box closed.
+    ''' </summary>
+    Public Function ClosingMessageBoxes(action As Action) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If f.GetType().Name = "MessageBoxForm" Then
+                                       seen.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                       f.Close()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            action()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+        Return seen
+    End Function
+End Module
