@@ -461,7 +461,7 @@ Partial Public Class FrmHaupt
                 If Not dgv.CurrentCell Is Nothing AndAlso MultiPallet.Pallets.Count > 0 Then
                     MultiPallet.CurPallet = MultiPallet.Pallets(dgv.CurrentCell.RowIndex)
                 End If
-            Else
+            ElseIf MultiPallet IsNot Nothing Then
                 MultiPallet.CurPallet = Nothing
                 MultiPallet.Name = Nothing
                 MultiPallet.FilePath = Nothing

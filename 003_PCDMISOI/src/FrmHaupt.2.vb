@@ -130,7 +130,7 @@ Partial Public Class FrmHaupt
                     MdlDeclarations.APPSetting.UsedCPU = "x64"
             End Select
             MdlDeclarations.MainKey = "PCDMIS-OI\"
-            MdlDeclarations.APPAdresse = System.Windows.Forms.Application.StartupPath & "\"
+            MdlDeclarations.APPAdresse = System.Windows.Forms.Application.StartupPath & Path.DirectorySeparatorChar
             ' The old location under CommonApplicationData is recorded first so that
             ' MoveAllUserSettingsFolder can carry its contents over to the new folder returned by
             ' the engine.

@@ -28,6 +28,12 @@ Partial Public Class FrmHaupt
             ' the grids are filled.
             StartargumentListeEinsetzen(Command().ToString)
 
+            ' The grids' columns get the names the list routines address them by.
+            GridMessauftragEinzellFormatierung()
+            GridMessauftragListeFormatierung()
+            GridMessauftragFormatierung()
+            PalettenlaufProgrammeListeFormatierung()
+
             ' The saved lists go into their grids. The filter is empty at start, so every row is
             ' shown.
             FilterKrit = ""

@@ -492,12 +492,12 @@ Partial Class FrmHaupt
         Me.dgvMessauftragEinzell.Location = New System.Drawing.Point(4, 40)
         Me.dgvMessauftragEinzell.Name = "dgvMessauftragEinzell"
         Me.dgvMessauftragEinzell.Size = New System.Drawing.Size(1000, 556)
-        Me.NummerEinzell.Name = "NummerEinzell"
-        Me.Bild.Name = "Bild"
-        Me.ProgrammEinzell.Name = "ProgrammEinzell"
-        Me.PfadEinzell.Name = "PfadEinzell"
-        Me.BildPfad.Name = "BildPfad"
-        Me.BarCode.Name = "BarCode"
+        Me.NummerEinzell.Name = "Nummer_Einzell"
+        Me.Bild.Name = "Grafik_Einzell"
+        Me.ProgrammEinzell.Name = "Programm_Einzell"
+        Me.PfadEinzell.Name = "Pfad_Einzell"
+        Me.BildPfad.Name = "BildPfad_Einzell"
+        Me.BarCode.Name = "Barcode_Einzell"
         '
         'MehrfacheLaufRegister
         '
@@ -562,11 +562,11 @@ Partial Class FrmHaupt
         Me.dgvMessauftragMehrfachlauf.Location = New System.Drawing.Point(4, 60)
         Me.dgvMessauftragMehrfachlauf.Name = "dgvMessauftragMehrfachlauf"
         Me.dgvMessauftragMehrfachlauf.Size = New System.Drawing.Size(1000, 536)
-        Me.Nummer.Name = "Nummer"
-        Me.Programm.Name = "Programm"
-        Me.Pfad.Name = "Pfad"
-        Me.Kommentar.Name = "Kommentar"
-        Me.Messen.Name = "Messen"
+        Me.Nummer.Name = "Nummer_Mehrfach"
+        Me.Programm.Name = "Programm_Mehrfach"
+        Me.Pfad.Name = "Pfad_Mehrfach"
+        Me.Kommentar.Name = "Kommentar_Mehrfach"
+        Me.Messen.Name = "Freigabe_Mehrfach"
         Me.ColCheck.Name = "ColCheck"
         '
         'dgvMessauftragListen
@@ -577,12 +577,12 @@ Partial Class FrmHaupt
         Me.dgvMessauftragListen.Name = "dgvMessauftragListen"
         Me.dgvMessauftragListen.Size = New System.Drawing.Size(1000, 536)
         Me.dgvMessauftragListen.Visible = False
-        Me.NummerListe.Name = "NummerListe"
-        Me.BildListe.Name = "BildListe"
-        Me.ListeListe.Name = "ListeListe"
-        Me.PfadListe.Name = "PfadListe"
-        Me.BildPfadListe.Name = "BildPfadListe"
-        Me.BCListe.Name = "BCListe"
+        Me.NummerListe.Name = "Nummer_Liste"
+        Me.BildListe.Name = "Grafik_Liste"
+        Me.ListeListe.Name = "Liste_Liste"
+        Me.PfadListe.Name = "Pfad_Liste"
+        Me.BildPfadListe.Name = "BildPfad_Liste"
+        Me.BCListe.Name = "Barcode_Liste"
         '
         'PalettenLaufRegister
         '
@@ -789,8 +789,8 @@ Partial Class FrmHaupt
         Me.dgvMessauftragPalettenlaufVariablenShow.Location = New System.Drawing.Point(10, 20)
         Me.dgvMessauftragPalettenlaufVariablenShow.Name = "dgvMessauftragPalettenlaufVariablenShow"
         Me.dgvMessauftragPalettenlaufVariablenShow.Size = New System.Drawing.Size(270, 132)
-        Me.DataGridViewTextBoxColumn1.Name = "DataGridViewTextBoxColumn1"
-        Me.VariablenWert.Name = "VariablenWert"
+        Me.DataGridViewTextBoxColumn1.Name = "Variablen"
+        Me.VariablenWert.Name = "VariablenWerte"
         '
         'grb_BereicheTabelle
         '
@@ -805,8 +805,8 @@ Partial Class FrmHaupt
         Me.dgvMessauftragPalettenlaufBereiche.Location = New System.Drawing.Point(10, 20)
         Me.dgvMessauftragPalettenlaufBereiche.Name = "dgvMessauftragPalettenlaufBereiche"
         Me.dgvMessauftragPalettenlaufBereiche.Size = New System.Drawing.Size(258, 132)
-        Me.BereichsName.Name = "BereichsName"
-        Me.PPBreiche.Name = "PPBreiche"
+        Me.BereichsName.Name = "Bereiche"
+        Me.PPBreiche.Name = "BereicheWahl"
         '
         'grb_StartOffsets
         '
@@ -888,12 +888,12 @@ Partial Class FrmHaupt
         Me.dgvMessauftragListenPalettenlauf.Name = "dgvMessauftragListenPalettenlauf"
         Me.dgvMessauftragListenPalettenlauf.Size = New System.Drawing.Size(1000, 490)
         Me.dgvMessauftragListenPalettenlauf.Visible = False
-        Me.DataGridViewTextBoxColumn2.Name = "DataGridViewTextBoxColumn2"
-        Me.DataGridViewImageColumn3.Name = "DataGridViewImageColumn3"
-        Me.DataGridViewTextBoxColumn3.Name = "DataGridViewTextBoxColumn3"
-        Me.DataGridViewTextBoxColumn4.Name = "DataGridViewTextBoxColumn4"
-        Me.DataGridViewTextBoxColumn5.Name = "DataGridViewTextBoxColumn5"
-        Me.DataGridViewTextBoxColumn6.Name = "DataGridViewTextBoxColumn6"
+        Me.DataGridViewTextBoxColumn2.Name = "Nummer_Liste"
+        Me.DataGridViewImageColumn3.Name = "Grafik_Liste"
+        Me.DataGridViewTextBoxColumn3.Name = "Programm_Liste"
+        Me.DataGridViewTextBoxColumn4.Name = "Pfad_Liste"
+        Me.DataGridViewTextBoxColumn5.Name = "BildPfad_Liste"
+        Me.DataGridViewTextBoxColumn6.Name = "Barcode_Liste"
         '
         'RemotePanelRegister
         '
@@ -1036,8 +1036,8 @@ Partial Class FrmHaupt
         '
         'Timer
         '
-        Me.TimerStarttimer.Enabled = True
-        Me.TimerOIMitArgumentGestartet.Enabled = True
+        Me.TimerStarttimer.Enabled = False
+        Me.TimerOIMitArgumentGestartet.Enabled = False
         Me.TimerOIMitArgumentGestartet.Interval = 1000
         Me.TimerMonitoringBarcodeFileExists.Interval = 1000
         Me.TimerTasteranzeigeMonitor.Interval = 1000
