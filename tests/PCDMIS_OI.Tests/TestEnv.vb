@@ -21,7 +21,14 @@ Public Module TestEnv
 
     ''' <summary>The program's main window as the modules reach it (its default instance), with the English texts loaded.</summary>
     Public Function MainForm() As FrmHaupt
-        If Lng.Menu Is Nothing OrElse Lng.Menu.Length < 2 Then mdlSprache.LoadLanguage("English")
+        ' The program reads its language from the folder of the process it runs in, which for the
+        ' tests is the test host's: the language the build placed beside the tests is put there.
+        Dim language = Path.Combine(Application.StartupPath, "Language", "English.dll")
+        If Not File.Exists(language) Then
+            Directory.CreateDirectory(Path.GetDirectoryName(language))
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Language", "English.dll"), language)
+        End If
+        If Lng.Menu Is Nothing OrElse Lng.Menu.Length < 2 Then ClosingMessageBoxes(Sub() mdlSprache.LoadLanguage("English"))
         Return PCDMIS_OI.My.MyProject.Forms.FrmHaupt
     End Function
 
