@@ -514,7 +514,7 @@ Partial Public Class FrmEinstellungen
             usePages = APPSetting.UseOptions.Split(","c)
             ' Rebuilds the main window's visible run pages from the stored list, passing the row
             ' of LblSingle in FrmHaupt.TlpHome as the position.
-            Call mdlTabControl.ShowUsedOptions(FrmHaupt.TlpHome, usePages, FrmHaupt.TlpHome.GetRow(LblSingle), True, runLabel)
+            Call mdlTabControl.ShowUsedOptions(FrmHaupt.TlpHome, usePages, FrmHaupt.TlpHome.GetRow(FrmHaupt.LblSingle), True, runLabel)
             EnableDisableFunctions()
 
         Catch ex As Exception

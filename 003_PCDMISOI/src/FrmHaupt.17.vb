@@ -191,12 +191,12 @@ Partial Public Class FrmHaupt
     End Sub
 
     ''' <summary>
-    ''' Returns the first row whose cell in column colName has a text equal to colName itself;
-    ''' Nothing when no row matches or when an error is logged, e.g. a cell with a Nothing value.
+    ''' Returns the first row whose cell in column colName holds a text, e.g. the first list row
+    ''' with a barcode; Nothing when no row has one or when an error is logged.
     ''' </summary>
     Private Function DgvRow(ByVal dgv As DataGridView, ByVal colName As String) As DataGridViewRow
         Try
-            Return dgv.Rows.Cast(Of Object).Select(Function(r) DirectCast(r, DataGridViewRow)).Where(Function(r) r.Cells(colName).Value.ToString.Equals(colName)).FirstOrDefault
+            Return dgv.Rows.Cast(Of Object).Select(Function(r) DirectCast(r, DataGridViewRow)).Where(Function(r) Not String.IsNullOrEmpty(r.Cells(colName).Value?.ToString)).FirstOrDefault
         Catch ex As Exception
             Mdl_ErrorLog.WriteError(ex.StackTrace, True, False)
         End Try

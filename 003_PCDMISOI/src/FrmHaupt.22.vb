@@ -482,10 +482,10 @@ Partial Public Class FrmHaupt
 
                                             ' CDbl throws on a non-numeric limit; the outer Catch
                                             ' logs that. Above the limit the result becomes
-                                            ' EnumResult.Good, which the log records as colour
+                                            ' EnumResult.Critical, which the log records as colour
                                             ' index 2.
                                             If TolUsage > CDbl(MdlDeclarations.WarnGrenzeLocal) Then
-                                                MdlDeclarations.APPSetting.Result = EnumResult.Good
+                                                MdlDeclarations.APPSetting.Result = EnumResult.Critical
 
                                                 If MdlDeclarations.DebugMode Then WriteLogFile($"PRC: {ProcName}; ID={ .ID}, ResultColorIndex=2, TolUsage={ FormatNumber(TolUsage, 1)}, WarnLimit={ WarnGrenzeLocal}", "PCD_Events_OnObjectExecuted")
 

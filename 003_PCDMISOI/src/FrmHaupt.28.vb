@@ -112,15 +112,19 @@ Partial Public Class FrmHaupt
 
             Lbl_SpannplatzRichtung.Text = APPSetting.SpannplatzRichtung
             Lbl_ReihenRichtung.Text = APPSetting.ReihenRichtung
-            tbx_SpannplatzRichtungAnzahlDerVersaetze.Text = APPSetting.SpannplatzRichtungAnzahlDerVersaetze
-            tbx_ReihenRichtungAnzahlDerVersaetze.Text = APPSetting.ReihenRichtungAnzahlDerVersaetze
+            ' Each count box's handler stores both boxes in APPSetting, so the counts of the .val
+            ' are kept before the first box is written.
+            Dim spannplaetze As Integer = APPSetting.SpannplatzRichtungAnzahlDerVersaetze
+            Dim reihen As Integer = APPSetting.ReihenRichtungAnzahlDerVersaetze
+            tbx_SpannplatzRichtungAnzahlDerVersaetze.Text = spannplaetze
+            tbx_ReihenRichtungAnzahlDerVersaetze.Text = reihen
             tbx_SpannplatzRichtungOffset.Text = APPSetting.SpannplatzRichtungOffset
             tbx_ReihenRichtungOffset.Text = APPSetting.ReihenRichtungOffset
 
             tbx_AktuellerLauf.Text = APPSetting.AktuellerLaufPalette
             ' The part count is the product of the two offset counts, for example 4 places by 3
             ' rows gives 12.
-            tbx_AnzahlDerTeile.Text = APPSetting.SpannplatzRichtungAnzahlDerVersaetze * APPSetting.ReihenRichtungAnzahlDerVersaetze
+            tbx_AnzahlDerTeile.Text = spannplaetze * reihen
 
             EintraegeDarstellen()
 

@@ -28,6 +28,11 @@ Partial Public Class FrmHaupt
             ' the grids are filled.
             StartargumentListeEinsetzen(Command().ToString)
 
+            ' The multi-pallet state starts empty with the flags the settings hold, and with the
+            ' defined start offsets the settings dialog keeps in DefinedStartOffsets.json.
+            MultiPallet = PalletRun.Mdl_MultiPalletHelper.ResetMultipallet()
+            MultiPallet.DefinedOffset = PalletRun.Mdl_MultiPalletHelper.DefinedOffsetsFromFile()
+
             ' The grids' columns get the names the list routines address them by.
             GridMessauftragEinzellFormatierung()
             GridMessauftragListeFormatierung()

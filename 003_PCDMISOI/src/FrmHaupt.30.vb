@@ -257,12 +257,12 @@ Partial Public Class FrmHaupt
 
     ''' <summary>
     ''' Each scanned character restarts TimerBCProgrammStart, so the program is looked up once the
-    ''' scan is complete. Emptying the box starts nothing.
+    ''' scan is complete. Emptying the box starts nothing and drops a start still pending.
     ''' </summary>
     Private Sub TbxBarkodeStart_TextChanged(sender As Object, e As EventArgs) Handles tbxBarkodeStart.TextChanged
         Try
+            TimerBCProgrammStart.Stop()
             If Not String.IsNullOrEmpty(tbxBarkodeStart.Text) Then
-                TimerBCProgrammStart.Stop()
                 TimerBCProgrammStart.Start()
             End If
         Catch ex As Exception
@@ -294,6 +294,14 @@ Partial Public Class FrmHaupt
         Try
             TimerSetzen(TimerLaufFreigabePalettenlauf, False)
             If Not APPSetting.WirdGemessen Then Exit Sub
+            ' On the first place the operator enters the values of all places in the pallet
+            ' variables dialog; closing it with OK does the steps below and starts the routine. A
+            ' multi-pallet run has had its values entered in FrmVariablesMultiPallet.
+            If APPSetting.FirstFicturePlace AndAlso Not If(MultiPallet?.Use, False) Then
+                Dim position As New ClsRectangle With {.Left = Left, .Top = Top, .Width = Width, .Height = Height}
+                Call New FrmVariablePalettenlaufEinrichten(APPSetting.ProgrammQuelle, ProgrammVerzeichnis, position).ShowDialog()
+                Exit Sub
+            End If
             StarteinstellungenPalettenlauf()
             MdlPreparePallet.PalettenVariablenImProgrammErsetzen()
             LaufTypUndBarcodeStringVariableschreiben()

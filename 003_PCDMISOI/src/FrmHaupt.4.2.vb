@@ -568,6 +568,12 @@ Partial Public Class FrmHaupt
                 SetSettings("New")
             End If
 
+            ' The probe calibration check gets the pallet routine; on abort nothing is started.
+            If ProbeValidation.AbortIfCalibrationRequired(New List(Of String)() From {lbl_AusgewaehltesProgramm.Text}) Then
+                AbortMeasurement()
+                Return
+            End If
+
             'Falls ein Kontrollfile vorhanden waren Dieses löschen 
             DelErKoFile()
 

@@ -307,7 +307,7 @@ Partial Public Class FrmHaupt
             ' stripped and case is ignored, so "C:\Progs\" matches "c:\progs". The first matching
             ' row in grid order is used.
             If StartRowSingleType <= -1 AndAlso APPSetting.MessungMitLokalerProgrammKopie Then
-                Dim AllRowsWithSourceRoutine As List(Of DataGridViewRow) = drS.Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Cells("Pfad_Einzell").Value.ToString().TrimEnd(IO.Path.DirectorySeparatorChar).Equals(RoutineSourcePath, StringComparison.InvariantCultureIgnoreCase)).ToList()
+                Dim AllRowsWithSourceRoutine As List(Of DataGridViewRow) = drS.Rows.Cast(Of DataGridViewRow)().Where(Function(r) If(r.Cells("Pfad_Einzell").Value, "").ToString().TrimEnd(IO.Path.DirectorySeparatorChar).Equals(RoutineSourcePath, StringComparison.InvariantCultureIgnoreCase)).ToList()
                 For Each row As DataGridViewRow In AllRowsWithSourceRoutine
                     Dim da As String = row.Cells("Pfad_Einzell").Value.ToString().TrimEnd(IO.Path.DirectorySeparatorChar)
                     If RoutineSourcePath.Equals(da, StringComparison.InvariantCultureIgnoreCase) Then

@@ -754,7 +754,7 @@ Partial Public Class FrmHaupt
     ''' <summary>
     ''' Keeps the tab labels above the tab control coloured for the selected tab.
     ''' </summary>
-    Private Sub RegisterMenu_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub RegisterMenu_SelectedIndexChanged(sender As Object, e As EventArgs) Handles RegisterKarten.SelectedIndexChanged
         Try
             mdlTabControl.SetLabelColor(RegisterKarten, RegisterKarten.Parent)
         Catch ex As Exception

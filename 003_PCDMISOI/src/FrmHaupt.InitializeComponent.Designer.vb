@@ -684,6 +684,7 @@ Partial Class FrmHaupt
         Me.lbl_ListeDerExtAusrichtungen.Location = New System.Drawing.Point(5, 168)
         Me.lbl_ListeDerExtAusrichtungen.Name = "lbl_ListeDerExtAusrichtungen"
         Me.cbx_ListeDerExtAusrichtungen.Location = New System.Drawing.Point(205, 164)
+        Me.cbx_ListeDerExtAusrichtungen.Items.AddRange(New Object() {""})
         Me.cbx_ListeDerExtAusrichtungen.Name = "cbx_ListeDerExtAusrichtungen"
         Me.cbx_ListeDerExtAusrichtungen.Size = New System.Drawing.Size(200, 26)
         Me.tbxBarkodeProgrammListePalettenlauf.Location = New System.Drawing.Point(415, 166)
@@ -746,6 +747,7 @@ Partial Class FrmHaupt
         Me.Lbl_SpannplatzRichtung.Name = "Lbl_SpannplatzRichtung"
         Me.tbx_SpannplatzRichtungAnzahlDerVersaetze.Location = New System.Drawing.Point(180, 42)
         Me.tbx_SpannplatzRichtungAnzahlDerVersaetze.Name = "tbx_SpannplatzRichtungAnzahlDerVersaetze"
+        Me.tbx_SpannplatzRichtungAnzahlDerVersaetze.Text = "1"
         Me.tbx_SpannplatzRichtungAnzahlDerVersaetze.Size = New System.Drawing.Size(100, 23)
         Me.tbx_SpannplatzRichtungOffset.Location = New System.Drawing.Point(290, 42)
         Me.tbx_SpannplatzRichtungOffset.Name = "tbx_SpannplatzRichtungOffset"
@@ -759,6 +761,7 @@ Partial Class FrmHaupt
         Me.Lbl_ReihenRichtung.Name = "Lbl_ReihenRichtung"
         Me.tbx_ReihenRichtungAnzahlDerVersaetze.Location = New System.Drawing.Point(180, 72)
         Me.tbx_ReihenRichtungAnzahlDerVersaetze.Name = "tbx_ReihenRichtungAnzahlDerVersaetze"
+        Me.tbx_ReihenRichtungAnzahlDerVersaetze.Text = "1"
         Me.tbx_ReihenRichtungAnzahlDerVersaetze.Size = New System.Drawing.Size(100, 23)
         Me.tbx_ReihenRichtungOffset.Location = New System.Drawing.Point(290, 72)
         Me.tbx_ReihenRichtungOffset.Name = "tbx_ReihenRichtungOffset"
@@ -768,12 +771,14 @@ Partial Class FrmHaupt
         Me.Lbl_AktuellerLauf.Name = "Lbl_AktuellerLauf"
         Me.tbx_AktuellerLauf.Location = New System.Drawing.Point(180, 102)
         Me.tbx_AktuellerLauf.Name = "tbx_AktuellerLauf"
+        Me.tbx_AktuellerLauf.Text = "1"
         Me.tbx_AktuellerLauf.Size = New System.Drawing.Size(100, 23)
         Me.Lbl_AnzahlDerTeile.AutoSize = True
         Me.Lbl_AnzahlDerTeile.Location = New System.Drawing.Point(6, 133)
         Me.Lbl_AnzahlDerTeile.Name = "Lbl_AnzahlDerTeile"
         Me.tbx_AnzahlDerTeile.Location = New System.Drawing.Point(180, 130)
         Me.tbx_AnzahlDerTeile.Name = "tbx_AnzahlDerTeile"
+        Me.tbx_AnzahlDerTeile.Text = "1"
         Me.tbx_AnzahlDerTeile.Size = New System.Drawing.Size(100, 23)
         '
         'grb_VariablenTabelle

@@ -680,8 +680,8 @@ Partial Public Class FrmHaupt
     ''' <summary>
     ''' Brings a pallet's scan code and start code into a consistent pair before saving. An empty
     ''' start code clears both codes. A missing scan code copies the start code. When the start code
-    ''' differs from StartstringErmitteln of the scan code, the start code is replaced by
-    ''' StartstringErmitteln of the old start code.
+    ''' differs from MyStartBarcodeString of the scan code, the start code is replaced by
+    ''' MyStartBarcodeString of the old start code.
     ''' </summary>
     Private Sub RecalculateStartAndScanCodes(pallet As ClsPallets)
         Try
@@ -701,17 +701,17 @@ Partial Public Class FrmHaupt
                 Dim startCode = pallet.StartCode
 
                 If Not String.IsNullOrEmpty(scanCode) AndAlso Not String.IsNullOrEmpty(startCode) Then
-                    If Not StartstringErmitteln(scanCode).Equals(startCode) Then
-                        Dim tmp = StartstringErmitteln(startCode)
+                    If Not MyStartBarcodeString(scanCode).Equals(startCode) Then
+                        Dim tmp = MyStartBarcodeString(startCode)
 
                         pallet.ScanCode = scanCode
                         pallet.StartCode = tmp
                     End If
                 Else
                     ' Reached when one code is empty: a scan code that is not Nothing then sets
-                    ' the start code to StartstringErmitteln of the scan code.
+                    ' the start code to MyStartBarcodeString of the scan code.
                     If pallet.ScanCode IsNot Nothing Then
-                        pallet.StartCode = StartstringErmitteln(scanCode)
+                        pallet.StartCode = MyStartBarcodeString(scanCode)
                     End If
                 End If
             End If

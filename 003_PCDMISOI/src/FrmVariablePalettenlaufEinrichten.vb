@@ -1645,6 +1645,11 @@ Public Class FrmVariablePalettenlaufEinrichten
                 DefinierteAnzahlDerProgramme = AnzahlProgramme
 
                 SaveLastUsedValues(False)
+                ' The .val file must be written before RefreshValFile, which copies it over the
+                ' routine copy's .val file; read back, it gives the values of every place.
+                Dim valFile As String = Path.ChangeExtension(routineSource, ".val")
+                LetzteEingabenSpeichern(valFile, False)
+                ValDateiLesen(valFile, True)
                 ' Copies the checkbox states into AuflistungDerAuswahlDerChckBoxen before the
                 ' following calls run.
                 BelegungDerCheckBoxenErmitteln()
@@ -1652,11 +1657,6 @@ Public Class FrmVariablePalettenlaufEinrichten
                 StarteinstellungenPalettenlauf()
                 MdlPreparePallet.PalettenVariablenImProgrammErsetzen()
                 LaufTypUndBarcodeStringVariableschreiben()
-
-                ' The .val file must be written before RefreshValFile, which copies it over the
-                ' routine copy's .val file.
-                Dim valFile As String = Path.ChangeExtension(routineSource, ".val")
-                LetzteEingabenSpeichern(valFile, False)
                 Thread.Sleep(100)
 
                 RefreshValFile()

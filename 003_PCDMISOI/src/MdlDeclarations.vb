@@ -10,7 +10,7 @@ Imports Engine_PCDLRN.CAI
 ''' as long as the process. Field initialisers run once, in declaration order, when the module is
 ''' first used.
 ''' </summary>
-Partial Module MdlDeclarations
+Partial Public Module MdlDeclarations
     ''' <summary>
     ''' Sleep blocks the calling thread for the whole wait. Called from the UI thread, the forms
     ''' stop repainting and reacting until it returns.

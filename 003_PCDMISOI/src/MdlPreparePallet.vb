@@ -349,6 +349,7 @@ Partial Module MdlPreparePallet
             Dim aln As Alignment = pcdStruktur.ALIGNMENT.FirstOrDefault(Function(x) x.LastBeforeDCC = True)
             Dim First_AfterDCC As Alignment = pcdStruktur.ALIGNMENT.FirstOrDefault(Function(x) x.FirstAfterDCC = True)
             Dim Mode As Mode = pcdStruktur.MODE.FirstOrDefault(Function(x) x.IsDCC = True)
+            Startanzahl = 0
 
             ' The label goes directly before the alignment marked last before DCC. Example: Start
             ' 12 → iPos 11, insert after command 11. Without such an alignment, or when it starts

@@ -53,6 +53,7 @@ Module Mdl_Settings
                     SubKey = "\Settings\"
                     ReadSettingsFromRegistry()
             End Select
+            EinstellungenAktuelleQuelle = APPSetting.APPEinstellungenPfadWaehlbar
 
             ' ORDNER PRÜFEN, Erst hier, da diese ODNER vom PC abhängig sind
             For Each Entry In {Listenpfad, PfadPPStarten, PfadBildEinzelllauf, PfadImportGUIMehrlauf, PfadPalettenlaufStarten, PfadImportGUIEinzelllauf, APPSetting.ProgrammkopiePfad, APPSetting.FolderAlleEinstellungen}

@@ -12,22 +12,26 @@ Module Mdl_SettingsIniFile
   ''' strings to the system code page, so characters outside that code page do not survive a write
   ''' and read back.
   ''' </summary>
-  Private Declare Ansi Function GetPrivateProfileStringA Lib "kernel32.dll" (ByVal lpAppName As String,
+  <Runtime.InteropServices.DllImport("kernel32.dll", CharSet:=Runtime.InteropServices.CharSet.Ansi)>
+  Private Function GetPrivateProfileStringA(ByVal lpAppName As String,
                                                                              ByVal lpKeyName As String,
                                                                              ByVal lpDefault As String,
                                                                              ByVal lpReturnedString As StringBuilder,
                                                                              ByVal nSize As Integer,
                                                                              ByVal lpFileName As String) As Integer
+  End Function
 
   ''' <summary>
   ''' Creates the section and key when absent and replaces the value when present, creating the file
   ''' if needed. Windows reports failure only through the Integer return value, never as an
   ''' exception.
   ''' </summary>
-  Private Declare Ansi Function WritePrivateProfileStringA Lib "kernel32.dll" (ByVal lpSection As String,
+  <Runtime.InteropServices.DllImport("kernel32.dll", CharSet:=Runtime.InteropServices.CharSet.Ansi)>
+  Private Function WritePrivateProfileStringA(ByVal lpSection As String,
                                                                                ByVal lpKeyName As String,
                                                                                ByVal lpString As String,
                                                                                ByVal lpFileName As String) As Integer
+  End Function
 
   ''' <summary>
   ''' Same Win32 entry point as WritePrivateProfileStringA, but declared with Integer parameters so

@@ -30,6 +30,10 @@ Module Mdl_SettingsRegistry
             ' sets the same section.
             SubKey = "\Settings\"
 
+            ' The text colours of a released and a locked list row (lock state of a row).
+            APPSetting.FarbeFrei = Drawing.Color.White
+            APPSetting.FarbeGesperrt = Drawing.Color.Gray
+
             ' All five start and import paths fall back to the all-user settings folder when the
             ' key is absent or empty.
             PfadPPStarten = RegKey("PfadPPStarten", APPSetting.FolderAlleUserEinstellungen)

@@ -1,55 +1,245 @@
 Imports System.Reflection
 Imports System.Threading
 
+''' <summary>Pallet run, multi-pallet, probe check and the variables dialogs (J19, J20, J26, J33), run on the
+''' host stand-in with a small part program.</summary>
 Public Class PalletJobsTests
 
+    Private ReadOnly Folder As String
+    Private ReadOnly Main As FrmHaupt
+
+    ''' <summary>What the start has done behind the licence check: settings read. The window's Load (the
+    ''' licence check) is taken off, as the routines show the window again.</summary>
+    Public Sub New()
+        Folder = NewSettingsFolder()
+        Main = MainForm()
+        Dim key = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), ComponentModel.EventHandlerList)
+        events.RemoveHandler(key, events(key))
+        MainKey = "PCDMIS-OI\"
+        APPAdresse = Path.GetDirectoryName(GetType(FrmHaupt).Assembly.Location) & Path.DirectorySeparatorChar
+        SaveSetting(MainKey, "\Settings\", "FolderAlleEinstellungen", Folder)
+        Mdl_Settings.EinstellungenLesen()
+        Main.RbMultiPallet.Checked = False
+        MultiPallet = PalletRun.Mdl_MultiPalletHelper.ResetMultipallet()
+        APPSetting.APP_Open = True
+        APPSetting.AktuellerLaufPalette = 1
+        Main.CreateControl()
+        ' The probe dialog watch looks for the host's window through user32 (GetDesktopWindow), which
+        ' Mono lacks; its error ends the program, so the watch is taken off while a routine runs.
+        RemoveHandler Main.TimerTasteranzeigeMonitor.Tick, CType([Delegate].CreateDelegate(GetType(EventHandler), Main, "TimerTasteranzeigeMonitor_Tick"), EventHandler)
+        If Not Main.IsHandleCreated Then Dim handle = Main.Handle
+    End Sub
+
     ''' <summary>Calls a (private) member of the main window as the program does.</summary>
-    Private Shared Function Run(form As Object, name As String, ParamArray args As Object()) As Object
-        Dim m = form.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) _
+    Private Function Run(name As String, ParamArray args As Object()) As Object
+        Dim m = GetType(FrmHaupt).GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) _
                     .First(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length)
-        Return m.Invoke(form, args)
+        Return m.Invoke(Main, args)
     End Function
 
     ''' <summary>Pumps the message loop (the program's timers) until done() or the time is up.</summary>
-    Private Shared Function PumpUntil(done As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
+    Private Shared Function WaitFor(done As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
         Dim sw = Stopwatch.StartNew()
         Do Until done() OrElse sw.ElapsedMilliseconds > ms
             Application.DoEvents()
-            Thread.Sleep(20)
+            Thread.Sleep(10)
         Loop
         Return done()
     End Function
 
-    ''' <summary>A pallet routine: manual alignment A1, DCC mode, tip, DCC alignment A2, and its .cfg and .val.</summary>
-    Private Shared Function PalletRoutine(folder As String) As String
-        Dim prg = Path.Combine(folder, "Part.PRG")
-        File.WriteAllLines(prg, {"MAN_DCC_MODE/,MODE_TYPE=0", "START_ALIGN/A1", "END_ALIGN/", "MAN_DCC_MODE/,MODE_TYPE=1",
-                                 "SET_ACTIVE_TIP/T1A0B0", "START_ALIGN/A2", "END_ALIGN/", "DIM/D1,10,10.01,0.1,-0.1"})
+    ''' <summary>A pallet routine: probe and tip, manual alignment A1, DCC mode, DCC alignment A2, with its .cfg
+    ''' (variable SERIAL) and .val (2 places in X, 50 apart, a serial number each).</summary>
+    Private Function PalletRoutine() As String
+        Dim prg = Path.Combine(Folder, "Part.PRG")
+        File.WriteAllLines(prg, {"GET_PROBE_DATA/PROBE1", "SET_ACTIVE_TIP/T1A0B0", "MAN_DCC_MODE/,MODE_TYPE=0", "START_ALIGN/A1", "END_ALIGN/",
+                                 "MAN_DCC_MODE/,MODE_TYPE=1", "START_ALIGN/A2", "END_ALIGN/", "DIM/D1,10,10.01,0.1,-0.1"})
         File.WriteAllLines(Path.ChangeExtension(prg, ".cfg"), {"[Variablen]", "SERIAL=Serial number"})
         File.WriteAllLines(Path.ChangeExtension(prg, ".val"), {
             "[File settings]", "Number of clamping places=2", "Number of areas=0", "Number of values=1",
             "[Values settings]", "Value0_0=S-100", "Value0_1=S-200",
             "[File settings pallet]", "Fixture direction=X", "Row direction=Y", "Fixture direction counter=2",
             "Row direction counter=1", "Offset fixture direction=50", "Offset fixture row direction=0"})
+        File.WriteAllText(Path.Combine(Folder, "PROBE1.prb"), "T1A0B0," & Date.Now.ToString("yyyy-MM-dd HH:mm:ss"))
         Return prg
+    End Function
+
+    ''' <summary>Runs action; when the program shows a dialog of type T (modal: a timer ticks inside its
+    ''' loop), answer(dialog) is called once on it.</summary>
+    Private Shared Sub Answering(Of T As Form)(answer As Action(Of T), action As Action)
+        Dim done = False
+        Dim tmr As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f IsNot PCDMIS_OI.My.MyProject.Forms.FrmHaupt)
+                                 If dlg Is Nothing OrElse done Then Return
+                                 done = True
+                                 answer(dlg)
+                             End Sub
+        tmr.Start()
+        Try
+            action()
+        Finally
+            tmr.Dispose()
+        End Try
+        Assert.True(done, GetType(T).Name & " not shown")
+    End Sub
+
+    ''' <summary>The saved copy of the routine run on a pallet place (ProgrammkopieSpeichern names it after the place).</summary>
+    Private Function PlaceCopy(place As Integer) As String
+        Return File.ReadAllText(Directory.GetFiles(Folder, $"*FixtureSpace_{place}_*CopyOf_Part.PRG").Single())
+    End Function
+
+    ''' <summary>Picks the pallet routine with BtLoadRoutine in its file dialog, starts the pallet run and answers
+    ''' the pallet variables dialog; returns the values its first row showed.</summary>
+    Private Function RunPallet(prg As String, Optional answer As Action(Of FrmVariablePalettenlaufEinrichten) = Nothing) As String
+        Dim shown As String = Nothing
+        Dim boxes = ClosingMessageBoxes(Sub()
+                                            Answering(Of Form)(Sub(dlg) ChooseFile(dlg, prg), Sub() Run("BtLoadRoutine_MouseDown", Main.BtLoadRoutine, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                                            Assert.Equal(prg, Main.lbl_AusgewaehltesProgramm.Text)
+                                            Answering(Of FrmVariablePalettenlaufEinrichten)(
+                                                Sub(dlg)
+                                                    shown = String.Join(",", dlg.dgvVariablePalettenlaufEinrichten.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))
+                                                    answer?.Invoke(dlg)
+                                                    dlg.BtOk.PerformClick()
+                                                End Sub,
+                                                Sub()
+                                                    Run("But_Palettenprogramm_Start_Click", Main.but_Palettenprogramm_Start, EventArgs.Empty)
+                                                    Assert.True(WaitFor(Function() Not APPSetting.WirdGemessen, 30000))
+                                                End Sub)
+                                        End Sub)
+        Assert.Empty(boxes)
+        Return shown
     End Function
 
     <Fact>
     Public Sub J19_PalletRun_WritesPalletBlockIntoRoutineAndStepsPlaces()
-        Dim folder = NewSettingsFolder()
-        Dim frm = MainForm()
-        Dim prg = PalletRoutine(folder)
+        Dim prg = PalletRoutine()
+        PCD.App = New PCDLRN.Application()
+        APPSetting.ProgrammkopieAnlegen = True
+        Main.Register_2()
+
+        Dim shown = RunPallet(prg)
+
+        Assert.Equal("Serial number,S-100,S-200", shown)
+        Dim place1 = PlaceCopy(1), place2 = PlaceCopy(2)
+        Assert.Contains("LABEL_CMD/VORRICHTUNG", place1)
+        Assert.Contains("ASSIGN/SERIAL=""S-100""", place1)
+        Assert.Contains("ASSIGN/CURRUN=""1""", place1)
+        Assert.Contains("ASSIGN/VX=""0""", place1)
+        Assert.Contains("ASSIGN/SERIAL=""S-200""", place2)
+        Assert.Contains("ASSIGN/VX=""50""", place2)
+        Assert.Contains("ASSIGN/LASTFIXTUREPLACE=""True""", place2)
+        ' The block follows the DCC mode; the DCC alignment after it is based on the block's HA.
+        Assert.Contains("MODE_TYPE=1" & vbLf & "SET_COMMENT", place1.Replace(vbCrLf, vbLf))
+        Assert.Contains("START_ALIGN/A2,REF_ID=HA", place1)
+    End Sub
+
+    <Fact>
+    Public Sub J19_PlaceStepping_WalksTheRowsInSerpentineOrder()
+        File.WriteAllLines(Path.Combine(Folder, "ForTestReleasedList.ini"), {"[Settings]", "RowCount=2", "ColumnCount=3"})
+        Main.Lbl_SpannplatzRichtung.Text = "X"
+        Main.Lbl_ReihenRichtung.Text = "Y"
+        Main.tbx_SpannplatzRichtungAnzahlDerVersaetze.Text = "3"
+        Main.tbx_ReihenRichtungAnzahlDerVersaetze.Text = "2"
+        APPSetting.StartOffsetX = 5 : APPSetting.StartOffsetY = 7
+        Main.tbx_SpannplatzRichtungOffset.Text = "10"
+        Main.tbx_ReihenRichtungOffset.Text = "20"
+        Dim rowCol = GetType(mdlPalettenLauf).GetMethod("MyMeasurePlaceRowCol", BindingFlags.Static Or BindingFlags.NonPublic)
+        Dim steps As New List(Of String)
+        For place = 1 To 6
+            Main.tbx_AktuellerLauf.Text = place.ToString()
+            StarteinstellungenPalettenlauf()
+            Dim cell = rowCol.Invoke(Nothing, {place})
+            steps.Add($"{dX}/{dY}@{cell.Row},{cell.Col}")
+        Next
+        ' Bottom row left to right, then the upper row right to left.
+        Assert.Equal({"5/7@1,0", "15/7@1,1", "25/7@1,2", "25/27@0,2", "15/27@0,1", "5/27@0,0"}, steps)
+    End Sub
+
+    ''' <summary>Answers a file dialog (Mono's CommonDialog form) with fileName.</summary>
+    Private Shared Sub ChooseFile(dlg As Form, fileName As String)
+        Dim all = dlg.Controls.Cast(Of Control)()
+        all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+        all.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub J20_MultiPallet_AddsTypedAndDroppedPalletsSavesTheSetAndRunsIt()
+        Dim prg = PalletRoutine()
+        PCD.App = New PCDLRN.Application()
+        File.WriteAllText(Path.Combine(Folder, "PalettenprogrammeListe.ini"), $"Part.PRG;{Folder};P1;;0")
+        PalettenlaufProgrammeListeFormatierung()
+        SchaltflaechePalettenprogrammListeLaden()
+        Main.RegisterKarten.SelectedTab = Main.PalettenLaufRegister
+        Main.Register_2()
+        Freigabe = True
+        APPSetting.UebergebenImPalettenlauf = True
+        APPSetting.ProgrammkopieAnlegen = True
+        Dim json = Path.Combine(Folder, "set.json")
+        Dim leftClick As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
+        Dim copies = Function() If(MultiPallet.TempPath Is Nothing, {}, Directory.GetFiles(MultiPallet.TempPath, "*CopyOf_Part.PRG"))
+
+        Dim boxes = ClosingMessageBoxes(
+            Sub()
+                Main.RbMultiPallet.Checked = True
+                Main.TbStartCode.Text = "P1"
+                Run("TbStartCode_KeyDown", Main.TbStartCode, New KeyEventArgs(Keys.Enter))
+                Run("DgvDragDrop", Main.DgvMultiPallet, New DragEventArgs(New DataObject(DataFormats.FileDrop, {prg}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+                Answering(Of Form)(Sub(dlg) ChooseFile(dlg, json), Sub() Run("PbSaveMultiPallet_MouseDown", Main.PbSaveMultiPallet, leftClick))
+                Answering(Of FrmVariablesMultiPallet)(
+                    Sub(dlg)
+                        Dim nextPallet = GetType(FrmVariablesMultiPallet).GetMethod("BtNext_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic)
+                        nextPallet.Invoke(dlg, {dlg.BtNext, leftClick})
+                        WaitFor(Function() False, 1000)
+                        nextPallet.Invoke(dlg, {dlg.BtNext, leftClick})
+                    End Sub,
+                    Sub()
+                        Run("ButStartPalletRun_MouseDown", Main.butStartPalletRun, leftClick)
+                        Assert.True(WaitFor(Function() copies().Length = 4 AndAlso Not APPSetting.WirdGemessen, 30000))
+                    End Sub)
+            End Sub)
+
+        Assert.Empty(boxes)
+        Dim saved = Utils.Mdl_JsonHandling.ReadJsonFile(Of PalletRun.Root)(json).MultiPallet.Pallets
+        Assert.Equal({"P1", Nothing}, saved.Select(Function(p) p.ScanCode))
+        Assert.Equal({True, False}, saved.Select(Function(p) p.LoadedUsingScanner))
+        Dim texts = copies().Select(Function(f) File.ReadAllText(f)).ToList()
+        Assert.Equal(2, texts.Where(Function(t) t.Contains("ASSIGN/VX=""50""")).Count)
+        Assert.Contains(texts, Function(t) t.Contains("ASSIGN/SERIAL=""S-100"""))
+    End Sub
+
+    <Fact>
+    Public Sub J26_ProbeCheck_UncalibratedTipStopsThePalletRunBeforeTheRoutineOpens()
+        Dim prg = PalletRoutine()
+        File.WriteAllText(Path.Combine(Folder, "PROBE1.prb"), "T1A0B0")
         Dim host As New PCDLRN.Application()
         PCD.App = host
+        APPSetting.ProbeValidation = True
+        Main.Register_2()
 
         Dim boxes = ClosingMessageBoxes(Sub()
-                                            Assert.True(frm.ProgrammFuerPaletteAuswahl(prg, False))
-                                            Assert.Equal("2", frm.tbx_AnzahlDerTeile.Text)
-                                            Run(frm, "But_Palettenprogramm_Start_Click", frm.but_Palettenprogramm_Start, EventArgs.Empty)
-                                            PumpUntil(Function() Not APPSetting.WirdGemessen, 30000)
+                                            Assert.True(Main.ProgrammFuerPaletteAuswahl(prg, False))
+                                            Run("But_Palettenprogramm_Start_Click", Main.but_Palettenprogramm_Start, EventArgs.Empty)
                                         End Sub)
-        Dim copy = Path.Combine(folder, "Part_copy.PRG")
-        Assert.True(File.Exists(copy), String.Join(" | ", boxes))
+
+        Assert.Single(boxes)
+        Assert.Equal(0, host.PartPrograms.Count)
+        Assert.False(APPSetting.WirdGemessen)
+        Assert.False(File.Exists(Path.Combine(Folder, "Part_copy.PRG")))
+    End Sub
+
+    <Fact>
+    Public Sub J33_PalletVariablesDialog_EditedValueLandsInValFileAndSavedRoutine()
+        Dim prg = PalletRoutine()
+        PCD.App = New PCDLRN.Application()
+        APPSetting.ProgrammkopieAnlegen = True
+        Main.Register_2()
+
+        RunPallet(prg, Sub(dlg) dlg.dgvVariablePalettenlaufEinrichten.Rows(0).Cells("VariablenWerte2").Value = "S-999")
+
+        Assert.Contains("Value0_1=S-999", File.ReadAllLines(Path.ChangeExtension(prg, ".val")))
+        Assert.Contains("ASSIGN/SERIAL=""S-100""", PlaceCopy(1))
+        Assert.Contains("ASSIGN/SERIAL=""S-999""", PlaceCopy(2))
     End Sub
 
 End Class

@@ -5,9 +5,39 @@ Imports System.Threading
 ''' run on the host stand-in with a small part program.</summary>
 Public Class RunJobsTests
 
-    Private Shared Function Run(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(target, args)
+    Private ReadOnly Folder As String
+    Private ReadOnly Main As FrmHaupt
+
+    ''' <summary>What the start has done before the licence check: settings read, grids named. The
+    ''' window's Load (the licence check) is taken off, as routines show the window again.</summary>
+    Public Sub New()
+        Folder = NewSettingsFolder()
+        Main = MainForm()
+        Dim key = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), ComponentModel.EventHandlerList)
+        events.RemoveHandler(key, events(key))
+        Dim handle = Main.Handle
+        MainKey = "PCDMIS-OI\"
+        APPAdresse = Path.GetDirectoryName(GetType(FrmHaupt).Assembly.Location) & Path.DirectorySeparatorChar
+        SaveSetting(MainKey, "\Settings\", "FolderAlleEinstellungen", Folder)
+        Mdl_Settings.EinstellungenLesen()
+        MultiPallet = PalletRun.Mdl_MultiPalletHelper.ResetMultipallet()
+        GridMessauftragEinzellFormatierung()
+        APPSetting.APP_Open = True
+    End Sub
+
+    Private Function Run(name As String, ParamArray args() As Object) As Object
+        Return GetType(FrmHaupt).GetMethod(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(Main, args)
     End Function
+
+    Private Property Field(name As String) As Object
+        Get
+            Return GetType(FrmHaupt).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Main)
+        End Get
+        Set(value As Object)
+            GetType(FrmHaupt).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, value)
+        End Set
+    End Property
 
     ''' <summary>Pumps the message loop (the program's WinForms timers) until cond holds or ms pass.</summary>
     Private Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
@@ -20,12 +50,26 @@ Public Class RunJobsTests
         Return True
     End Function
 
-    ''' <summary>A part program file for the host stand-in in the settings folder.</summary>
-    Private Shared Function Routine(folder As String, ParamArray lines() As String) As String
-        Dim prg = Path.Combine(folder, "part.prg")
+    ''' <summary>The part program file part.prg for the host stand-in.</summary>
+    Private Function Routine(ParamArray lines() As String) As String
+        Dim prg = Path.Combine(Folder, "part.prg")
         File.WriteAllLines(prg, lines)
         Return prg
     End Function
+
+    ''' <summary>The single-run tab with one row (routine part.prg, barcode) loaded from its list.</summary>
+    Private Sub SingleRunRow(barcode As String)
+        File.WriteAllText(Path.Combine(Folder, "EinzellaufEinrichtung.ini"), $"part.prg;{Folder};{barcode};")
+        mdlEinzelllauf.SchaltflaecheEinzelllaufLaden()
+        Main.RegisterKarten.SelectedTab = Main.EinzelllaufRegister
+        APPSetting.Lauftyp = "Einfachlauf"
+    End Sub
+
+    Private Shared Sub Shot(name As String)
+        WaitFor(Function() False, 300)
+        Directory.CreateDirectory("/tmp/shots")
+        Process.Start("import", $"-window root /tmp/shots/{name}.png").WaitForExit()
+    End Sub
 
     Private Shared Function Assigned(pp As PCDLRN.PartProgram, name As String) As String
         For i = 1 To pp.Commands.Count
@@ -35,33 +79,162 @@ Public Class RunJobsTests
         Return Nothing
     End Function
 
-    ''' <summary>The single-run tab with one row (routine, barcode) loaded from its list, as the start does.</summary>
-    Private Shared Function SingleRunMain(folder As String, barcode As String) As FrmHaupt
-        Dim main = MainForm()
-        mdlEinzelllauf.GridMessauftragEinzellFormatierung()
-        File.WriteAllText(Path.Combine(folder, "EinzellaufEinrichtung.ini"), $"part.prg;{folder};{barcode};")
-        mdlEinzelllauf.SchaltflaecheEinzelllaufLaden()
-        main.RegisterKarten.SelectedTab = main.EinzelllaufRegister
-        APPSetting.Lauftyp = "Einfachlauf"
-        Return main
+    <Fact>
+    Public Sub J21_BarcodeFromFile_StartsTheRoutineOfItsRowWithTheSplitValues()
+        Routine("ASSIGN/RUNTYPE=""""", "ASSIGN/PARTNO=""""", "ASSIGN/SERIAL=""""", "DIM/D1,10,10.01,0.05,0.05")
+        Dim host As New PCDLRN.Application()
+        SingleRunRow("P100")
+        APPSetting.BarcodeNichtSplitten = False
+        BarcodeSplitParameter = New Trennmuster With {.MusterType = MusterTypes.NachTrennzeichen, .TrennString = "-", .VariablenAnzahl = 2,
+            .VariablenIDs = {"PARTNO", "SERIAL"}, .VariablenNummern = {"1", ""}}
+        File.WriteAllText(APPSetting.BarcodeFileForReading, "P100-SN42")
+        Dim pp As PCDLRN.PartProgram = Nothing
+        Dim boxes = ClosingMessageBoxes(Sub()
+                                            Run("MenueBarcodeFileReadingActivate_Click", Main.MenueBarcodeFileReadingActivate, EventArgs.Empty)
+                                            Main.MenueBarcodeFileReadingActivateDoubleClick()
+                                            WaitFor(Function()
+                                                        pp = If(host.ActivePartProgram, pp)
+                                                        Return pp IsNot Nothing AndAlso Assigned(pp, "SERIAL") = """SN42"""
+                                                    End Function)
+                                            WaitFor(Function() Not APPSetting.WirdGemessen)
+                                        End Sub)
+        Assert.Empty(boxes)
+        Assert.True(APPSetting.StartMitBarCodeActiv)
+        Assert.False(File.Exists(APPSetting.BarcodeFileForReading))
+        Assert.Equal("""P100""", Assigned(pp, "PARTNO"))
+        Assert.Equal("""EINFACHLAUF""", Assigned(pp, "RUNTYPE"))
+        Assert.Equal(MessauftragErgfolgreich, Main.StatusText.Text)
+    End Sub
+
+    ''' <summary>The barcode setup dialog of a row, opened by a right click on its barcode cell, given a sample scan.</summary>
+    Private Function SetUpBarcode(sample As String) As String
+        Dim grid = Main.dgvMessauftragEinzell
+        Run("Grt_MessauftragEinzell_CellMouseDown", grid, New DataGridViewCellMouseEventArgs(5, 0, 5, 5, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)))
+        Dim dlg = PCDMIS_OI.My.MyProject.Forms.FrmBarCodeEinrichten
+        Assert.True(dlg.Visible)
+        dlg.TbStartCodeInput.Text = sample
+        Shot("FrmBarCodeEinrichten")
+        dlg.GetType().GetMethod("OkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dlg, Nothing)
+        Return CStr(grid("Barcode_Einzell", 0).Value)
     End Function
 
     <Fact>
-    Public Sub J21_BarcodeTextBox_StartsTheRoutineOfTheRowAndWritesTheSplitValues()
-        Dim folder = NewSettingsFolder()
-        Routine(folder, "ASSIGN/RUNTYPE=""""", "ASSIGN/PARTNO=""""", "ASSIGN/SERIAL=""""", "DIM/D1,10,10.01,0.05,0.05")
-        Dim host As New PCDLRN.Application()
-        Dim main = SingleRunMain(folder, "P100")
-        BarcodeSplitParameter = New Trennmuster With {.MusterType = MusterTypes.NachTrennzeichen, .TrennString = "-", .VariablenAnzahl = 2,
-            .VariablenIDs = {"PARTNO", "SERIAL"}, .VariablenNummern = {"1", ""}}
-        Dim boxes = ClosingMessageBoxes(Sub()
-                                            main.tbxBarkodeStart.Text = "P100-SN42"
-                                            WaitFor(Function() host.ActivePartProgram IsNot Nothing AndAlso Assigned(host.ActivePartProgram, "SERIAL") = """SN42""")
-                                        End Sub)
+    Public Sub J21_BarcodeSplitRules_SetupDialogStoresTheStartCodeTheScanLooksUp()
+        SingleRunRow("")
+        APPSetting.BarcodeNichtSplitten = False
+        Dim boxes = ClosingMessageBoxes(
+            Sub()
+                BarcodeSplitParameter = New Trennmuster With {.MusterType = MusterTypes.NachTrennzeichen, .TrennString = "-", .VariablenAnzahl = 3,
+                    .VariablenIDs = {"PARTNO", "SERIAL", "LOT"}, .VariablenNummern = {"2", "1", ""}, .AbschnittsLaenge = {"", "", ""}, .AbschnittStart = {"", "", ""}}
+                Assert.Equal("SN42P100", SetUpBarcode("P100-SN42-L7"))
+                Assert.Equal("SN42P100", CStr(Run("StartstringErmitteln", "P100-SN42-L7")))
+                Assert.Equal({"P100", "SN42", "L7"}, BarcodeSplitParameter.VariablenWert)
+                BarcodeSplitParameter = New Trennmuster With {.MusterType = MusterTypes.NachLaenge, .TrennString = "-", .VariablenAnzahl = 3,
+                    .VariablenIDs = {"PARTNO", "SERIAL", "LOT"}, .VariablenNummern = {"1", "", "2"}, .AbschnittStart = {"1", "5", "9"}, .AbschnittsLaenge = {"4", "4", "2"}}
+                Assert.Equal("P100L7", SetUpBarcode("P100SN42L7"))
+                Assert.Equal("P100L7", CStr(Run("StartstringErmitteln", "P100SN42L7")))
+                Assert.Equal({"P100", "SN42", "L7"}, BarcodeSplitParameter.VariablenWert)
+            End Sub)
         Assert.Empty(boxes)
-        Assert.Equal("""P100""", Assigned(host.ActivePartProgram, "PARTNO"))
-        Assert.Equal("""EINFACHLAUF""", Assigned(host.ActivePartProgram, "RUNTYPE"))
-        Assert.Equal("", main.tbxBarkodeStart.Text)
+    End Sub
+
+    ''' <summary>Starts part.prg as a single run from row 0, as the program's starts do, and pumps until the host runs it.</summary>
+    Private Function StartRun(host As PCDLRN.Application) As PCDLRN.PartProgram
+        SingleRunRow("")
+        ProgrammVerzeichnis = Path.Combine(Folder, "part.prg")
+        Field("StartRowSingleType") = 0
+        APPSetting.WirdGemessen = True
+        Main.MessungVorbereiten()
+        WaitFor(Function() CBool(Field("IsAfterOnStartEvent")) OrElse Not APPSetting.WirdGemessen)
+        Return host.ActivePartProgram
+    End Function
+
+    <Fact>
+    Public Sub J22_ExecutionControl_CommentPromptIsMirroredAndAnsweredByContinue()
+        Routine("COMMENT/INPUT,Serial number?", "DIM/D1,10,10.01,0.05,0.05")
+        Dim host As New PCDLRN.Application()
+        APPSetting.APP_Minimieren = True
+        Dim pp As PCDLRN.PartProgram = Nothing
+        Dim boxes = ClosingMessageBoxes(
+            Sub()
+                pp = StartRun(host)
+                Assert.True(WaitFor(Function() Main.tbxMeinKommentar.Visible))
+                Assert.True(Main.butContinue.Visible AndAlso Main.butCancel.Visible)
+                Assert.False(Main.butStop.Visible)
+                Main.tbxMeinKommentar.Text = "SN-4711"
+                Run("ButContinue_Click", Main.butContinue, EventArgs.Empty)
+                WaitFor(Function() Not APPSetting.WirdGemessen)
+            End Sub)
+        Assert.Empty(boxes)
+        Assert.Equal("SN-4711", pp.Commands.Item(1).CommentCommand.Input)
+        Assert.False(Main.tbxMeinKommentar.Visible)
+        Assert.Equal(MessauftragErgfolgreich, Main.StatusText.Text)
+    End Sub
+
+    <Fact>
+    Public Sub J23_ResultRating_DimensionAboveTheWarnLimitColoursTheRowCritical()
+        Routine("DIM/D1,10,10.01,0.05,0.05", "DIM/D2,20,20.04,0.05,0.05")
+        Dim host As New PCDLRN.Application()
+        APPSetting.WarnGrenze = "50"
+        Dim boxes = ClosingMessageBoxes(
+            Sub()
+                StartRun(host)
+                WaitFor(Function() Not APPSetting.WirdGemessen)
+            End Sub)
+        Assert.Empty(boxes)
+        Assert.Equal(EnumResult.Critical, APPSetting.Result)
+        Assert.Equal(APPSetting.FarbeGemessen_CritEinzel, Main.dgvMessauftragEinzell.Rows(0).DefaultCellStyle.BackColor)
+    End Sub
+
+    <Fact>
+    Public Sub J24_HostProcess_RestartedAfterTheSetNumberOfRoutinesThenTheRoutineRuns()
+        Routine("ASSIGN/RUNTYPE=""""", "DIM/D1,10,10.01,0.05,0.05")
+        Dim host As New PCDLRN.Application()
+        APPSetting.ShutDownCounter = 2
+        APPSetting.PartProgramStartCounter = 2
+        APPSetting.WaitTimeOnStartPCDMIS = 1
+        Dim boxes = ClosingMessageBoxes(
+            Sub()
+                StartRun(host)
+                Assert.True(WaitFor(Function() File.Exists(Path.Combine(Folder, "LastUsedPCDMISVersion.txt"))))
+                WaitFor(Function() APPSetting.PartProgramStartCounter = 1 AndAlso Not APPSetting.WirdGemessen, 20000)
+            End Sub)
+        Assert.Empty(boxes)
+        Assert.Equal(1, APPSetting.PartProgramStartCounter)
+        Assert.Same(host, PCD.App)
+        Assert.Equal(MessauftragErgfolgreich, Main.StatusText.Text)
+        ' The routine open in the host is closed from the file menu.
+        Assert.True(Main.LoadRoutine(Path.Combine(Folder, "part.prg"), False))
+        Assert.Equal(1, host.PartPrograms.Count)
+        Run("ProgrammSchließenMenu_Click", Main.ProgrammSchließenMenu, EventArgs.Empty)
+        Assert.Equal(0, host.PartPrograms.Count)
+    End Sub
+
+    <Fact>
+    Public Sub J25_AbortHandling_InterruptedRoutineOffersTheAbortOptionsAndAbortEndsTheRun()
+        Dim prg = Routine("DIM/D1,10,10.01,0.05,0.05")
+        Dim host As New PCDLRN.Application()
+        APPSetting.Lauftyp = "Mehrfachlauf"
+        Freigabe = False
+        APPSetting.AbortOptionsMulti = New AbortOptions_ With {.Restart = True, .NextMR = True, .Abort = True}
+        Dim dlg = PCDMIS_OI.My.MyProject.Forms.FrmBeimPPAbbruch
+        Dim boxes = ClosingMessageBoxes(
+            Sub()
+                Assert.True(Main.LoadRoutine(prg, False))
+                ' What the host's end event does for a cancelled routine.
+                ProgrammAbgebrochenManuellGeschlossen = True
+                Main.TimerProgrammAngehalten.Start()
+                Assert.True(WaitFor(Function() dlg.Visible))
+                Assert.True(dlg.BtRestart.Visible AndAlso dlg.BtNext.Visible AndAlso dlg.BtAbort.Visible)
+                Shot("FrmBeimPPAbbruch")
+                dlg.GetType().GetMethod("BtAbort_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dlg, {dlg.BtAbort, EventArgs.Empty})
+                Application.DoEvents()
+            End Sub)
+        Assert.Empty(boxes)
+        Assert.Equal(0, host.PartPrograms.Count)
+        Assert.False(dlg.Visible)
+        Assert.Equal(MessauftragWurdeUnterbrochen, Main.StatusText.Text)
+        Assert.False(APPSetting.WirdGemessen)
     End Sub
 
 End Class

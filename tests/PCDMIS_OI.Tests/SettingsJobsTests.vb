@@ -2,29 +2,195 @@ Imports System.Reflection
 
 Public Class SettingsJobsTests
 
-    ''' <summary>Calls a (private) handler or routine of the main window as the program does.</summary>
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    ''' <summary>Calls a (private) handler or routine as the program does.</summary>
     Private Shared Function Run(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(target, args)
+        Return target.GetType().GetMethod(name, Flags).Invoke(target, args)
+    End Function
+
+    ''' <summary>
+    ''' The main window as it stands after a start behind the licence check: the settings folder of
+    ''' NewSettingsFolder chosen as the ini store and read, then the start settings. Its Load (the
+    ''' licence check) is taken off, as the program shows the window from dialogs and WriteError.
+    ''' </summary>
+    Private Shared Function Started() As FrmHaupt
+        Dim main = MainForm()
+        RemoveHandler main.Load, DirectCast([Delegate].CreateDelegate(GetType(EventHandler), main, GetType(FrmHaupt).GetMethod("Frm_Haupt_Load", Flags)), EventHandler)
+        MainKey = "PCDMIS-OI\"
+        SaveSetting(MainKey, "\Settings\", "APPEinstellungenPfadWaehlbar", "True")
+        SaveSetting(MainKey, "\Settings\", "FolderAlleEinstellungen", APPSetting.FolderAlleUserEinstellungen)
+        ClosingMessageBoxes(Sub()
+                                Run(main, "UserRights")
+                                EinstellungenLesen()
+                                main.StarteinstellungenHauptForm()
+                            End Sub)
+        main.TimerStarttimer.Stop()
+        main.Hide()
+        Return main
     End Function
 
     <Fact>
-    Public Sub J4_SettingsMenu_OpensTheSettingsDialogWithItsTabs()
-        NewSettingsFolder()
-        Dim main = MainForm()
+    Public Sub J4_SettingsMenu_OpensTheSettingsDialogAndOkSavesIt()
+        Dim folder = NewSettingsFolder()
+        File.WriteAllText(folder & "DefinedStartOffsets.json", "{""Defined"":{""StartOffsets"":[{""ID"":""A1"",""X"":1.5,""Y"":2,""Z"":0}]}}")
+        Dim main = Started()
         Freigabe = True
-        Dim boxes = ClosingMessageBoxes(Sub() Run(main, "EinstellungenMenu_Click", main.EinstellungenMenu, EventArgs.Empty))
         Dim dlg = PCDMIS_OI.My.MyProject.Forms.FrmEinstellungen
+        Assert.Empty(ClosingMessageBoxes(Sub() Run(main, "EinstellungenMenu_Click", main.EinstellungenMenu, EventArgs.Empty)))
+        Assert.True(dlg.Visible)
+        Assert.Equal(6, dlg.tabsEinstellungen.TabPages.Count)
+        Assert.True(dlg.RbFile.Checked)
+        Assert.StartsWith(folder, dlg.TbEinstellungenpfad.Text)
+        Assert.Equal("A1", dlg.DgvStartOffsets.Rows(0).Cells("ID").Value)
+
+        dlg.chk_APPImmerVorne.Checked = True
+        PCD.App = New PCDLRN.Application()
+        Assert.Empty(ClosingMessageBoxes(Sub() Run(dlg, "But_Uebernehmen_Click", dlg, EventArgs.Empty)))
+        Assert.False(dlg.Visible)
+        Assert.True(main.Visible)
+        main.Hide()
+        Assert.Contains("APPImmerVorne=True", File.ReadAllLines(folder & "PCDMIS-OI.ini"))
+    End Sub
+
+    <Fact>
+    Public Sub J4_SettingsRoundTrip_Registry()
+        NewSettingsFolder()
+        Started()
+        APPSetting.APPEinstellungenPfadWaehlbar = False
+        APPSetting.APPImmerVorne = True
+        APPSetting.FarbeNichtMessen = Drawing.Color.FromArgb(255, 1, 2, 3)
+        ClosingMessageBoxes(Sub() EinstellungenSchreiben())
+        APPSetting.APPImmerVorne = False
+        APPSetting.FarbeNichtMessen = Drawing.Color.White
+        APPSetting.APPEinstellungenPfadWaehlbar = True
+
+        Assert.Empty(ClosingMessageBoxes(Sub() EinstellungenLesen()))
+
+        Assert.False(APPSetting.APPEinstellungenPfadWaehlbar)
+        Assert.True(APPSetting.APPImmerVorne)
+        Assert.Equal(Drawing.Color.FromArgb(255, 1, 2, 3).ToArgb, APPSetting.FarbeNichtMessen.ToArgb)
+        SaveSetting(MainKey, "\Settings\", "APPEinstellungenPfadWaehlbar", "True")
+    End Sub
+
+    <Fact>
+    Public Sub J4_SettingsRoundTrip_IniFile()
+        Dim folder = NewSettingsFolder()
+        Started()
+        APPSetting.PCDMIS_AutoStart = True
+        APPSetting.FarbeNichtMessen = Drawing.Color.FromArgb(255, 4, 5, 6)
+        ClosingMessageBoxes(Sub() EinstellungenSchreiben())
+        APPSetting.PCDMIS_AutoStart = False
+        APPSetting.FarbeNichtMessen = Drawing.Color.White
+
+        Assert.Empty(ClosingMessageBoxes(Sub() EinstellungenLesen()))
+
+        Assert.True(File.Exists(folder & "PCDMIS-OI.ini"))
+        Assert.True(APPSetting.PCDMIS_AutoStart)
+        Assert.Equal(Drawing.Color.FromArgb(255, 4, 5, 6).ToArgb, APPSetting.FarbeNichtMessen.ToArgb)
+    End Sub
+
+    <Fact>
+    Public Sub J6_Logging_WritesDebugTxtOperatorInterfaceLogAndPPLog()
+        Dim folder = NewSettingsFolder()
+        Dim main = Started()
+        DebugMode = True
+        WriteLogFile("J6 log line")
+        DebugMode = False
+        Assert.Contains("PRC: J6_Logging_WritesDebugTxtOperatorInterfaceLogAndPPLog; J6 log line", File.ReadAllText(LogFileName))
+
+        Dim boxes = ClosingMessageBoxes(Sub() WriteError("J6 error text", True, False))
+        main.Hide()
+        Assert.Single(boxes)
+        Assert.Contains("J6 error text", File.ReadAllText(folder & "Debug.txt"))
+
+        APPSetting.LogDateiSchreiben = True
+        StartArt = "Manual-Singles"
+        BenutzerName = "tester"
+        Run(main, "LogProgrammSchreiben", "C:\Parts\J6.PRG")
+        Assert.Matches("Manual-Singles    tester +C:\\Parts\\J6.PRG \(", File.ReadAllText(folder & "PP.log"))
+    End Sub
+
+    ''' <summary>Answers each plain dialog (the password prompt) with the given entries and OK.</summary>
+    Private Shared Function Answering(action As Action, ParamArray entries() As String) As List(Of String)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If f.GetType() Is GetType(Form) AndAlso f.AcceptButton IsNot Nothing Then
+                                       Dim boxes = f.Controls.OfType(Of TextBox).ToList()
+                                       For i = 0 To boxes.Count - 1 : boxes(i).Text = entries(i) : Next
+                                       DirectCast(f.AcceptButton, Button).PerformClick()
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
         Try
-            Application.DoEvents()
-            Assert.Empty(boxes)
-            Assert.True(dlg.Visible)
-            Assert.True(CBool(dlg.GetType().GetField("FormLoaded", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dlg)))
-            Assert.True(dlg.tabsEinstellungen.TabPages.Count >= 5)
-            Assert.Equal(2, dlg.tabsEinstellungen.SelectedIndex)
-            System.Diagnostics.Process.Start("import", "-window root /tmp/shots/FrmEinstellungen.png").WaitForExit()
+            Return ClosingMessageBoxes(action)
         Finally
-            dlg.Hide()
-            dlg.Dispose()
+            t.Dispose()
         End Try
+    End Function
+
+    <Fact>
+    Public Sub J13_SecurityPassword_ReleasesTheLockOfAListRow()
+        Dim folder = NewSettingsFolder()
+        File.WriteAllText(folder & "EinzellaufEinrichtung.ini", "J13;C:\Parts\J13.PRG;;;0" & vbCrLf)
+        Dim main = Started()
+        APPSetting.EinstellungenPasswort = "geheim"
+        Freigabe = False
+        main.RegisterKarten.SelectedTab = main.EinzelllaufRegister
+        main.dgvMessauftragEinzell.CurrentCell = main.dgvMessauftragEinzell.Rows(0).Cells("Programm_Einzell")
+        Dim row = main.dgvMessauftragEinzell.Rows(0)
+        Dim lockRow = Sub() Run(main, "ProgrammSperrenEndsperrenMenu_Click", main.ProgrammSperrenEndsperrenMenu, EventArgs.Empty)
+
+        Assert.Single(Answering(Sub() Run(main, "SicherheitMenu_Click", main.SicherheitMenu, EventArgs.Empty), "falsch"))
+        lockRow()
+        Assert.False(Freigabe)
+        Assert.NotEqual(APPSetting.FarbeGesperrt, row.DefaultCellStyle.ForeColor)
+
+        Assert.Empty(Answering(Sub() Run(main, "SicherheitMenu_Click", main.SicherheitMenu, EventArgs.Empty), "geheim"))
+        lockRow()
+        Assert.True(Freigabe)
+        Assert.Equal(APPSetting.FarbeGesperrt, row.DefaultCellStyle.ForeColor)
+        Assert.True(GeladeneListeGeaendert)
+        lockRow()
+        Assert.Equal(APPSetting.FarbeFrei, row.DefaultCellStyle.ForeColor)
+    End Sub
+
+    <Fact>
+    Public Sub J28_ProcessWatchList_ShowsTheListedProcessUntilItEnds()
+        Dim folder = NewSettingsFolder()
+        File.WriteAllText(folder & "ProcessList.prl", "PCDQDAS" & vbCrLf)
+        Dim main = Started()
+        Dim setup = PCDMIS_OI.My.MyProject.Forms.FrmListeDerProzesseEinrichten
+        Assert.Empty(ClosingMessageBoxes(Sub()
+                                             setup.Show()
+                                             With setup.grt_ProzesslisteEinrichtung
+                                                 .RowCount += 1
+                                                 .Rows(.RowCount - 2).Cells("Liste").Value = "j28watch"
+                                             End With
+                                             Run(setup, "OK_Button_Click", setup, EventArgs.Empty)
+                                         End Sub))
+        PCDMIS_OI.My.MyProject.Forms.FrmEinstellungen.Close()
+        Assert.Equal({"PCDQDAS", "j28watch"}, File.ReadAllLines(folder & "ProcessList.prl"))
+
+        File.WriteAllText(folder & "J28.PRG", "DIM/D1,1,1,0.1,0.1" & vbCrLf)
+        PCD.Part = New PCDLRN.Application().PartPrograms.Open(folder & "J28.PRG", "CMM1")
+        File.Copy("/bin/sleep", folder & "j28watch")
+        Dim sleeper = Diagnostics.Process.Start(folder & "j28watch", "60")
+        Dim shown = PCDMIS_OI.My.MyProject.Forms.FrmAnzeigeDerProzesse
+        Try
+            Assert.Empty(ClosingMessageBoxes(Sub() Run(main, "TimerProgrammEndeEinfachlauf_Tick", main.TimerProgrammEndeEinfachlauf, EventArgs.Empty)))
+            Assert.True(shown.Visible)
+            Assert.Equal({"j28watch.exe"}, shown.lbxProzesse.Items.Cast(Of String))
+            Assert.True(main.TimerProgrammEndeEinfachlauf.Enabled)
+        Finally
+            sleeper.Kill()
+            sleeper.WaitForExit()
+        End Try
+        Assert.Empty(ClosingMessageBoxes(Sub() Run(main, "TimerProgrammEndeEinfachlauf_Tick", main.TimerProgrammEndeEinfachlauf, EventArgs.Empty)))
+        main.TimerProzesseGeschlossenEinfachlauf.Stop()
+        Assert.False(shown.Visible)
+        Assert.False(main.TimerProgrammEndeEinfachlauf.Enabled)
     End Sub
 End Class
