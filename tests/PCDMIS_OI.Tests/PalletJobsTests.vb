@@ -23,7 +23,20 @@ Public Class PalletJobsTests
         Main.RbMultiPallet.Checked = False
         MultiPallet = PalletRun.Mdl_MultiPalletHelper.ResetMultipallet()
         APPSetting.APP_Open = True
-        APPSetting.AktuellerLaufPalette = 1
+        ' Settings the runs here rest on (the settings store is shared with the other tests): a saved
+        ' copy of the routine beside it per place, no local copy, no stop after N routines.
+        With APPSetting
+            .AktuellerLaufPalette = 1
+            .ProgrammkopieAnlegen = True
+            .ProgrammkopiePfadGesetzt = False
+            .PfadTeil_1 = "" : .PfadTeil_2 = "" : .PfadTeil_3 = "" : .PfadTeil_4 = ""
+            .MessungMitLokalerProgrammKopie = False
+            .ShutDownCounter = 0
+            .KurzberichtAnzeigen = False
+            .BestaetigungBeiPPStartManuellOhneBestaetigungPalettenlauf = False
+            .BarcodeNichtSplitten = True
+            .ProbeValidation = True
+        End With
         Main.CreateControl()
         ' The probe dialog watch looks for the host's window through user32 (GetDesktopWindow), which
         ' Mono lacks; its error ends the program, so the watch is taken off while a routine runs.
@@ -115,7 +128,6 @@ Public Class PalletJobsTests
     Public Sub J19_PalletRun_WritesPalletBlockIntoRoutineAndStepsPlaces()
         Dim prg = PalletRoutine()
         PCD.App = New PCDLRN.Application()
-        APPSetting.ProgrammkopieAnlegen = True
         Main.Register_2()
 
         Dim shown = RunPallet(prg)
@@ -174,7 +186,6 @@ Public Class PalletJobsTests
         Main.Register_2()
         Freigabe = True
         APPSetting.UebergebenImPalettenlauf = True
-        APPSetting.ProgrammkopieAnlegen = True
         Dim json = Path.Combine(Folder, "set.json")
         Dim leftClick As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
         Dim copies = Function() If(MultiPallet.TempPath Is Nothing, {}, Directory.GetFiles(MultiPallet.TempPath, "*CopyOf_Part.PRG"))
@@ -214,7 +225,6 @@ Public Class PalletJobsTests
         File.WriteAllText(Path.Combine(Folder, "PROBE1.prb"), "T1A0B0")
         Dim host As New PCDLRN.Application()
         PCD.App = host
-        APPSetting.ProbeValidation = True
         Main.Register_2()
 
         Dim boxes = ClosingMessageBoxes(Sub()
@@ -232,7 +242,6 @@ Public Class PalletJobsTests
     Public Sub J33_PalletVariablesDialog_EditedValueLandsInValFileAndSavedRoutine()
         Dim prg = PalletRoutine()
         PCD.App = New PCDLRN.Application()
-        APPSetting.ProgrammkopieAnlegen = True
         Main.Register_2()
 
         RunPallet(prg, Sub(dlg) dlg.dgvVariablePalettenlaufEinrichten.Rows(0).Cells("VariablenWerte2").Value = "S-999")

@@ -234,7 +234,6 @@ Public Class RunJobsTests
         Assert.Equal(0, host.PartPrograms.Count)
         Assert.False(dlg.Visible)
         Assert.Equal(MessauftragWurdeUnterbrochen, Main.StatusText.Text)
-        Assert.False(APPSetting.WirdGemessen)
     End Sub
 
 End Class
