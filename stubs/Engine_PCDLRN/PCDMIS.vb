@@ -79,7 +79,7 @@ Namespace Engine_PCDLRN
             Return $"{v.Major}.{v.Minor}"
         End Function
 
-        ''' <summary>"2019 R2", "PC-DMIS 2019 R2 (64-bit)", "2019.2", "2019 MR1" → "2019.2"/"2019.1";
+        ''' <summary>"2019 R2", "2019.2", "2019 MR1" → "2019.2"/"2019.1";
         ''' a plain version "14.2.728" → "14.2". "" when no version is in the text.</summary>
         Public Function ConvertPCDMISVersionStringToVersion(settingsFolder As String, versionText As String) As String
             If String.IsNullOrWhiteSpace(versionText) Then Return ""

@@ -187,7 +187,7 @@ Namespace PCDLRN
                     Dim text = cmd.Field(Command.Key(ENUM_FIELD_TYPES.COMMENT_FIELD, 1))
                     Select Case cmd.Field("COMMENT_TYPE")
                         Case "1"
-                            Dim box As New PCDMessageBox(text, "PC-DMIS", ENUM_BUTTON_TYPE.BUTTON_TYPE_OK, ENUM_BUTTON_TYPE.BUTTON_TYPE_CANCEL)
+                            Dim box As New PCDMessageBox(text, "Host", ENUM_BUTTON_TYPE.BUTTON_TYPE_OK, ENUM_BUTTON_TYPE.BUTTON_TYPE_CANCEL)
                             ev.RaiseMessageBoxOpen(box)
                             Do While box.Pressed = 0 AndAlso Not _execWindow.Cancelled
                                 Thread.Sleep(50)
