@@ -30,9 +30,9 @@ Module Mdl_SettingsRegistry
             ' sets the same section.
             SubKey = "\Settings\"
 
-            ' The text colours of a released and a locked list row (lock state of a row).
-            APPSetting.FarbeFrei = Drawing.Color.White
-            APPSetting.FarbeGesperrt = Drawing.Color.Gray
+            ' The text colours of a released (dark yellow) and a locked (light green) list row.
+            APPSetting.FarbeFrei = Drawing.Color.DarkGoldenrod
+            APPSetting.FarbeGesperrt = Drawing.Color.LightGreen
 
             ' All five start and import paths fall back to the all-user settings folder when the
             ' key is absent or empty.
