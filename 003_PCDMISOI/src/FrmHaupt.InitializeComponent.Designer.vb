@@ -8,6 +8,7 @@ Partial Class FrmHaupt
         Me.MenuLeiste = New System.Windows.Forms.MenuStrip()
         Me.DateiMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ProgrammStartenMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuStartMessungErneut = New System.Windows.Forms.ToolStripMenuItem()
         Me.PalettenprogrammStartenMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ProgrammSchließenMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.KonfigurierenMenu = New System.Windows.Forms.ToolStripMenuItem()
@@ -267,9 +268,11 @@ Partial Class FrmHaupt
         '
         'DateiMenu
         '
-        Me.DateiMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ProgrammStartenMenu, Me.PalettenprogrammStartenMenu, Me.ProgrammSchließenMenu, Me.KonfigurierenMenu, Me.SpracheMenu, Me.BeendenMenu})
+        Me.DateiMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ProgrammStartenMenu, Me.MenuStartMessungErneut, Me.PalettenprogrammStartenMenu, Me.ProgrammSchließenMenu, Me.KonfigurierenMenu, Me.SpracheMenu, Me.BeendenMenu})
         Me.DateiMenu.Name = "DateiMenu"
         Me.ProgrammStartenMenu.Name = "ProgrammStartenMenu"
+        Me.MenuStartMessungErneut.Name = "MenuStartMessungErneut"
+        Me.MenuStartMessungErneut.Text = "Measure again"
         Me.PalettenprogrammStartenMenu.Name = "PalettenprogrammStartenMenu"
         Me.PalettenprogrammStartenMenu.Visible = False
         Me.ProgrammSchließenMenu.Name = "ProgrammSchließenMenu"
