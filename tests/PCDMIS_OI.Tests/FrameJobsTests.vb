@@ -241,14 +241,6 @@ Public Class FrameJobsTests
     <Fact>
     Public Sub J12_TabsAndViews_SetMenusRunTypeAndTitle()
         Dim main = Shown()
-        Directory.CreateDirectory("/tmp/shots")
-        Dim shot = Sub(name As String)
-                       For i = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(10) : Next
-                       Try
-                           Process.Start("import", $"-window root /tmp/shots/main_{name}.png").WaitForExit()
-                       Catch ex As ComponentModel.Win32Exception
-                       End Try
-                   End Sub
         Try
             APPSetting.APP_Open = True
             main.Show()
@@ -261,7 +253,6 @@ Public Class FrameJobsTests
             main.rbt_AnsichtListen.Checked = True
             Assert.True(main.dgvMessauftragListen.Visible)
             Assert.False(main.dgvMessauftragMehrfachlauf.Visible)
-            shot("multiple")
             main.rbt_AnsichtListe.Checked = True
             Assert.True(main.dgvMessauftragMehrfachlauf.Visible)
 
@@ -270,16 +261,13 @@ Public Class FrameJobsTests
             Assert.False(main.OeffnenMenu.Available)
             Assert.True(main.LblPallet.Font.Bold)
             Assert.False(main.LblSingle.Font.Bold)
-            shot("pallet")
 
             mdlTabControl.LblTabs_Click(main.LblSingle, EventArgs.Empty)
             Assert.Same(main.EinzelllaufRegister, main.RegisterKarten.SelectedTab)
             Assert.Equal("Einfachlauf", APPSetting.Lauftyp)
             Assert.True(main.ProgrammStartenMenu.Available)
             Assert.StartsWith(NewTitle(""), main.Text)
-            shot("single")
             main.RegisterKarten.SelectedTab = main.RemotePanelRegister
-            shot("remote")
         Finally
             APPSetting.APP_Open = False
             Done(main)

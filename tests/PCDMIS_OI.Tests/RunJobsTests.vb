@@ -65,12 +65,6 @@ Public Class RunJobsTests
         APPSetting.Lauftyp = "Einfachlauf"
     End Sub
 
-    Private Shared Sub Shot(name As String)
-        WaitFor(Function() False, 300)
-        Directory.CreateDirectory("/tmp/shots")
-        Process.Start("import", $"-window root /tmp/shots/{name}.png").WaitForExit()
-    End Sub
-
     Private Shared Function Assigned(pp As PCDLRN.PartProgram, name As String) As String
         For i = 1 To pp.Commands.Count
             Dim f = pp.Commands.Item(i).FlowControlCommand
@@ -113,7 +107,6 @@ Public Class RunJobsTests
         Dim dlg = PCDMIS_OI.My.MyProject.Forms.FrmBarCodeEinrichten
         Assert.True(dlg.Visible)
         dlg.TbStartCodeInput.Text = sample
-        Shot("FrmBarCodeEinrichten")
         dlg.GetType().GetMethod("OkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dlg, Nothing)
         Return CStr(grid("Barcode_Einzell", 0).Value)
     End Function
@@ -226,7 +219,6 @@ Public Class RunJobsTests
                 Main.TimerProgrammAngehalten.Start()
                 Assert.True(WaitFor(Function() dlg.Visible))
                 Assert.True(dlg.BtRestart.Visible AndAlso dlg.BtNext.Visible AndAlso dlg.BtAbort.Visible)
-                Shot("FrmBeimPPAbbruch")
                 dlg.GetType().GetMethod("BtAbort_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dlg, {dlg.BtAbort, EventArgs.Empty})
                 Application.DoEvents()
             End Sub)
