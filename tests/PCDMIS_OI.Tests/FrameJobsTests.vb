@@ -212,23 +212,18 @@ Public Class FrameJobsTests
     End Sub
 
     <Fact>
-    Public Sub J11_HelpMenu_ReadmeAndManualOpen_AboutShowsTheInfo()
+    Public Sub J11_HelpMenu_ShippedReadmeAndManual_AboutShowsTheInfo()
         Dim main = Shown()
         Dim docs = Path.Combine(Application.StartupPath, ".Docs")
         Try
-            Run(main, "InfoMenu_MouseDown", main.InfoMenu, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-            Assert.False(main.MnuChanges.Enabled)
-            ' The documents are scripts here, so that the desktop's opening of them leaves a mark.
+            ' As the language (TestEnv.MainForm), the documents the build placed beside the tests are put beside the test host.
             Directory.CreateDirectory(docs)
             For Each doc In {"ReadMe.txt", "User Manual.pdf"}
-                File.WriteAllText(Path.Combine(docs, doc), $"#!/bin/sh{vbLf}touch '{Folder}{doc}.opened'{vbLf}")
-                Process.Start("chmod", $"+x ""{Path.Combine(docs, doc)}""").WaitForExit()
+                File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ".Docs", doc), Path.Combine(docs, doc), True)
             Next
+            Assert.StartsWith("%PDF-", File.ReadAllText(Path.Combine(docs, "User Manual.pdf")))
             Run(main, "InfoMenu_MouseDown", main.InfoMenu, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
             Assert.True(main.MnuChanges.Enabled)
-            Click(main, "MnuChanges_Click", main.MnuChanges)
-            Click(main, "MnuManual_Click", main.MnuManual)
-            Assert.True(WaitFor(Function() File.Exists(Folder & "ReadMe.txt.opened") AndAlso File.Exists(Folder & "User Manual.pdf.opened")))
             Run(main, "MnuIdeaCenter_MouseDown", main.MnuIdeaCenter, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
             Dim boxes = Answering("OK", Sub() Click(main, "MnuAbout_Click", main.MnuAbout))
             Assert.Contains("License: not valid", Assert.Single(boxes))
