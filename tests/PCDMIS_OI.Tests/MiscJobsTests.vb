@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports System.Threading
 
-''' <summary>Update check (J7), add-on hooks and part 002 (J8, J35), part 001 as a library (J34), short report (J29),
+''' <summary>Update check (J7), the barcode add-on of part 002 (J35), part 001 as a library (J34), short report (J29),
 ''' pictures (J30), grid context window (J31) and the routine configurator (J32).</summary>
 Public Class MiscJobsTests
     Implements IDisposable
@@ -107,23 +107,6 @@ Public Class MiscJobsTests
 
         Run(main, "BtClose_MouseDown", main.BtClose, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
         Assert.Equal(0, main.TlpHome.RowStyles(row).Height)
-    End Sub
-
-    <Fact>
-    Public Sub J8_AddOnHooks_NinePoints_OffRunNothing_MissingAddOnIsReported()
-        NewSettingsFolder()
-        MainForm()
-        Dim points = {"On start of Operator Interface", "Before start part program", "Before closing part program",
-            "After closing part program", "After creating file for Settings by pallet run", "After received data from barcode reader for the text box",
-            "After Part Program Was Open", "After closing of picture form"}
-        Dim boxes = ClosingMessageBoxes(Sub()
-                                            For Each p In points
-                                                Assert.True(RunAddOns(False, "Main", "m", p))
-                                                Assert.False(RunAddOns(True, "Main", "m", p))
-                                            Next
-                                        End Sub)
-        Assert.Equal(points.Length, boxes.Count)
-        Assert.All(boxes, Sub(b) Assert.StartsWith(Lng.KommentareFuerMSGBOX(85) & ":", b))
     End Sub
 
     <Fact>

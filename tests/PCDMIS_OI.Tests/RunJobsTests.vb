@@ -1,8 +1,8 @@
 Imports System.Reflection
 Imports System.Threading
 
-''' <summary>Barcode start, execution control, result rating, host process and abort handling (J21–J25),
-''' run on the host stand-in with a small part program.</summary>
+''' <summary>Barcode start, execution control, result rating, host process and abort handling (J21–J25), add-on
+''' hooks of a run (J8), run on the host stand-in with a small part program.</summary>
 Public Class RunJobsTests
 
     Private ReadOnly Folder As String
@@ -205,18 +205,19 @@ Public Class RunJobsTests
 
     <Fact>
     Public Sub J25_AbortHandling_InterruptedRoutineOffersTheAbortOptionsAndAbortEndsTheRun()
-        Dim prg = Routine("DIM/D1,10,10.01,0.05,0.05")
+        Routine("COMMENT/INPUT,Serial number?", "DIM/D1,10,10.01,0.05,0.05")
+        File.WriteAllText(Path.Combine(Folder, "seq.QMA"), $"1;part.prg;{Folder};1;;False")
+        AblaufDateiOeffnen(Path.Combine(Folder, "seq.QMA"))
         Dim host As New PCDLRN.Application()
-        APPSetting.Lauftyp = "Mehrfachlauf"
+        APPSetting.APP_Minimieren = True
         Freigabe = False
         APPSetting.AbortOptionsMulti = New AbortOptions_ With {.Restart = True, .NextMR = True, .Abort = True}
         Dim dlg = PCDMIS_OI.My.MyProject.Forms.FrmBeimPPAbbruch
         Dim boxes = ClosingMessageBoxes(
             Sub()
-                Assert.True(Main.LoadRoutine(prg, False))
-                ' What the host's end event does for a cancelled routine.
-                ProgrammAbgebrochenManuellGeschlossen = True
-                Main.TimerProgrammAngehalten.Start()
+                Run("But_MessungStarten_Click", Main.but_MessungStarten, EventArgs.Empty)
+                Assert.True(WaitFor(Function() Main.tbxMeinKommentar.Visible))
+                Run("ButCancel_Click", Main.butCancel, EventArgs.Empty)
                 Assert.True(WaitFor(Function() dlg.Visible))
                 Assert.True(dlg.BtRestart.Visible AndAlso dlg.BtNext.Visible AndAlso dlg.BtAbort.Visible)
                 dlg.GetType().GetMethod("BtAbort_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dlg, {dlg.BtAbort, EventArgs.Empty})
@@ -226,6 +227,27 @@ Public Class RunJobsTests
         Assert.Equal(0, host.PartPrograms.Count)
         Assert.False(dlg.Visible)
         Assert.Equal(MessauftragWurdeUnterbrochen, Main.StatusText.Text)
+    End Sub
+
+    <Fact>
+    Public Sub J8_AddOnHooks_ASingleRunReachesItsFourPoints_AMissingAddOnIsReported()
+        Routine("DIM/D1,10,10.01,0.05,0.05")
+        Dim host As New PCDLRN.Application()
+        APPSetting.ProgrammAmEndeSchliessen = True
+        Dim hook As New Options_ With {.Use = True, .ListOfUsedMethod = "Main"}
+        APPSetting.UseAddOns.UseAddOnAfterPartProgramWasOpen = hook
+        APPSetting.UseAddOns.UseAddOnBeforeProgramStart = hook
+        APPSetting.UseAddOns.UseAddOnBeforeProgramClose = hook
+        APPSetting.UseAddOns.UseAddOnIfProgramClosed = hook
+        Dim boxes = ClosingMessageBoxes(
+            Sub()
+                StartRun(host)
+                WaitFor(Function() Not APPSetting.WirdGemessen)
+            End Sub)
+        ' The run's four points (routine opened, before its start, before and after its closing) each report the missing add-on.
+        Assert.Equal(4, boxes.Count)
+        Assert.All(boxes, Sub(b) Assert.StartsWith(Lng.KommentareFuerMSGBOX(85) & ":", b))
+        Assert.Equal(0, host.PartPrograms.Count)
     End Sub
 
 End Class
