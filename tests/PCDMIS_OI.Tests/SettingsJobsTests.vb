@@ -158,36 +158,42 @@ Public Class SettingsJobsTests
     End Sub
 
     <Fact>
-    Public Sub J28_ProcessWatchList_ShowsTheListedProcessUntilItEnds()
+    Public Sub J28_ProcessWatchList_ShowsARunningListedProcess_ClosesWhenItIsDeletedFromTheList()
         Dim folder = NewSettingsFolder()
         File.WriteAllText(folder & "ProcessList.prl", "PCDQDAS" & vbCrLf)
         Dim main = Started()
+        ' The watched process is the one the program runs in.
+        Dim own = Process.GetCurrentProcess().ProcessName
         Dim setup = PCDMIS_OI.My.MyProject.Forms.FrmListeDerProzesseEinrichten
         Assert.Empty(ClosingMessageBoxes(Sub()
                                              setup.Show()
                                              With setup.grt_ProzesslisteEinrichtung
                                                  .RowCount += 1
-                                                 .Rows(.RowCount - 2).Cells("Liste").Value = "j28watch"
+                                                 .Rows(.RowCount - 2).Cells("Liste").Value = own
                                              End With
                                              Run(setup, "OK_Button_Click", setup, EventArgs.Empty)
                                          End Sub))
         PCDMIS_OI.My.MyProject.Forms.FrmEinstellungen.Close()
-        Assert.Equal({"PCDQDAS", "j28watch"}, File.ReadAllLines(folder & "ProcessList.prl"))
+        Assert.Equal({"PCDQDAS", own}, File.ReadAllLines(folder & "ProcessList.prl"))
 
         File.WriteAllText(folder & "J28.PRG", "DIM/D1,1,1,0.1,0.1" & vbCrLf)
         PCD.Part = New PCDLRN.Application().PartPrograms.Open(folder & "J28.PRG", "CMM1")
-        File.Copy("/bin/sleep", folder & "j28watch")
-        Dim sleeper = Diagnostics.Process.Start(folder & "j28watch", "60")
         Dim shown = PCDMIS_OI.My.MyProject.Forms.FrmAnzeigeDerProzesse
-        Try
-            Assert.Empty(ClosingMessageBoxes(Sub() Run(main, "TimerProgrammEndeEinfachlauf_Tick", main.TimerProgrammEndeEinfachlauf, EventArgs.Empty)))
-            Assert.True(shown.Visible)
-            Assert.Equal({"j28watch.exe"}, shown.lbxProzesse.Items.Cast(Of String))
-            Assert.True(main.TimerProgrammEndeEinfachlauf.Enabled)
-        Finally
-            sleeper.Kill()
-            sleeper.WaitForExit()
-        End Try
+        Assert.Empty(ClosingMessageBoxes(Sub() Run(main, "TimerProgrammEndeEinfachlauf_Tick", main.TimerProgrammEndeEinfachlauf, EventArgs.Empty)))
+        Assert.True(shown.Visible)
+        Assert.Equal({own & ".exe"}, shown.lbxProzesse.Items.Cast(Of String))
+        Assert.True(main.TimerProgrammEndeEinfachlauf.Enabled)
+
+        ' Deleted from the list in the setup dialog, no listed process runs any more.
+        setup = PCDMIS_OI.My.MyProject.Forms.FrmListeDerProzesseEinrichten
+        Assert.Empty(ClosingMessageBoxes(Sub()
+                                             setup.Show()
+                                             setup.grt_ProzesslisteEinrichtung.Rows(1).Cells("Liste").Selected = True
+                                             Run(setup, "Grt_ProzesslisteEinrichtung_KeyDown", setup.grt_ProzesslisteEinrichtung, New KeyEventArgs(Keys.Delete))
+                                             Run(setup, "OK_Button_Click", setup, EventArgs.Empty)
+                                         End Sub))
+        PCDMIS_OI.My.MyProject.Forms.FrmEinstellungen.Close()
+        Assert.Equal({"PCDQDAS"}, File.ReadAllLines(folder & "ProcessList.prl"))
         Assert.Empty(ClosingMessageBoxes(Sub() Run(main, "TimerProgrammEndeEinfachlauf_Tick", main.TimerProgrammEndeEinfachlauf, EventArgs.Empty)))
         main.TimerProzesseGeschlossenEinfachlauf.Stop()
         Assert.False(shown.Visible)
