@@ -7,7 +7,7 @@ Namespace PCDLRN
     Public Class Application
 
         Private ReadOnly _partPrograms As PartPrograms
-        Private ReadOnly _events As New ApplicationObjectEvents()
+        Private ReadOnly _events As New ApplicationObjectEvents(Threading.SynchronizationContext.Current)
         Friend ReadOnly Machine As New Machine()
 
         ''' <summary>Creating the application makes it the running instance GetObject finds.</summary>
@@ -132,8 +132,21 @@ Namespace PCDLRN
 
     End Class
 
-    ''' <summary>The host's application events, with the signatures the program's sinks use.</summary>
+    ''' <summary>The host's application events, with the signatures the program's sinks use. As an
+    ''' out-of-process server's events reach the subscriber's window thread, each is raised on the
+    ''' thread that created the application (through its synchronization context, the host going on
+    ''' when the handler returns); without a context, on the host's own thread.</summary>
     Public Class ApplicationObjectEvents
+
+        Private ReadOnly _context As Threading.SynchronizationContext
+
+        Friend Sub New(context As Threading.SynchronizationContext)
+            _context = context
+        End Sub
+
+        Private Sub Deliver(raise As Action)
+            If _context Is Nothing Then raise() Else _context.Send(Sub(state) raise(), Nothing)
+        End Sub
 
         Public Event OnOpenPartProgram(PartProg As PartProgram)
         Public Event OnStartExecution(PartProg As PartProgram)
@@ -154,49 +167,49 @@ Namespace PCDLRN
         Public Event OnDialogOpen(Dialog As DmisDialog)
 
         Friend Sub RaiseOpenPartProgram(pp As PartProgram)
-            RaiseEvent OnOpenPartProgram(pp)
+            Deliver(Sub() RaiseEvent OnOpenPartProgram(pp))
         End Sub
 
         Friend Sub RaiseStartExecution(pp As PartProgram)
-            RaiseEvent OnStartExecution(pp)
+            Deliver(Sub() RaiseEvent OnStartExecution(pp))
         End Sub
 
         Friend Sub RaiseEndExecution(pp As PartProgram, terminationType As Integer)
-            RaiseEvent OnEndExecution(pp, terminationType)
+            Deliver(Sub() RaiseEvent OnEndExecution(pp, terminationType))
         End Sub
 
         Friend Sub RaiseAboutToExecute(pp As PartProgram, cmd As Command)
-            RaiseEvent OnObjectAboutToExecute(pp, cmd)
-            RaiseEvent OnObjectAboutToExecute2(pp, cmd, 1)
+            Deliver(Sub() RaiseEvent OnObjectAboutToExecute(pp, cmd))
+            Deliver(Sub() RaiseEvent OnObjectAboutToExecute2(pp, cmd, 1))
         End Sub
 
         Friend Sub RaiseExecuted(pp As PartProgram, cmd As Command)
-            RaiseEvent OnObjectExecuted(pp, cmd)
-            RaiseEvent OnObjectExecuted2(pp, cmd, 1)
+            Deliver(Sub() RaiseEvent OnObjectExecuted(pp, cmd))
+            Deliver(Sub() RaiseEvent OnObjectExecuted2(pp, cmd, 1))
         End Sub
 
         Friend Sub RaiseMessageBoxOpen(box As PCDMessageBox)
-            RaiseEvent OnPCDMessageBoxOpen(box)
+            Deliver(Sub() RaiseEvent OnPCDMessageBoxOpen(box))
         End Sub
 
         Friend Sub RaiseMessageBoxClose(box As PCDMessageBox, pushedBtnID As Integer)
-            RaiseEvent OnPCDMessageBoxClose(box, pushedBtnID)
+            Deliver(Sub() RaiseEvent OnPCDMessageBoxClose(box, pushedBtnID))
         End Sub
 
         Friend Sub RaiseInputDialogOpen(dlg As CommentInputDialog)
-            RaiseEvent OnCommentInputDialogOpen(dlg)
+            Deliver(Sub() RaiseEvent OnCommentInputDialogOpen(dlg))
         End Sub
 
         Friend Sub RaiseInputDialogClose(dlg As CommentInputDialog, pushedBtnID As Integer)
-            RaiseEvent OnCommentInputDialogClose(dlg, pushedBtnID)
+            Deliver(Sub() RaiseEvent OnCommentInputDialogClose(dlg, pushedBtnID))
         End Sub
 
         Friend Sub RaiseStatusMessage(msg As String)
-            RaiseEvent OnUpdateStatusMessage(msg)
+            Deliver(Sub() RaiseEvent OnUpdateStatusMessage(msg))
         End Sub
 
         Friend Sub RaiseCloseExecutionDialog(win As ExecutionWindow)
-            RaiseEvent OnCloseExecutionDialog(win)
+            Deliver(Sub() RaiseEvent OnCloseExecutionDialog(win))
         End Sub
 
     End Class
@@ -209,9 +222,14 @@ Namespace PCDLRN
     ''' <summary>The execution window of a running part program.</summary>
     Public Class ExecutionWindow
 
+        Private ReadOnly _commands As Commands
         Friend Paused As Boolean
         Friend Cancelled As Boolean
         Friend Running As Boolean
+
+        Friend Sub New(commands As Commands)
+            _commands = commands
+        End Sub
 
         Public Property Visible As Boolean
 
@@ -233,8 +251,14 @@ Namespace PCDLRN
             Paused = True
         End Sub
 
-        ''' <summary>Nothing is measured, so there is no hit to erase.</summary>
+        ''' <summary>Erases the last hit of the executing command: its hit count (field N_HITS)
+        ''' goes down by one while it has any.</summary>
         Public Sub EraseHit()
+            Dim cmd = _commands.Executing
+            Dim hits As Integer
+            If cmd IsNot Nothing AndAlso Integer.TryParse(cmd.GetText(ENUM_FIELD_TYPES.N_HITS), hits) AndAlso hits > 0 Then
+                cmd.PutText(CStr(hits - 1), ENUM_FIELD_TYPES.N_HITS, 0)
+            End If
         End Sub
 
     End Class

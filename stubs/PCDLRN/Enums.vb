@@ -1,5 +1,5 @@
 ' Stand-in for the measuring host's automation API (PCDLRN): the enumerations the program names.
-' Only the members the program uses. The values are the stand-in's own, except where the program
+' Only the members the program and the stand-in use. The values are the stand-in's own, except where the program
 ' compares a command type with a number (60 for the active tip, 12348 to 12355 for the hyper reports).
 Namespace PCDLRN
 
@@ -45,6 +45,7 @@ Namespace PCDLRN
         MEAS_Z
         MEASURE_ALL_FEATURES
         MODE_TYPE
+        N_HITS
         OUTPUT_TYPE
         REF_ID
         SHOW_DETAILS

@@ -3,7 +3,8 @@
 ' in the program resolve to this module (global namespace, found before
 ' Microsoft.VisualBasic.Interaction). An Application registers itself when it is created, under
 ' the ProgId its class carries; GetObject returns the running instance registered under the class
-' name asked for, or fails as the real call does when none runs.
+' name asked for. With an empty path (GetObject("", class)) it creates one as CreateObject does when
+' none runs (the host is single-instance); without a path it fails as the real call does.
 Imports System.Reflection
 
 Public Module HostObjects
@@ -25,6 +26,7 @@ Public Module HostObjects
                 Dim obj As Object = Nothing
                 If Running.TryGetValue([Class], obj) Then Return obj
             End SyncLock
+            If PathName IsNot Nothing AndAlso PathName = "" Then Return Interaction.CreateObject([Class])
         End If
         Throw New Exception("Cannot create ActiveX component.")
     End Function

@@ -28,13 +28,14 @@ Namespace PCDLRN
         Private ReadOnly _app As Application
         Private ReadOnly _commands As Commands
         Private _fullName As String
-        Private ReadOnly _execWindow As New ExecutionWindow()
+        Private ReadOnly _execWindow As ExecutionWindow
         Friend ReadOnly Variables As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
         Friend Sub New(app As Application, fileName As String)
             _app = app
             _fullName = fileName
             _commands = New Commands(Me)
+            _execWindow = New ExecutionWindow(_commands)
         End Sub
 
         Public ReadOnly Property Commands As Commands

@@ -144,7 +144,7 @@ Public Class RunJobsTests
 
     <Fact>
     Public Sub J22_ExecutionControl_CommentPromptIsMirroredAndAnsweredByContinue()
-        Routine("COMMENT/INPUT,Serial number?", "DIM/D1,10,10.01,0.05,0.05")
+        Routine("SET_COMMENT/,COMMENT_TYPE=3,COMMENT_FIELD[1]=Serial number?,N_HITS=2", "DIM/D1,10,10.01,0.05,0.05")
         Dim host As New PCDLRN.Application()
         APPSetting.APP_Minimieren = True
         Dim pp As PCDLRN.PartProgram = Nothing
@@ -154,12 +154,14 @@ Public Class RunJobsTests
                 Assert.True(WaitFor(Function() Main.tbxMeinKommentar.Visible))
                 Assert.True(Main.butContinue.Visible AndAlso Main.butCancel.Visible)
                 Assert.False(Main.butStop.Visible)
+                Run("ButEraseHit_Click", Main.butEraseHit, EventArgs.Empty)
                 Main.tbxMeinKommentar.Text = "SN-4711"
                 Run("ButContinue_Click", Main.butContinue, EventArgs.Empty)
                 WaitFor(Function() Not APPSetting.WirdGemessen)
             End Sub)
         Assert.Empty(boxes)
         Assert.Equal("SN-4711", pp.Commands.Item(1).CommentCommand.Input)
+        Assert.Equal(1, pp.Commands.Item(1).Item(PCDLRN.ENUM_FIELD_TYPES.N_HITS, 0))
         Assert.False(Main.tbxMeinKommentar.Visible)
         Assert.Equal(MessauftragErgfolgreich, Main.StatusText.Text)
     End Sub
