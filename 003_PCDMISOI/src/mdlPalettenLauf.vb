@@ -321,6 +321,8 @@ Raus:
 					row.Height = h * 0.9
 					dgv.CurrentCell = dgv(placeRowCol.Col, placeRowCol.Row)
 					row.Height = h
+					APPSetting.CurRow = GetRowNumber(dgv)
+					APPSetting.PartNumberInRow = GetPartInRowRowNumber(dgv)
 				End If
 			End If
 
