@@ -373,7 +373,7 @@ Partial Public Class FrmHaupt
                             ' More pallets remain, so the multi pallet timer starts the next one.
                             TimerMultiPallet.Enabled = True
                         End If
-                        PalletRun.Mdl_MultiPalletHelper.RemovePalletTempData(MultiPallet.CurPallet, True)
+                        PalletRun.Mdl_MultiPalletHelper.RemovePalletTempData(MultiPallet.CurPallet, False)
                     Else
                         placeUse = PalletPlaces?.Count > 0
                         ' When PalletPlaces is Nothing, both placeUse and the item lookup are
