@@ -62,17 +62,17 @@ Public Class PalletJobsTests
     End Function
 
     ''' <summary>A pallet routine: probe and tip, manual alignment A1, DCC mode, DCC alignment A2, with its .cfg
-    ''' (variable SERIAL) and .val (2 places in X, 50 apart, a serial number each).</summary>
-    Private Function PalletRoutine() As String
+    ''' (variable SERIAL) and .val (rows of 2 places in X, 50 apart, a serial number each).</summary>
+    Private Function PalletRoutine(Optional rows As Integer = 1) As String
         Dim prg = Path.Combine(Folder, "Part.PRG")
         File.WriteAllLines(prg, {"GET_PROBE_DATA/PROBE1", "SET_ACTIVE_TIP/T1A0B0", "MAN_DCC_MODE/,MODE_TYPE=0", "START_ALIGN/A1", "END_ALIGN/",
                                  "MAN_DCC_MODE/,MODE_TYPE=1", "START_ALIGN/A2", "END_ALIGN/", "DIM/D1,10,10.01,0.1,-0.1"})
         File.WriteAllLines(Path.ChangeExtension(prg, ".cfg"), {"[Variablen]", "SERIAL=Serial number"})
         File.WriteAllLines(Path.ChangeExtension(prg, ".val"), {
-            "[File settings]", "Number of clamping places=2", "Number of areas=0", "Number of values=1",
-            "[Values settings]", "Value0_0=S-100", "Value0_1=S-200",
+            "[File settings]", $"Number of clamping places={2 * rows}", "Number of areas=0", "Number of values=1",
+            "[Values settings]"}.Concat(Enumerable.Range(0, 2 * rows).Select(Function(i) $"Value0_{i}=S-{i + 1}00")).Concat({
             "[File settings pallet]", "Fixture direction=X", "Row direction=Y", "Fixture direction counter=2",
-            "Row direction counter=1", "Offset fixture direction=50", "Offset fixture row direction=0"})
+            $"Row direction counter={rows}", "Offset fixture direction=50", "Offset fixture row direction=0"}))
         File.WriteAllText(Path.Combine(Folder, "PROBE1.prb"), "T1A0B0," & Date.Now.ToString("yyyy-MM-dd HH:mm:ss"))
         Return prg
     End Function
@@ -126,21 +126,24 @@ Public Class PalletJobsTests
 
     <Fact>
     Public Sub J19_PalletRun_WritesPalletBlockIntoRoutineAndStepsPlaces()
-        Dim prg = PalletRoutine()
+        Dim prg = PalletRoutine(2)
         PCD.App = New PCDLRN.Application()
         Main.Register_2()
 
         Dim shown = RunPallet(prg)
 
-        Assert.Equal("Serial number,S-100,S-200", shown)
-        Dim place1 = PlaceCopy(1), place2 = PlaceCopy(2)
+        Assert.Equal("Serial number,S-100,S-200,S-300,S-400", shown)
+        Dim place1 = PlaceCopy(1), place2 = PlaceCopy(2), place3 = PlaceCopy(3)
         Assert.Contains("LABEL_CMD/VORRICHTUNG", place1)
         Assert.Contains("ASSIGN/SERIAL=""S-100""", place1)
         Assert.Contains("ASSIGN/CURRUN=""1""", place1)
         Assert.Contains("ASSIGN/VX=""0""", place1)
         Assert.Contains("ASSIGN/SERIAL=""S-200""", place2)
         Assert.Contains("ASSIGN/VX=""50""", place2)
-        Assert.Contains("ASSIGN/LASTFIXTUREPLACE=""True""", place2)
+        ' The second row is walked back from the right: place 3 is its first place.
+        Assert.Contains("ASSIGN/SERIAL=""S-300""", place3)
+        Assert.Contains("ASSIGN/VX=""50""", place3)
+        Assert.Contains("ASSIGN/LASTFIXTUREPLACE=""True""", PlaceCopy(4))
         ' The block follows the DCC mode; the DCC alignment after it is based on the block's HA.
         Assert.Contains("MODE_TYPE=1" & vbLf & "SET_COMMENT", place1.Replace(vbCrLf, vbLf))
         Assert.Contains("START_ALIGN/A2,REF_ID=HA", place1)
@@ -184,7 +187,12 @@ Public Class PalletJobsTests
         SchaltflaechePalettenprogrammListeLaden()
         Main.RegisterKarten.SelectedTab = Main.PalettenLaufRegister
         Main.Register_2()
-        Freigabe = True
+        APPSetting.EinstellungenPasswort = "geheim"
+        Answering(Of Form)(Sub(dlg)
+                               dlg.Controls.OfType(Of TextBox)().Single().Text = "geheim"
+                               DirectCast(dlg.AcceptButton, Button).PerformClick()
+                           End Sub, Sub() Run("SicherheitMenu_Click", Main.SicherheitMenu, EventArgs.Empty))
+        Assert.True(Freigabe)
         APPSetting.UebergebenImPalettenlauf = True
         Dim json = Path.Combine(Folder, "set.json")
         Dim leftClick As New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)
@@ -202,6 +210,7 @@ Public Class PalletJobsTests
                         Dim nextPallet = GetType(FrmVariablesMultiPallet).GetMethod("BtNext_MouseDown", BindingFlags.Instance Or BindingFlags.NonPublic)
                         nextPallet.Invoke(dlg, {dlg.BtNext, leftClick})
                         WaitFor(Function() False, 1000)
+                        dlg.DgvVariables(1, 0).Value = "S-222"
                         nextPallet.Invoke(dlg, {dlg.BtNext, leftClick})
                     End Sub,
                     Sub()
@@ -217,6 +226,7 @@ Public Class PalletJobsTests
         Dim texts = copies().Select(Function(f) File.ReadAllText(f)).ToList()
         Assert.Equal(2, texts.Where(Function(t) t.Contains("ASSIGN/VX=""50""")).Count)
         Assert.Contains(texts, Function(t) t.Contains("ASSIGN/SERIAL=""S-100"""))
+        Assert.Contains(texts, Function(t) t.Contains("ASSIGN/SERIAL=""S-222"""))
     End Sub
 
     <Fact>
