@@ -20,13 +20,13 @@ Module mdlAPI
     ''' Returns the handle of the top-level window with the given class and title, or 0. A class
     ''' or title of Nothing matches any.
     ''' </summary>
-    Public Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Public Declare Auto Function FindWindow Lib "user32" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpClassName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpWindowName As String) As Integer
 
     ''' <summary>
     ''' Returns the child of hwndParent after hwndChildAfter (0 for the first) that has the given
     ''' class and title, or 0. Nothing matches any class or title.
     ''' </summary>
-    Public Declare Auto Function FindWindowEx Lib "user32" (ByVal hwndParent As Integer, ByVal hwndChildAfter As Integer, ByVal lpszClass As String, ByVal lpszWindow As String) As Integer
+    Public Declare Auto Function FindWindowEx Lib "user32" (ByVal hwndParent As Integer, ByVal hwndChildAfter As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpszClass As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPTStr)> ByVal lpszWindow As String) As Integer
 
     Public Declare Function SetWindowPos Lib "user32" (ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As UInteger) As Boolean
 

@@ -161,7 +161,8 @@ Public Class ListJobsTests
 
     <Fact>
     Public Sub J15_SingleRun_GridClickRunsRoutineOnHostToTheEnd()
-        PartProgram("Part1.PRG")
+        ' A routine that runs for some seconds, while the program's watches tick.
+        IO.File.WriteAllLines(Folder & "Part1.PRG", Enumerable.Range(1, 40000).Select(Function(i) $"DIM/D{i},10,10.01,0.1,0.1"))
         SingleRunTab("Part1.PRG")
         APPSetting.ProgrammMitDoppelklickStarten = False
         APPSetting.WarnGrenze = ""
@@ -261,7 +262,7 @@ Public Class ListJobsTests
     <Fact>
     Public Sub J17_MultipleRun_StartStepsThroughQueueSkippingLockedRow()
         For Each name In {"A", "B", "C"}
-            IO.File.WriteAllLines(Folder & name & ".PRG", {"ASSIGN/CURRUN=0", "ASSIGN/CURCOMMENT=""""", "DIM/D1,10,10.01,0.1,0.1"})
+            IO.File.WriteAllLines(Folder & name & ".PRG", {"ASSIGN/CURRUN=0", "ASSIGN/CURCOMMENT="""""}.Concat(Enumerable.Range(1, 15000).Select(Function(i) $"DIM/D{i},10,10.01,0.1,0.1")))
         Next
         IO.File.WriteAllLines(Folder & "seq.QMA", {$"1;A.PRG;{Dir};1;first;False", $"2;B.PRG;{Dir};0;;False", $"3;C.PRG;{Dir};1;third;False"})
         AblaufDateiOeffnen(Folder & "seq.QMA")

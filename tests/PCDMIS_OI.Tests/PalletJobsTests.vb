@@ -38,9 +38,6 @@ Public Class PalletJobsTests
             .ProbeValidation = True
         End With
         Main.CreateControl()
-        ' The probe dialog watch looks for the host's window through user32 (GetDesktopWindow), which
-        ' Mono lacks; its error ends the program, so the watch is taken off while a routine runs.
-        RemoveHandler Main.TimerTasteranzeigeMonitor.Tick, CType([Delegate].CreateDelegate(GetType(EventHandler), Main, "TimerTasteranzeigeMonitor_Tick"), EventHandler)
         If Not Main.IsHandleCreated Then Dim handle = Main.Handle
     End Sub
 

@@ -143,10 +143,11 @@ Public Class RunJobsTests
     End Function
 
     <Fact>
-    Public Sub J22_ExecutionControl_CommentPromptIsMirroredAndAnsweredByContinue()
-        Routine("COMMENT/INPUT,Serial number?", "DIM/D1,10,10.01,0.05,0.05")
+    Public Sub J22_ExecutionControl_CommentPromptAndMessageBoxAreMirroredAndAnsweredByContinue()
+        Routine("COMMENT/INPUT,Serial number?", "COMMENT/OPER,Clamp the part", "DIM/D1,10,10.01,0.05,0.05")
         Dim host As New PCDLRN.Application()
-        APPSetting.APP_Minimieren = True
+        ' The window is shown, as the start shows it; the prompt brings it forward.
+        Main.Show()
         Dim pp As PCDLRN.PartProgram = Nothing
         Dim boxes = ClosingMessageBoxes(
             Sub()
@@ -155,6 +156,10 @@ Public Class RunJobsTests
                 Assert.True(Main.butContinue.Visible AndAlso Main.butCancel.Visible)
                 Assert.False(Main.butStop.Visible)
                 Main.tbxMeinKommentar.Text = "SN-4711"
+                Run("ButContinue_Click", Main.butContinue, EventArgs.Empty)
+                ' The host's message box comes next, with OK and Cancel.
+                Assert.True(WaitFor(Function() Main.LblPcdMsg.Text = "Clamp the part"))
+                Assert.True(Main.butContinue.Visible AndAlso Main.butCancel.Visible)
                 Run("ButContinue_Click", Main.butContinue, EventArgs.Empty)
                 WaitFor(Function() Not APPSetting.WirdGemessen)
             End Sub)
