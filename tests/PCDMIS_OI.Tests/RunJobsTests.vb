@@ -143,10 +143,11 @@ Public Class RunJobsTests
     End Function
 
     <Fact>
-    Public Sub J22_ExecutionControl_CommentPromptIsMirroredAndAnsweredByContinue()
-        Routine("SET_COMMENT/,COMMENT_TYPE=3,COMMENT_FIELD[1]=Serial number?,N_HITS=2", "DIM/D1,10,10.01,0.05,0.05")
+    Public Sub J22_ExecutionControl_CommentPromptAndMessageBoxAreMirroredAndAnsweredByContinue()
+        Routine("SET_COMMENT/,COMMENT_TYPE=3,COMMENT_FIELD[1]=Serial number?,N_HITS=2", "COMMENT/OPER,Clamp the part", "DIM/D1,10,10.01,0.05,0.05")
         Dim host As New PCDLRN.Application()
-        APPSetting.APP_Minimieren = True
+        ' The window is shown, as the start shows it; the prompt brings it forward.
+        Main.Show()
         Dim pp As PCDLRN.PartProgram = Nothing
         Dim boxes = ClosingMessageBoxes(
             Sub()
@@ -156,6 +157,10 @@ Public Class RunJobsTests
                 Assert.False(Main.butStop.Visible)
                 Run("ButEraseHit_Click", Main.butEraseHit, EventArgs.Empty)
                 Main.tbxMeinKommentar.Text = "SN-4711"
+                Run("ButContinue_Click", Main.butContinue, EventArgs.Empty)
+                ' The host's message box comes next, with OK and Cancel.
+                Assert.True(WaitFor(Function() Main.LblPcdMsg.Text = "Clamp the part"))
+                Assert.True(Main.butContinue.Visible AndAlso Main.butCancel.Visible)
                 Run("ButContinue_Click", Main.butContinue, EventArgs.Empty)
                 WaitFor(Function() Not APPSetting.WirdGemessen)
             End Sub)
@@ -211,7 +216,6 @@ Public Class RunJobsTests
         File.WriteAllText(Path.Combine(Folder, "seq.QMA"), $"1;part.prg;{Folder};1;;False")
         AblaufDateiOeffnen(Path.Combine(Folder, "seq.QMA"))
         Dim host As New PCDLRN.Application()
-        APPSetting.APP_Minimieren = True
         Freigabe = False
         APPSetting.AbortOptionsMulti = New AbortOptions_ With {.Restart = True, .NextMR = True, .Abort = True}
         Dim dlg = PCDMIS_OI.My.MyProject.Forms.FrmBeimPPAbbruch
