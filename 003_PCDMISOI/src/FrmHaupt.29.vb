@@ -9,8 +9,8 @@ Partial Public Class FrmHaupt
     ''' <summary>
     ''' Sets up the form once the settings are read: old settings paths, language, start argument,
     ''' the saved lists in their grids, the used pages in TlpHome, the tab of the last run type,
-    ''' the released state and the licences. The licence answer is only stored here; the Load
-    ''' handler checks it right after this call.
+    ''' the released state and the licences. The licence answer is only stored here, before the
+    ''' start argument; the Load handler checks it right after this call.
     ''' </summary>
     Public Sub StarteinstellungenHauptForm()
         Dim PRC As String = New StackTrace().GetFrame(0).GetMethod().Name
@@ -24,9 +24,16 @@ Partial Public Class FrmHaupt
             ' The language the settings hold; LoadLanguage also translates the menus and tabs.
             mdlSprache.LoadLanguage(Lng.CurLanguage)
 
+            ' The licence object answers for this program's product code. The answer is checked by
+            ' the caller, and the result converter's licence gates the short report.
+            MSGBOXCommentsApplicationInformations = AllLicenseInformations(New Engine_PCDLRN.License.MSGBoxComments_ApplicationInformations)
+            LicenseValid = New Engine_PCDLRN.License().CheckLicense(MSGBOXCommentsApplicationInformations)
+            License.EKLizenzGueltig = ErKoLicenseValid(APPSetting.FolderForErgebnisKonverterInfos)
+
             ' A start command named in CmdsList.set puts its list in place of the saved one before
-            ' the grids are filled.
-            StartargumentListeEinsetzen(Command().ToString)
+            ' the grids are filled, only with a valid licence: a refused start ends before the list
+            ' could be put back.
+            If CBool(LicenseValid.Valid) Then StartargumentListeEinsetzen(Command().ToString)
 
             ' The multi-pallet state starts empty with the flags the settings hold, and with the
             ' defined start offsets the settings dialog keeps in DefinedStartOffsets.json.
@@ -65,15 +72,12 @@ Partial Public Class FrmHaupt
             End Select
             mdlTabControl.SetLabelColor(RegisterKarten, TlpHome)
 
+            ' The stored barcode state: the barcode box, the menu item's colour and the grids' hover.
+            BarcodeAktivieren()
+
             ' Every start begins locked; the menus follow Freigabe.
             AlteFreigabe = Freigabe
             FreigabeAnwenden()
-
-            ' The licence object answers for this program's product code. The answer is checked by
-            ' the caller, and the result converter's licence gates the short report.
-            MSGBOXCommentsApplicationInformations = AllLicenseInformations(New Engine_PCDLRN.License.MSGBoxComments_ApplicationInformations)
-            LicenseValid = New Engine_PCDLRN.License().CheckLicense(MSGBOXCommentsApplicationInformations)
-            License.EKLizenzGueltig = ErKoLicenseValid(APPSetting.FolderForErgebnisKonverterInfos)
 
             SchowTitle()
 

@@ -498,7 +498,7 @@ Partial Module mdlFunktionenBerechnungen
         Try
             Dim userPrincipal As New WindowsPrincipal(WindowsIdentity.GetCurrent)
             RechnerName = Split(userPrincipal.Identity.Name(), "\")(0)
-            BenutzerName = Split(userPrincipal.Identity.Name(), "\")(1)
+            BenutzerName = Split(userPrincipal.Identity.Name(), "\").Last
 
         Catch ex As Exception
 

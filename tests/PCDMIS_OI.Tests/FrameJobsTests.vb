@@ -132,8 +132,14 @@ Public Class FrameJobsTests
     End Sub
 
     <Fact>
-    Public Sub J2_DebugArgument_TheProgramsStartWritesItsLogUpToTheLicenceCheck()
+    Public Sub J2_DebugAndListArgument_TheRefusedStartWritesItsLog_AndLeavesTheSavedList()
         Dim home = Folder & "home"
+        ' "x" of the command line names a list in CmdsList.set; the start ends at the licence check.
+        Dim settings = Path.Combine(home, "Operator Interface") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(settings)
+        File.WriteAllLines(settings & "NIGHT.SIN", {"NIGHT.PRG;" & settings & "NIGHT.PRG;;"})
+        File.WriteAllLines(settings & "CmdsList.set", {"X;" & settings & "NIGHT.SIN"})
+        File.WriteAllLines(settings & "EinzellaufEinrichtung.ini", {"SAVED.PRG;" & settings & "SAVED.PRG;;"})
         Dim start As New ProcessStartInfo("mono", $"PCDMIS_OI.exe ""/debug|x""") With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
         start.EnvironmentVariables("XDG_DATA_HOME") = home
         Using p = Process.Start(start)
@@ -141,6 +147,8 @@ Public Class FrameJobsTests
         End Using
         Dim log = File.ReadAllText(Path.Combine(home, "Operator Interface", "OperatorInterface.log"))
         Assert.Contains("StarteinstellungenHauptForm = done", log)
+        Assert.StartsWith("SAVED.PRG;", File.ReadAllText(settings & "EinzellaufEinrichtung.ini"))
+        Assert.False(File.Exists(settings & "EinzellaufEinrichtung.copy"))
     End Sub
 
     <Fact>
@@ -237,8 +245,9 @@ Public Class FrameJobsTests
     Public Sub J12_TabsAndViews_SetMenusRunTypeAndTitle()
         Dim main = Shown()
         Try
-            APPSetting.APP_Open = True
-            main.Show()
+            ' The start's own next step shows the window: its start timer, stopped in Shown, runs on.
+            main.TimerStarttimer.Start()
+            Assert.True(WaitFor(Function() main.Visible AndAlso APPSetting.APP_Open AndAlso Not main.TimerStarttimer.Enabled))
             main.SetBounds(0, 0, 1280, 900)
             main.RegisterKarten.SelectedTab = main.EinzelllaufRegister
             main.RegisterKarten.SelectedTab = main.MehrfacheLaufRegister

@@ -40,6 +40,11 @@ Public Class ListJobsTests
         GridMessauftragEinzellFormatierung()
         GridMessauftragListeFormatierung()
         GridMessauftragFormatierung()
+        ' The start's set-up; the start timer it starts shows the window and reads the user.
+        ClosingMessageBoxes(Sub()
+                                F.StarteinstellungenHauptForm()
+                                WaitFor(Function() Not F.TimerStarttimer.Enabled, 5)
+                            End Sub)
     End Sub
 
     ''' <summary>A tiny part program for the host stand-in.</summary>
@@ -167,7 +172,6 @@ Public Class ListJobsTests
         APPSetting.ProgrammMitDoppelklickStarten = False
         APPSetting.WarnGrenze = ""
         APPSetting.LogDateiSchreiben = True
-        BenutzerName = Environment.UserName
         Dim boxes = ClosingMessageBoxes(Sub()
                                             CallPrivate("DgvMessauftragEinzell_CellMouseClick", F.dgvMessauftragEinzell, Click(MouseButtons.Left, 1, 0))
                                             WaitFor(Function() Not APPSetting.WirdGemessen, 20)
@@ -176,6 +180,7 @@ Public Class ListJobsTests
         Assert.Equal(MessauftragErgfolgreich, F.StatusText.Text)
         Assert.Equal(APPSetting.FarbeGemessen_IOEinzell, F.dgvMessauftragEinzell.Rows(0).DefaultCellStyle.BackColor)
         Assert.Contains("Successful", IO.File.ReadAllText(Folder & "PP.log"))
+        Assert.Contains(" " & Environment.UserName & " ", IO.File.ReadAllText(Folder & "PP.log"))
     End Sub
 
     <Fact>
@@ -247,7 +252,6 @@ Public Class ListJobsTests
         Assert.Empty(programs())
         ' The filter box: typing reloads the single-run list with the rows whose name holds the text.
         IO.File.WriteAllLines(Folder & "EinzellaufEinrichtung.ini", {"A.PRG;" & Dir & ";1;;0", "B.PRG;" & Dir & ";2;;0"})
-        APPSetting.APP_Open = True
         F.RegisterKarten.SelectedTab = F.EinzelllaufRegister
         F.dgvMessauftragEinzell.RowCount = 1
         F.Activate()

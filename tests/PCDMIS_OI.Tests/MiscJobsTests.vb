@@ -226,9 +226,14 @@ Public Class MiscJobsTests
         Dim folder = NewSettingsFolder()
         Dim main = MainForm()
         Dim grid = SingleRunGrid(folder, $"part.prg;{folder};P1;", $"other.prg;{folder};P2;")
+        ' The start: settings read (barcode input stored as off), then its set-up of the window.
+        MainKey = "PCDMIS-OI\"
+        SubKey = "\Settings\"
+        ClosingMessageBoxes(Sub() Mdl_Settings.EinstellungenLesen())
         APPSetting.StartMitBarCodeActiv = False
         APPSetting.EinstellungenPasswort = ""
-        Run(main, "BarcodeAktivieren")
+        ClosingMessageBoxes(Sub() main.StarteinstellungenHauptForm())
+        main.TimerStarttimer.Stop()
 
         Run(grid, "OnCellMouseEnter", New DataGridViewCellEventArgs(grid.Columns("Programm_Einzell").Index, 0))
         Dim context = PCDMIS_OI.My.MyProject.Forms.FrmContext

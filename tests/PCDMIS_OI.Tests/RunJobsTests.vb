@@ -8,7 +8,7 @@ Public Class RunJobsTests
     Private ReadOnly Folder As String
     Private ReadOnly Main As FrmHaupt
 
-    ''' <summary>What the start has done before the licence check: settings read, grids named. The
+    ''' <summary>What the start has done: settings read, the window set up, its start timer's steps run. The
     ''' window's Load (the licence check) is taken off, as routines show the window again.</summary>
     Public Sub New()
         Folder = NewSettingsFolder()
@@ -21,9 +21,11 @@ Public Class RunJobsTests
         APPAdresse = Path.GetDirectoryName(GetType(FrmHaupt).Assembly.Location) & Path.DirectorySeparatorChar
         SaveSetting(MainKey, "\Settings\", "FolderAlleEinstellungen", Folder)
         Mdl_Settings.EinstellungenLesen()
-        MultiPallet = PalletRun.Mdl_MultiPalletHelper.ResetMultipallet()
-        GridMessauftragEinzellFormatierung()
-        APPSetting.APP_Open = True
+        ' The start's set-up; the start timer it starts shows the window and reads the user.
+        ClosingMessageBoxes(Sub()
+                                Main.StarteinstellungenHauptForm()
+                                WaitFor(Function() Not Main.TimerStarttimer.Enabled)
+                            End Sub)
     End Sub
 
     Private Function Run(name As String, ParamArray args() As Object) As Object

@@ -18,6 +18,7 @@ Public Class SettingsJobsTests
         Dim main = MainForm()
         RemoveHandler main.Load, DirectCast([Delegate].CreateDelegate(GetType(EventHandler), main, GetType(FrmHaupt).GetMethod("Frm_Haupt_Load", Flags)), EventHandler)
         MainKey = "PCDMIS-OI\"
+        APPAdresse = Path.GetDirectoryName(GetType(FrmHaupt).Assembly.Location) & Path.DirectorySeparatorChar
         SaveSetting(MainKey, "\Settings\", "APPEinstellungenPfadWaehlbar", "True")
         SaveSetting(MainKey, "\Settings\", "FolderAlleEinstellungen", APPSetting.FolderAlleUserEinstellungen)
         ClosingMessageBoxes(Sub()
@@ -106,9 +107,11 @@ Public Class SettingsJobsTests
 
         APPSetting.LogDateiSchreiben = True
         StartArt = "Manual-Singles"
-        BenutzerName = "tester"
+        ' The start's own next step reads the user: its start timer, stopped in Started, runs on.
+        main.TimerStarttimer.Start()
+        Do While main.TimerStarttimer.Enabled : Application.DoEvents() : Loop
         Run(main, "LogProgrammSchreiben", "C:\Parts\J6.PRG")
-        Assert.Matches("Manual-Singles    tester +C:\\Parts\\J6.PRG \(", File.ReadAllText(folder & "PP.log"))
+        Assert.Matches("Manual-Singles    " & Environment.UserName & " +C:\\Parts\\J6.PRG \(", File.ReadAllText(folder & "PP.log"))
     End Sub
 
     ''' <summary>Answers each plain dialog (the password prompt) with the given entries and OK.</summary>
