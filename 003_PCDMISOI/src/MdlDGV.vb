@@ -542,7 +542,7 @@ Partial Module MdlDGV
                             anzeigeZelle.ImageLayout = DataGridViewImageCellLayout.Stretch
                             Dim anzeigeBild As Image
 
-                            anzeigeBild = Image.FromFile(imgFile)
+                            anzeigeBild = mdlFunktionenBerechnungen.GetImageFromFile(imgFile)
 
                             ' Any result of 0 or above recolours the picture from the grid
                             ' background colour to a second colour before it is shown.

@@ -140,6 +140,8 @@ Public Class PalletJobsTests
         ' The second row is walked back from the right: place 3 is its first place.
         Assert.Contains("ASSIGN/SERIAL=""S-300""", place3)
         Assert.Contains("ASSIGN/VX=""50""", place3)
+        Assert.Contains("ASSIGN/CURROWNUMBER=""2""", place3)
+        Assert.Contains("ASSIGN/PARTNUMBERINROW=""1""", place3)
         Assert.Contains("ASSIGN/LASTFIXTUREPLACE=""True""", PlaceCopy(4))
         ' The block follows the DCC mode; the DCC alignment after it is based on the block's HA.
         Assert.Contains("MODE_TYPE=1" & vbLf & "SET_COMMENT", place1.Replace(vbCrLf, vbLf))
