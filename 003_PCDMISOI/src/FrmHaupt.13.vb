@@ -83,17 +83,18 @@ Partial Public Class FrmHaupt
             Height = MaxGroesse("Hoehe")
 
             ' The stored size is used only if it fits within those limits. For example, a stored
-            ' width of 2500 with a limit of 1920 gives a width of 1920.
+            ' width of 2500 with a limit of 1920 gives a width of 1920. It is not taken below the
+            ' window's MinimumSize (a first start stores 500 x 300), which Mono does not enforce.
             If Width < APPSetting.APP_Width Then
                 Me.Width = Width
             Else
-                Me.Width = APPSetting.APP_Width
+                Me.Width = Math.Max(APPSetting.APP_Width, MinimumSize.Width)
             End If
 
             If Height < APPSetting.APP_Height Then
                 Me.Height = Height
             Else
-                Me.Height = APPSetting.APP_Height
+                Me.Height = Math.Max(APPSetting.APP_Height, MinimumSize.Height)
             End If
 
             ' A window stored as minimized is always placed at 0,0.

@@ -8,8 +8,8 @@ Public Class PalletJobsTests
     Private ReadOnly Folder As String
     Private ReadOnly Main As FrmHaupt
 
-    ''' <summary>What the start has done behind the licence check: settings read. The window's Load (the
-    ''' licence check) is taken off, as the routines show the window again.</summary>
+    ''' <summary>What the start has done behind the licence check: settings read, the window set up, its start
+    ''' timer's steps run. The window's Load (the licence check) is taken off, as the routines show the window again.</summary>
     Public Sub New()
         Folder = NewSettingsFolder()
         Main = MainForm()
@@ -21,8 +21,6 @@ Public Class PalletJobsTests
         SaveSetting(MainKey, "\Settings\", "FolderAlleEinstellungen", Folder)
         Mdl_Settings.EinstellungenLesen()
         Main.RbMultiPallet.Checked = False
-        MultiPallet = PalletRun.Mdl_MultiPalletHelper.ResetMultipallet()
-        APPSetting.APP_Open = True
         ' Settings the runs here rest on (the settings store is shared with the other tests): a saved
         ' copy of the routine beside it per place, no local copy, no stop after N routines.
         With APPSetting
@@ -39,6 +37,11 @@ Public Class PalletJobsTests
         End With
         Main.CreateControl()
         If Not Main.IsHandleCreated Then Dim handle = Main.Handle
+        ' The start's set-up; the start timer it starts shows the window and reads the user.
+        ClosingMessageBoxes(Sub()
+                                Main.StarteinstellungenHauptForm()
+                                WaitFor(Function() Not Main.TimerStarttimer.Enabled)
+                            End Sub)
     End Sub
 
     ''' <summary>Calls a (private) member of the main window as the program does.</summary>
@@ -75,12 +78,13 @@ Public Class PalletJobsTests
     End Function
 
     ''' <summary>Runs action; when the program shows a dialog of type T (modal: a timer ticks inside its
-    ''' loop), answer(dialog) is called once on it.</summary>
+    ''' loop), answer(dialog) is called once on it. Neither the main window nor a window shown before action is it.</summary>
     Private Shared Sub Answering(Of T As Form)(answer As Action(Of T), action As Action)
         Dim done = False
+        Dim shownBefore = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
         Dim tmr As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler tmr.Tick, Sub()
-                                 Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f IsNot PCDMIS_OI.My.MyProject.Forms.FrmHaupt)
+                                 Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f IsNot PCDMIS_OI.My.MyProject.Forms.FrmHaupt AndAlso Not shownBefore.Contains(f))
                                  If dlg Is Nothing OrElse done Then Return
                                  done = True
                                  answer(dlg)
