@@ -58,15 +58,6 @@ Public Class FrameJobsTests
         Run(target, handler, sender, EventArgs.Empty)
     End Sub
 
-    Private Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 5000) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        Do Until cond() OrElse sw.ElapsedMilliseconds > ms
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Return cond()
-    End Function
-
     ''' <summary>Runs an action, answering each message box it opens with the given button; returns the box texts.</summary>
     Private Shared Function Answering(button As String, action As Action) As List(Of String)
         Dim seen As New List(Of String)
@@ -120,7 +111,7 @@ Public Class FrameJobsTests
 
             ' QuitOI.dat beside the program closes it; the saved list is put back.
             File.WriteAllText(Folder & "QuitOI.dat", "")
-            Assert.True(WaitFor(Function() main.IsDisposed))
+            Assert.True(WaitFor(Function() main.IsDisposed, 5000))
             Assert.False(File.Exists(Folder & "QuitOI.dat"))
             Assert.False(File.Exists(Folder & "EinzellaufEinrichtung.copy"))
             Assert.StartsWith("SAVED.PRG;", File.ReadAllText(Folder & "EinzellaufEinrichtung.ini"))
@@ -247,7 +238,7 @@ Public Class FrameJobsTests
         Try
             ' The start's own next step shows the window: its start timer, stopped in Shown, runs on.
             main.TimerStarttimer.Start()
-            Assert.True(WaitFor(Function() main.Visible AndAlso APPSetting.APP_Open AndAlso Not main.TimerStarttimer.Enabled))
+            Assert.True(WaitFor(Function() main.Visible AndAlso APPSetting.APP_Open AndAlso Not main.TimerStarttimer.Enabled, 5000))
             main.SetBounds(0, 0, 1280, 900)
             main.RegisterKarten.SelectedTab = main.EinzelllaufRegister
             main.RegisterKarten.SelectedTab = main.MehrfacheLaufRegister

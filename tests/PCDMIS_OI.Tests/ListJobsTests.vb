@@ -22,9 +22,7 @@ Public Class ListJobsTests
         F = MainForm()
         ' Routines of these jobs show the window again; its Load (the start with the licence check)
         ' is not run by that: the tests begin behind it.
-        Dim key = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F), ComponentModel.EventHandlerList)
-        events.RemoveHandler(key, events(key))
+        RemoveLoadHandler(F)
         ' The window is shown, as the start shows it: the host's events reach it through Invoke.
         F.Show()
         ' What the start does before: settings read, multi-pallet state, grids named.
@@ -43,7 +41,7 @@ Public Class ListJobsTests
         ' The start's set-up; the start timer it starts shows the window and reads the user.
         ClosingMessageBoxes(Sub()
                                 F.StarteinstellungenHauptForm()
-                                WaitFor(Function() Not F.TimerStarttimer.Enabled, 5)
+                                WaitFor(Function() Not F.TimerStarttimer.Enabled, 5000)
                             End Sub)
     End Sub
 
@@ -94,16 +92,6 @@ Public Class ListJobsTests
         End Try
     End Function
 
-    ''' <summary>Pumps the message loop until the condition holds or the seconds are over.</summary>
-    Private Shared Function WaitFor(condition As Func(Of Boolean), seconds As Integer) As Boolean
-        Dim until = DateTime.Now.AddSeconds(seconds)
-        Do Until condition() OrElse DateTime.Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Return condition()
-    End Function
-
     Private Sub CallPrivate(name As String, ParamArray args As Object())
         GetType(FrmHaupt).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(F, args)
     End Sub
@@ -128,7 +116,7 @@ Public Class ListJobsTests
                                                     CallPrivate("Grt_MessauftragEinzell_CellMouseDown", grid, Click(MouseButtons.Right, 1, 0))
                                                     CallPrivate("Grt_MessauftragEinzell_CellMouseDown", grid, Click(MouseButtons.Right, 5, 0))
                                                     Dim bc = PCDMIS_OI.My.MyProject.Forms.FrmBarCodeEinrichten
-                                                    WaitFor(Function() bc.Visible, 5)
+                                                    WaitFor(Function() bc.Visible, 5000)
                                                     bc.TbStartCodeInput.Text = "4711"
                                                     bc.BtOk.PerformClick()
                                                 End Sub)
@@ -174,7 +162,7 @@ Public Class ListJobsTests
         APPSetting.LogDateiSchreiben = True
         Dim boxes = ClosingMessageBoxes(Sub()
                                             CallPrivate("DgvMessauftragEinzell_CellMouseClick", F.dgvMessauftragEinzell, Click(MouseButtons.Left, 1, 0))
-                                            WaitFor(Function() Not APPSetting.WirdGemessen, 20)
+                                            WaitFor(Function() Not APPSetting.WirdGemessen, 20000)
                                         End Sub)
         Assert.Empty(boxes)
         Assert.Equal(MessauftragErgfolgreich, F.StatusText.Text)
@@ -202,7 +190,7 @@ Public Class ListJobsTests
         AddHandler host.ApplicationEvents.OnOpenPartProgram, Sub(pp) opened = pp.FullName
         Dim boxes = ChoosingFiles({prg}, Sub()
                                              CallPrivate("ProgrammStartenMenu_Click", Nothing, EventArgs.Empty)
-                                             WaitFor(Function() Not APPSetting.WirdGemessen, 20)
+                                             WaitFor(Function() Not APPSetting.WirdGemessen, 20000)
                                          End Sub)
         Assert.Empty(boxes)
         Assert.Equal(MessauftragErgfolgreich, F.StatusText.Text)
@@ -223,8 +211,8 @@ Public Class ListJobsTests
         ' Add: the dialog opens again after each routine until it is cancelled.
         Dim boxes = ChoosingFiles({a, b}, Sub()
                                               CallPrivate("But_PPHinzu_Click", Nothing, EventArgs.Empty)
-                                              WaitFor(Function() programs().Length = 2 AndAlso Not F.PPAuswahl.Enabled, 10)
-                                              WaitFor(Function() False, 1)
+                                              WaitFor(Function() programs().Length = 2 AndAlso Not F.PPAuswahl.Enabled, 10000)
+                                              WaitFor(Function() False, 1000)
                                           End Sub)
         Assert.Equal({a, b}, programs())
         ' Save the sequence (all rows), new, open it again.
@@ -256,9 +244,9 @@ Public Class ListJobsTests
         F.dgvMessauftragEinzell.RowCount = 1
         F.Activate()
         F.tbx_PPFilter.Focus()
-        WaitFor(Function() F.tbx_PPFilter.Focused, 3)
+        WaitFor(Function() F.tbx_PPFilter.Focused, 3000)
         F.tbx_PPFilter.Text = "b.p"
-        WaitFor(Function() F.dgvMessauftragEinzell.RowCount = 2, 5)
+        WaitFor(Function() F.dgvMessauftragEinzell.RowCount = 2, 5000)
         Assert.Equal("B.PRG", F.dgvMessauftragEinzell("Programm_Einzell", 0).Value)
         Assert.Empty(boxes)
     End Sub
@@ -276,7 +264,7 @@ Public Class ListJobsTests
         APPSetting.WarnGrenze = ""
         Dim boxes = ClosingMessageBoxes(Sub()
                                             CallPrivate("But_MessungStarten_Click", Nothing, EventArgs.Empty)
-                                            WaitFor(Function() Not MessauftragLaeuft, 30)
+                                            WaitFor(Function() Not MessauftragLaeuft, 30000)
                                         End Sub)
         Assert.Empty(boxes)
         Assert.Equal(MessauftragErgfolgreich, F.StatusText.Text)
@@ -302,7 +290,7 @@ Public Class ListJobsTests
                                                             CallPrivate("Grt_MessauftragListen_CellMouseDown", grid, Click(MouseButtons.Right, 2, 0))
                                                             CallPrivate("Grt_MessauftragListen_CellMouseDown", grid, Click(MouseButtons.Right, 5, 0))
                                                             Dim bc = PCDMIS_OI.My.MyProject.Forms.FrmBarCodeEinrichten
-                                                            WaitFor(Function() bc.Visible, 5)
+                                                            WaitFor(Function() bc.Visible, 5000)
                                                             bc.TbStartCodeInput.Text = "L1"
                                                             bc.BtOk.PerformClick()
                                                         End Sub)

@@ -21,17 +21,6 @@ Public Class MiscJobsTests
         Return t.GetMethod(name, BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic).Invoke(If(TypeOf target Is Type, Nothing, target), args)
     End Function
 
-    ''' <summary>Pumps the message loop until cond holds or ms pass.</summary>
-    Private Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        Do Until cond()
-            If sw.ElapsedMilliseconds > ms Then Return False
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-        Return True
-    End Function
-
     ''' <summary>
     ''' Runs the action answering the program's dialogs: a message box gets Yes where it offers it (else it is
     ''' closed), a file dialog gets the next of the file names. Returns the captions of the message boxes.

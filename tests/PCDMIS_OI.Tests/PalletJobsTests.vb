@@ -13,9 +13,7 @@ Public Class PalletJobsTests
     Public Sub New()
         Folder = NewSettingsFolder()
         Main = MainForm()
-        Dim key = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), ComponentModel.EventHandlerList)
-        events.RemoveHandler(key, events(key))
+        RemoveLoadHandler(Main)
         MainKey = "PCDMIS-OI\"
         APPAdresse = Path.GetDirectoryName(GetType(FrmHaupt).Assembly.Location) & Path.DirectorySeparatorChar
         SaveSetting(MainKey, "\Settings\", "FolderAlleEinstellungen", Folder)
@@ -49,16 +47,6 @@ Public Class PalletJobsTests
         Dim m = GetType(FrmHaupt).GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) _
                     .First(Function(x) x.Name = name AndAlso x.GetParameters().Length = args.Length)
         Return m.Invoke(Main, args)
-    End Function
-
-    ''' <summary>Pumps the message loop (the program's timers) until done() or the time is up.</summary>
-    Private Shared Function WaitFor(done As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        Do Until done() OrElse sw.ElapsedMilliseconds > ms
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-        Return done()
     End Function
 
     ''' <summary>A pallet routine: probe and tip, manual alignment A1, DCC mode, DCC alignment A2, with its .cfg

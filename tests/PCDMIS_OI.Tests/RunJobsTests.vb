@@ -13,9 +13,7 @@ Public Class RunJobsTests
     Public Sub New()
         Folder = NewSettingsFolder()
         Main = MainForm()
-        Dim key = GetType(Form).GetField("LoadEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), ComponentModel.EventHandlerList)
-        events.RemoveHandler(key, events(key))
+        RemoveLoadHandler(Main)
         Dim handle = Main.Handle
         MainKey = "PCDMIS-OI\"
         APPAdresse = Path.GetDirectoryName(GetType(FrmHaupt).Assembly.Location) & Path.DirectorySeparatorChar
@@ -40,17 +38,6 @@ Public Class RunJobsTests
             GetType(FrmHaupt).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Main, value)
         End Set
     End Property
-
-    ''' <summary>Pumps the message loop (the program's WinForms timers) until cond holds or ms pass.</summary>
-    Private Shared Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
-        Dim sw = Stopwatch.StartNew()
-        Do Until cond()
-            If sw.ElapsedMilliseconds > ms Then Return False
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-        Return True
-    End Function
 
     ''' <summary>The part program file part.prg for the host stand-in.</summary>
     Private Function Routine(ParamArray lines() As String) As String

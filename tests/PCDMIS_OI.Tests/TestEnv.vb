@@ -32,6 +32,24 @@ Public Module TestEnv
         Return PCDMIS_OI.My.MyProject.Forms.FrmHaupt
     End Function
 
+    ''' <summary>The window without its Load handler, which holds the start's licence check: routines of the
+    ''' jobs show the window again, and the tests begin behind that check.</summary>
+    Public Sub RemoveLoadHandler(form As Form)
+        Dim key = GetType(Form).GetField("LoadEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim events = CType(GetType(ComponentModel.Component).GetProperty("Events", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), ComponentModel.EventHandlerList)
+        events.RemoveHandler(key, events(key))
+    End Sub
+
+    ''' <summary>Pumps the message loop (the program's WinForms timers) until cond holds or ms pass.</summary>
+    Public Function WaitFor(cond As Func(Of Boolean), Optional ms As Integer = 15000) As Boolean
+        Dim sw = Stopwatch.StartNew()
+        Do Until cond() OrElse sw.ElapsedMilliseconds > ms
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Return cond()
+    End Function
+
     ''' <summary>
     ''' Runs an action of the program and closes each message box it opens (a timer ticks inside
     ''' the box's own message loop); returns the caption and text of every box closed.
