@@ -257,7 +257,8 @@ Partial Public Class FrmEinstellungen
                     ' PCD.App visibility is applied at once and is the inverse of the invisible
                     ' option. While the application is hidden, the main window's close-at-end box
                     ' is forced on. Otherwise it gets the stored ProgrammAmEndeSchliessen value
-                    ' back.
+                    ' back. The host is attached here when no run has attached it yet.
+                    If PCD.App Is Nothing Then PCD.App = GetObject("", "PCDLRN.Application")
                     PCD.App.Visible = Not APPSetting.PCDMIS_Unsichtbar
                     Select Case PCD.App.Visible
                         Case False

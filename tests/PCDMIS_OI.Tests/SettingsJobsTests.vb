@@ -36,7 +36,8 @@ Public Class SettingsJobsTests
         Dim folder = NewSettingsFolder()
         File.WriteAllText(folder & "DefinedStartOffsets.json", "{""Defined"":{""StartOffsets"":[{""ID"":""A1"",""X"":1.5,""Y"":2,""Z"":0}]}}")
         Dim main = Started()
-        Freigabe = True
+        Assert.Empty(ClosingMessageBoxes(Sub() Run(main, "SicherheitMenu_Click", main.SicherheitMenu, EventArgs.Empty)))
+        Assert.True(Freigabe)
         Dim dlg = PCDMIS_OI.My.MyProject.Forms.FrmEinstellungen
         Assert.Empty(ClosingMessageBoxes(Sub() Run(main, "EinstellungenMenu_Click", main.EinstellungenMenu, EventArgs.Empty)))
         Assert.True(dlg.Visible)
@@ -46,12 +47,14 @@ Public Class SettingsJobsTests
         Assert.Equal("A1", dlg.DgvStartOffsets.Rows(0).Cells("ID").Value)
 
         dlg.chk_APPImmerVorne.Checked = True
-        PCD.App = New PCDLRN.Application()
+        dlg.tbxShutDownCounter.Text = "7"
+        Assert.Null(PCD.App)
         Assert.Empty(ClosingMessageBoxes(Sub() Run(dlg, "But_Uebernehmen_Click", dlg, EventArgs.Empty)))
         Assert.False(dlg.Visible)
         Assert.True(main.Visible)
         main.Hide()
         Assert.Contains("APPImmerVorne=True", File.ReadAllLines(folder & "PCDMIS-OI.ini"))
+        Assert.Contains("ShutDownCounter=7", File.ReadAllLines(folder & "PCDMIS-OI.ini"))
     End Sub
 
     <Fact>
@@ -158,6 +161,11 @@ Public Class SettingsJobsTests
         Assert.True(GeladeneListeGeaendert)
         lockRow()
         Assert.Equal(APPSetting.FarbeFrei, row.DefaultCellStyle.ForeColor)
+
+        ' Released, Security takes a new password twice (two empty entries remove it) and locks again.
+        Assert.Empty(Answering(Sub() Run(main, "SicherheitMenu_Click", main.SicherheitMenu, EventArgs.Empty), "", ""))
+        Assert.False(Freigabe)
+        Assert.Equal("", APPSetting.EinstellungenPasswort)
     End Sub
 
     <Fact>
