@@ -16,7 +16,7 @@ Public Class SettingsJobsTests
     ''' </summary>
     Private Shared Function Started() As FrmHaupt
         Dim main = MainForm()
-        RemoveHandler main.Load, DirectCast([Delegate].CreateDelegate(GetType(EventHandler), main, GetType(FrmHaupt).GetMethod("Frm_Haupt_Load", Flags)), EventHandler)
+        RemoveLoadHandler(main)
         MainKey = "PCDMIS-OI\"
         APPAdresse = Path.GetDirectoryName(GetType(FrmHaupt).Assembly.Location) & Path.DirectorySeparatorChar
         SaveSetting(MainKey, "\Settings\", "APPEinstellungenPfadWaehlbar", "True")
@@ -112,7 +112,7 @@ Public Class SettingsJobsTests
         StartArt = "Manual-Singles"
         ' The start's own next step reads the user: its start timer, stopped in Started, runs on.
         main.TimerStarttimer.Start()
-        Do While main.TimerStarttimer.Enabled : Application.DoEvents() : Loop
+        WaitFor(Function() Not main.TimerStarttimer.Enabled)
         Run(main, "LogProgrammSchreiben", "C:\Parts\J6.PRG")
         Assert.Matches("Manual-Singles    " & Environment.UserName & " +C:\\Parts\\J6.PRG \(", File.ReadAllText(folder & "PP.log"))
     End Sub
