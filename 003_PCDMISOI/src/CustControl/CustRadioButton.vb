@@ -194,7 +194,9 @@ Class CustRadioButton
                 ' Use UncheckedSolidStyle to determine how to draw unchecked state
                 If uncheckedSolidStyleField Then
                     ' Solid style: filled circle (backward compatible)
-                    g.FillEllipse(New SolidBrush(borderColor), outerCircle)
+                    Using brushBorder As New SolidBrush(borderColor)
+                        g.FillEllipse(brushBorder, outerCircle)
+                    End Using
                 Else
                     ' Minimal style (default): border only, no fill
                     pen.Color = borderColor
