@@ -67,7 +67,7 @@ Public Class CustomPanel
             e.Graphics.FillRectangle(b, ClientRectangle)
         End Using
 
-        Using p As New Pen(myBorderCol)
+        Using p As New Pen(myBorderCol, myBorderSize)
             ' DrawRectangle covers width + 1 pixels, so the -1 keeps the right and bottom edges
             ' visible; a 100x50 client draws from 0 to 99 and 0 to 49.
             e.Graphics.DrawRectangle(p, 0, 0, ClientSize.Width - 1, ClientSize.Height - 1)
