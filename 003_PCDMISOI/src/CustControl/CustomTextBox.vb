@@ -90,7 +90,7 @@ Public Class CustomTextBox
             If m.Msg = WM_PAINT Then
                 ' The hint is shown only when the box is unfocused, empty, and has a hint to show.
                 If Not Focused AndAlso String.IsNullOrEmpty(Text) AndAlso Not String.IsNullOrEmpty(Hint) Then
-                    Dim ObjectFont As New Font(Font.FontFamily, Font.Size, FontStyle.Italic)
+                    Using ObjectFont As New Font(Font.FontFamily, Font.Size, FontStyle.Italic)
 
                     Dim RectLocation As New Point(ClientRectangle.Location)
                     RectLocation.X += 5
@@ -103,6 +103,7 @@ Public Class CustomTextBox
 
                     Using g = CreateGraphics()
                         TextRenderer.DrawText(g, Hint, ObjectFont, ObjectRectangle, SystemColors.GrayText, BackColor, TextFormatFlags.Default)
+                    End Using
                     End Using
                 End If
             End If
