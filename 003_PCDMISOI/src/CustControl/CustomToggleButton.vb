@@ -139,24 +139,36 @@ Namespace CustControl
 				Case flag
 
 					If (solidStyleField) Then
-						pEvent.Graphics.FillPath(New SolidBrush(on_BackColor), GetFigurePath())
+						Using figureBrush As New SolidBrush(on_BackColor), figurePath As GraphicsPath = GetFigurePath()
+							pEvent.Graphics.FillPath(figureBrush, figurePath)
+						End Using
 					Else
-						pEvent.Graphics.DrawPath(New Pen(onBackColorValue, 2), GetFigurePath())
+						Using figurePen As New Pen(onBackColorValue, 2), figurePath As GraphicsPath = GetFigurePath()
+							pEvent.Graphics.DrawPath(figurePen, figurePath)
+						End Using
 					End If
 
 					' The checked knob sits at the right end; with Width 36 and Height 18 it
 					' starts at 19 and ends at 32.
-					pEvent.Graphics.FillEllipse(New SolidBrush(on_ToggleColor), New Rectangle(Width - Height + 1, 2, num, num))
+					Using knobBrush As New SolidBrush(on_ToggleColor)
+						pEvent.Graphics.FillEllipse(knobBrush, New Rectangle(Width - Height + 1, 2, num, num))
+					End Using
 				Case Else
 
 					If (solidStyleField) Then
-						pEvent.Graphics.FillPath(New SolidBrush(off_BackColor), GetFigurePath())
+						Using figureBrush As New SolidBrush(off_BackColor), figurePath As GraphicsPath = GetFigurePath()
+							pEvent.Graphics.FillPath(figureBrush, figurePath)
+						End Using
 					Else
-						pEvent.Graphics.DrawPath(New Pen(offBackColorValue, 2), GetFigurePath())
+						Using figurePen As New Pen(offBackColorValue, 2), figurePath As GraphicsPath = GetFigurePath()
+							pEvent.Graphics.DrawPath(figurePen, figurePath)
+						End Using
 					End If
 
 					' The unchecked knob sits 2 pixels in from the left edge.
-					pEvent.Graphics.FillEllipse(New SolidBrush(offToggleColor), New Rectangle(2, 2, num, num))
+					Using knobBrush As New SolidBrush(offToggleColor)
+						pEvent.Graphics.FillEllipse(knobBrush, New Rectangle(2, 2, num, num))
+					End Using
 			End Select
 		End Sub
 	End Class
