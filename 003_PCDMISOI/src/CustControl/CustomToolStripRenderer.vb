@@ -19,23 +19,10 @@ Public Class CustomToolStripRenderer
         ' origin.
         Dim bounds As Rectangle = New Rectangle(System.Drawing.Point.Empty, e.Item.Size)
         Dim backColor As Color = If(e.Item.Selected, SelectionBackColor, e.Item.BackColor)
-        ' These are shared system brushes and must not be disposed. This colour choice ignores
-        ' SelectionForeColor.
-        Dim foregroundBrush As SolidBrush = CType(If(e.Item.Selected, Brushes.Black, Brushes.White), SolidBrush)
 
-        ' Fill the background rectangle with the chosen back color.
+        ' Fill the background rectangle with the chosen back color; OnRenderItemText draws the text.
         Using b As New SolidBrush(backColor)
             e.Graphics.FillRectangle(b, bounds)
-
-            ' Draw the item's text with the chosen text color.
-            Dim xy As Point = e.Item.Bounds.Location
-
-            If e.Item.Enabled = True Then
-                e.Graphics.DrawString(e.Item.Text, e.Item.Font, foregroundBrush, xy)
-            Else
-                ' Disabled items always draw light grey text, whether selected or not.
-                e.Graphics.DrawString(e.Item.Text, e.Item.Font, Brushes.LightGray, xy)
-            End If
         End Using
     End Sub
 
