@@ -18,8 +18,8 @@ Public Class CustomToolStripRenderer
     Public Property SelectionForeColor As Color = Color.White  ' Textfarbe fÃ¼r ausgewÃ¤hlte MenÃ¼punkte
 
     ''' <summary>
-    ''' The background pass also writes the item text itself, and the base text pass in
-    ''' OnRenderItemText runs afterwards for the same item.
+    ''' The background pass fills the item only; the base text pass in OnRenderItemText writes the
+    ''' item text.
     ''' </summary>
     Protected Overrides Sub OnRenderMenuItemBackground(ByVal e As ToolStripItemRenderEventArgs)
         ' Hintergrundrechteck berechnen
@@ -27,25 +27,12 @@ Public Class CustomToolStripRenderer
 
         ' Farben fÃ¼r den Hintergrund und den Text bestimmen
         Dim backColor As Color = If(e.Item.Selected, SelectionBackColor, e.Item.BackColor)
-        ' Black for a selected item, white for any other, applied only when the item is enabled.
-        Dim foreColor As SolidBrush = If(e.Item.Selected, Brushes.Black, Brushes.White)
 
         ' Fill the background
         Using brush As New SolidBrush(backColor)
             ' The rectangle starts at Point.Empty with the item's size, so the fill covers the
             ' item in its own coordinates.
             e.Graphics.FillRectangle(brush, rc)
-
-            ' Text zeichnen
-            Dim location As Point = e.Item.Bounds.Location
-            ' Disabled items ignore the selection colours for text and are always written in light
-            ' gray.
-            If e.Item.Enabled Then
-                e.Graphics.DrawString(e.Item.Text, e.Item.Font, foreColor, New PointF(location.X, location.Y))
-            Else
-                e.Graphics.DrawString(e.Item.Text, e.Item.Font, Brushes.LightGray, New PointF(location.X, location.Y))
-            End If
-
         End Using
 
     End Sub
@@ -223,7 +210,9 @@ Class CustRadioButton
                         ' The same pen serves both states; for the unchecked outline only its
                         ' colour is switched, keeping the 1.6-pixel width.
                         If uncheckedSolidStyleField Then
-                            graph.FillEllipse(New SolidBrush(uncheckColor), radioCheckRectangle)
+                            Using uncheckBrush As New SolidBrush(uncheckColor)
+                                graph.FillEllipse(uncheckBrush, radioCheckRectangle)
+                            End Using
                         Else
                             checkPen.Color = uncheckColor
                             graph.DrawEllipse(checkPen, radioCheckRectangle)
@@ -403,9 +392,9 @@ Public Class CustomPanel
         Using b As New SolidBrush(Me.BackColor)
             e.Graphics.FillRectangle(b, Me.ClientRectangle)
         End Using
-        ' The pen is created with its default width of 1, drawn one pixel inside the client size
+        ' The pen is created with BorderSize as its width, drawn one pixel inside the client size
         ' on the right and bottom.
-        Using p As New Pen(myBorderCol)
+        Using p As New Pen(myBorderCol, myBorderSize)
             e.Graphics.DrawRectangle(p, 0, 0, Me.ClientSize.Width - 1, Me.ClientSize.Height - 1)
         End Using
     End Sub
@@ -495,7 +484,7 @@ Public Class CustomTextBox
 
                 ' Same family and size as the box's Font, only italic, so the hint reads as a
                 ' placeholder.
-                Dim fontHint As New Font(Font.FontFamily, Font.Size, FontStyle.Italic)
+                Using fontHint As New Font(Font.FontFamily, Font.Size, FontStyle.Italic)
                 Dim pointHint As New Point(ClientRectangle.Location)
                 pointHint.X += 5
                 ' With the default BorderSize of 1 the hint starts 5 pixels in and 2 pixels down
@@ -508,6 +497,7 @@ Public Class CustomTextBox
                 ' just painted, in GrayText over BackColor.
                 Using Graphics = CreateGraphics
                     TextRenderer.DrawText(Graphics, Hint, fontHint, rectHint, SystemColors.GrayText, BackColor, TextFormatFlags.Default)
+                End Using
                 End Using
             End If
         Catch exception1 As Exception
