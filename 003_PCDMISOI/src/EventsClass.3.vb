@@ -47,10 +47,10 @@ Partial Public Class EventsClass
                         For inta = 1 To 5
 
                             ' Each non-empty slot i moves to i + intLength and slot i is emptied,
-                            ' so writes reach index 2 × intLength − 1, past the current Count. The
-                            ' first pass moves every entry with sequence 1, and passes 2 to 5 find
-                            ' only empty slots.
-                            For i = 0 To intLength - 1
+                            ' so writes reach index 2 × intLength − 1, past the current Count. Pass
+                            ' inta moves the slots whose index Mod 5 equals inta − 1, with sequence
+                            ' inta.
+                            For i = inta - 1 To intLength - 1 Step 5
 
                                 If pobjWorkingList(i) IsNot Nothing Then
 
@@ -88,7 +88,7 @@ Partial Public Class EventsClass
                                     ' The four parallel lists move in step: delegate, comment,
                                     ' sequence and insert flag. The source slot is reset to
                                     ' Nothing, "", 0 and False. With five entries, slot 4 ends up
-                                    ' in slot 9 with sequence 1.
+                                    ' in slot 9 with sequence 5.
                                     pobjWorkingList(i + intLength) = pobjWorkingList(i)
                                     pobjWorkingList(i) = Nothing
 
