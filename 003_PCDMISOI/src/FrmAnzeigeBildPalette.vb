@@ -24,7 +24,7 @@ Partial Public Class FrmAnzeigeBildPalette
     Private Delegate Sub delSubOpenNextPallet(i As Integer)
 
     Public Sub Init()
-        InitializeComponent()
+        If BtnZurueck Is Nothing Then InitializeComponent()
     End Sub
 
 #Region "Zurück"
