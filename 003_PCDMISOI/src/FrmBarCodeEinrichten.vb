@@ -343,5 +343,9 @@ Partial Public NotInheritable Class FrmBarCodeEinrichten
         ' Gives back the mouse-enter handler removed in Load.
         AddHandler dgv.CellMouseEnter, AddressOf MdlDGV.DgvJob_CellMouseEnter
     End Sub
+
+    Private Sub FrmBarCodeEinrichten_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        toolTipStartCode?.Dispose()
+    End Sub
 #End Region
 End Class
