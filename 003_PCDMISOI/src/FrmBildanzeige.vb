@@ -167,10 +167,10 @@ Partial Public Class FrmBildanzeige
                             Invoke(New MethodInvoker(
                             Sub()
                                 ' The setting is in seconds and the Windows Forms timer expects
-                                ' milliseconds. A value below 1 second makes the Interval setter
-                                ' throw; the Catch at the end logs it, and the rest of the setup
-                                ' is skipped, including hiding the main window.
-                                TimerFormSchliessenUndMessungStarten.Interval = APPSetting.AnzeigeDauerBarcodeStart * 1000
+                                ' milliseconds. The Interval setter rejects values below 1, so a
+                                ' zero setting uses the smallest interval of 1 ms and the form
+                                ' closes almost at once.
+                                TimerFormSchliessenUndMessungStarten.Interval = Math.Max(1, APPSetting.AnzeigeDauerBarcodeStart * 1000)
                             End Sub))
                             TimerFormSchliessenUndMessungStarten.Enabled = True
                         End If
@@ -179,7 +179,7 @@ Partial Public Class FrmBildanzeige
                         If Not APPSetting.BestaetigungBeiPPStartMitBCOhneBestaetigungMehrfachlauf Then
                             Invoke(New MethodInvoker(
                             Sub()
-                                TimerFormSchliessenUndMessungStarten.Interval = APPSetting.AnzeigeDauerBarcodeStart * 1000
+                                TimerFormSchliessenUndMessungStarten.Interval = Math.Max(1, APPSetting.AnzeigeDauerBarcodeStart * 1000)
                             End Sub))
                             TimerFormSchliessenUndMessungStarten.Enabled = True
                         End If
@@ -194,7 +194,7 @@ Partial Public Class FrmBildanzeige
                         If Not AusblendenSchaltflaechen Then
                             Invoke(New MethodInvoker(
                             Sub()
-                                TimerFormSchliessenUndMessungStarten.Interval = APPSetting.AnzeigeDauerBarcodeStart * 1000
+                                TimerFormSchliessenUndMessungStarten.Interval = Math.Max(1, APPSetting.AnzeigeDauerBarcodeStart * 1000)
                             End Sub))
                             TimerFormSchliessenUndMessungStarten.Enabled = True
                         End If
