@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports Newtonsoft.Json
 
 Imports Newtonsoft.Json.JsonConvert
@@ -163,11 +164,10 @@ Public Class FrmChangePath
                 Dim lines As New List(Of String)
 
                 For Each l In LsLine
-                    ' The match test ignores case, but String.Replace is case-sensitive, so a line
-                    ' that differs from OldPath only in case sets find and is written back
-                    ' unchanged.
+                    ' The match test ignores case, and ReplacePath also ignores case and skips
+                    ' longer names that only begin with OldPath.
                     If l.ToUpper.Contains(pathChange.OldPath.ToUpper) Then
-                        l = l.Replace(pathChange.OldPath, pathChange.NewPath)
+                        l = ReplacePath(l)
                         find = True
                     End If
                     lines.Add(l)
@@ -185,8 +185,10 @@ Public Class FrmChangePath
         Catch ex As UnauthorizedAccessException
             ' A new top-most form is used as the owner so the error shows in front even though
             ' this runs inside Task.Run.
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message,
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, ex.Message,
                         nameOfMethod, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
 
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
@@ -204,7 +206,7 @@ Public Class FrmChangePath
 
             For Each l In LsLine
                 If l.ToUpper.Contains(pathChange.OldPath.ToUpper) Then
-                    l = l.Replace(pathChange.OldPath, pathChange.NewPath)
+                    l = ReplacePath(l)
                     find = True
                 End If
                 lines.Add(l)
@@ -218,14 +220,23 @@ Public Class FrmChangePath
             Return Task.FromResult(True)
 
         Catch ex As UnauthorizedAccessException
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message,
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, ex.Message,
                         nameOfMethod, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
         Return Task.FromResult(False)
     End Function
 
+
+    Private Function ReplacePath(line As String) As String
+        Dim pattern As String = Regex.Escape(pathChange.OldPath)
+        ' A match must not run on into a longer folder or file name.
+        If Not pathChange.OldPath.EndsWith("\") AndAlso Not pathChange.OldPath.EndsWith("/") Then pattern &= "(?![\w.-])"
+        Return Regex.Replace(line, pattern, Function(m) pathChange.NewPath, RegexOptions.IgnoreCase)
+    End Function
 
     Private Sub BtCancel_Click(sender As Object, e As EventArgs) Handles BtCancel.Click
         Me.Close()
