@@ -199,7 +199,7 @@ Partial Public Class FrmChangePath
                     ' Every occurrence in the line is replaced, e.g. old C:\A and new D:\B turn
                     ' C:\A\x;C:\A\y into D:\B\x;D:\B\y.
                     If Line.ToUpper.Contains(changing.OldPath.ToUpper) Then
-                        Line = Line.Replace(changing.OldPath, changing.NewPath)
+                        Line = Strings.Replace(Line, changing.OldPath, changing.NewPath, 1, -1, CompareMethod.Text)
                         changedOne = True
                     End If
                     neow.Add(Line)
@@ -215,7 +215,9 @@ Partial Public Class FrmChangePath
         Catch ex As UnauthorizedAccessException
             ' The message box gets a new topmost owner form, so it appears in front of other
             ' windows. The method then falls through to return False, which stops BtOk_Click.
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message, methodName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, ex.Message, methodName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -235,7 +237,7 @@ Partial Public Class FrmChangePath
             Dim neow As New List(Of String)
             For Each Line As String In fileContent
                 If Line.ToUpper.Contains(changing.OldPath.ToUpper) Then
-                    Line = Line.Replace(changing.OldPath, changing.NewPath)
+                    Line = Strings.Replace(Line, changing.OldPath, changing.NewPath, 1, -1, CompareMethod.Text)
                     changedOne = True
                 End If
                 neow.Add(Line)
@@ -246,7 +248,9 @@ Partial Public Class FrmChangePath
             End If
             Return Task.FromResult(True)
         Catch ex As UnauthorizedAccessException
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message, methodName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, ex.Message, methodName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
