@@ -379,9 +379,12 @@ Public Class FrmConfigurator
 
             ' Nothing is cleared when the dialog is cancelled.
             If ofd.ShowDialog = DialogResult.OK Then
+                Dim previousFiles = ExtraFiles
                 ExtraFiles = Nothing
                 If CfgDateiLesen(ofd.FileName) Then
                     EintraegeDarstellen(True)
+                Else
+                    ExtraFiles = previousFiles
                 End If
             End If
         Catch ex As Exception
@@ -794,17 +797,17 @@ Public Class FrmConfigurator
             Dim currentStep As Integer = 0
             UpdateWriteAssignmentsUi(currentStep, totalSteps)
 
-            ' An already active program is used as it is, even when it is not routineFile.
+            ' An already active program is used as it is only when it is routineFile.
             PCD.Part = PCD.App.ActivePartProgram
 
-            ' With no active program, the routine is opened offline and the wait requires that
-            ' exact file. Otherwise there is a short wait for any ready program, and the current
-            ' one is kept if none becomes ready.
-            If PCD.Part Is Nothing Then
+            ' With no active program or another one, the routine is opened offline and the wait
+            ' requires that exact file. Otherwise there is a short wait for the routine to be
+            ' ready, and the current one is kept if it does not become ready.
+            If PCD.Part Is Nothing OrElse Not String.Equals(PCD.Part.FullName, routineFile, StringComparison.OrdinalIgnoreCase) Then
                 PCD.App.PartPrograms.Open(routineFile, "OFFLINE")
                 PCD.Part = WaitForPartProgramReady(5000, routineFile)
             Else
-                Dim readyPart = WaitForPartProgramReady(1500)
+                Dim readyPart = WaitForPartProgramReady(1500, routineFile)
                 If readyPart IsNot Nothing Then PCD.Part = readyPart
             End If
 
@@ -952,11 +955,11 @@ Public Class FrmConfigurator
 
                 PCD.Part = PCD.App.ActivePartProgram
 
-                If PCD.Part Is Nothing Then
+                If PCD.Part Is Nothing OrElse Not String.Equals(PCD.Part.FullName, routineFile, StringComparison.OrdinalIgnoreCase) Then
                     PCD.App.PartPrograms.Open(routineFile, "OFFLINE")
                     PCD.Part = WaitForPartProgramReady(5000, routineFile)
                 Else
-                    Dim readyPart = WaitForPartProgramReady(1500)
+                    Dim readyPart = WaitForPartProgramReady(1500, routineFile)
                     If readyPart IsNot Nothing Then PCD.Part = readyPart
                 End If
 
@@ -1131,8 +1134,7 @@ Public Class FrmConfigurator
 
     ''' <summary>
     ''' Adds dropped files and folders to ExtraFiles. If the list is missing or belongs to another
-    ''' routine, it is recreated for the active program's FullName, compared case-sensitively here.
-    ''' That name comes from PCD.Part, not from routineFile.
+    ''' routine, it is recreated for routineFile, compared ignoring case as in EintraegeDarstellen.
     ''' </summary>
     Private Sub DgvAdditionalFiles_DragDrop(sender As Object, e As DragEventArgs) Handles DgvAdditionalItems.DragDrop
         Try
@@ -1144,8 +1146,8 @@ Public Class FrmConfigurator
             ' FileDrop data is an array holding the full path of each dropped file or folder.
             Dim pathes = CType(e.Data.GetData(DataFormats.FileDrop), String())
             If pathes.Count > 0 Then
-                If ExtraFiles Is Nothing OrElse ExtraFiles.ForRoutine?.Equals(PCD.Part?.FullName) = False Then
-                    ExtraFiles = New AdditionalFiles(PCD.Part.FullName) With {.Items = New BindingList(Of Item)}
+                If ExtraFiles Is Nothing OrElse ExtraFiles.ForRoutine?.Equals(routineFile, StringComparison.OrdinalIgnoreCase) = False Then
+                    ExtraFiles = New AdditionalFiles(routineFile) With {.Items = New BindingList(Of Item)}
                 End If
                 ' Same leading placeholder removal as in the mouse-down handler.
                 Dim itemExists As Boolean? = ExtraFiles.Items?.Count > 0
