@@ -58,18 +58,18 @@ Partial Public Class FrmEinstellungen
     End Sub
 
     ''' <summary>
-    ''' Whichever of the two boxes raised the event, only tbx_AnzeigeDauerBeiBarcodestart is checked
+    ''' Whichever of the two boxes raised the event, that box is checked
     ''' and corrected.
     ''' </summary>
     Private Sub Tbx_AnzeigeDauerBeiBarcodestart_TextChanged(sender As Object, e As EventArgs) Handles tbx_AnzeigeDauerBeiBarcodestart.TextChanged, txtVerzoegerungszeitBeiBCStart.TextChanged
         Try
-            With tbx_AnzeigeDauerBeiBarcodestart
+            With CType(sender, Control)
                 ' Non-numeric input such as "abc" or a lone "-" is replaced by "0". Setting Text
                 ' raises TextChanged again, and that second pass finds a valid number and stops.
                 If Not IsNumeric(.Text) Then .Text = 0
                 ' A leading minus is removed, so "-5" becomes "5". The re-raised event then sees a
                 ' positive number and leaves it alone.
-                If Strings.Left(tbx_AnzeigeDauerBeiBarcodestart.Text, 1) = "-" Then
+                If Strings.Left(.Text, 1) = "-" Then
                     .Text = Strings.Right(.Text, .Text.Length - 1)
                 End If
             End With
@@ -306,7 +306,7 @@ Partial Public Class FrmEinstellungen
     Private Sub Chk_ProgrammHauptAuswaehlen_CheckedChanged(sender As Object, e As EventArgs) Handles chk_ProgrammHauptAuswaehlen.CheckedChanged
         Try
             With CType(sender, CheckBox)
-                but_PfadSaetzen.Enabled = .Checked
+                but_PfadSaetzen.Enabled = .Checked AndAlso chk_ProgrammkopieAnlegen.Checked
                 TbRoutineKopiePath.Enabled = .Checked
                 TbRoutineKopiePath.Text = If(.Checked, APPSetting.ProgrammkopiePfad, Nothing)
             End With
