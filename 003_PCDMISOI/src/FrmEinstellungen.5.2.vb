@@ -422,7 +422,7 @@ Partial Public Class FrmEinstellungen
                                                                                                   dgvUseAddOnBeforeProgramStart.CellMouseMove, dgvUseAddOnIfProgramClosed.CellMouseMove, dgvUseAddOnBeforeProgramClose.CellMouseMove, DgvUseAddOnAfterClosingOfPictureForm.CellMouseMove
         'Wird benötigt um zu verhindern das beim doppelklick in eine Zelle (Editieren) der Text auswählbar wird
         Try
-            If e.ColumnIndex > -1 Then
+            If e.ColumnIndex > -1 AndAlso e.RowIndex > -1 Then
                 ' Late-bound on sender, so this file needs Option Strict Off. A cell becomes
                 ' read-only once it holds text. Nothing compares equal to "" in Visual Basic, so a
                 ' fresh empty row stays editable. Filled cells can only be edited through the
