@@ -94,7 +94,7 @@ weiter:
 
     Private Sub ButApplikationPfadSetzen_Click(sender As Object, e As EventArgs) Handles butApplikationPfadSetzen.Click
         Try
-            Dim choofdlog As OpenFileDialog = New OpenFileDialog()
+            Using choofdlog As OpenFileDialog = New OpenFileDialog()
             With choofdlog
                 ' Only Nothing is guarded here. Any other stored value is passed to
                 ' Path.GetDirectoryName, and the catch below handles what it throws.
@@ -108,6 +108,7 @@ weiter:
                 End If
 
             End With
+            End Using
 
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
@@ -222,8 +223,9 @@ weiter:
         Try
             Dim maxWidth As Single = 0F
             Dim Cbx As ComboBox = DirectCast(sender, ComboBox)
-            Dim grf As Graphics = Cbx.CreateGraphics()
-            maxWidth = Math.Max(maxWidth, grf.MeasureString(Cbx.Text, Cbx.Font).Width)
+            Using grf As Graphics = Cbx.CreateGraphics()
+                maxWidth = Math.Max(maxWidth, grf.MeasureString(Cbx.Text, Cbx.Font).Width)
+            End Using
             Cbx.DropDownWidth = CInt(maxWidth)
         Catch
         End Try
