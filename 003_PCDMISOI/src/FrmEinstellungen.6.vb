@@ -162,7 +162,7 @@ Partial Public Class FrmEinstellungen
             Dim MyTabControl As TabControl = DirectCast(sender, TabControl)
             SetLabelColor(MyTabControl, MyTabControl.Parent, 0)
 
-            If MyTabControl.TabPages Is TabAddOns Then
+            If MyTabControl.SelectedTab Is TabAddOns Then
                 For Each dgv As DataGridView In GrpUseAddOns.Controls.OfType(Of DataGridView)
                     dgv.ClearSelection()
                 Next dgv
@@ -186,12 +186,17 @@ Partial Public Class FrmEinstellungen
                     ' New rows go to the end, and the row header shows the 1-based position: with
                     ' two rows present, the added row becomes row 3 with header "3".
                     MyDGV.Rows.Add()
-                    MyDGV.Rows(MyDGV.Rows.Count - 1).HeaderCell.Value = MyDGV.Rows.Count.ToString
+                    For Each row As DataGridViewRow In MyDGV.Rows
+                        row.HeaderCell.Value = (row.Index + 1).ToString
+                    Next row
 
                 Case Is = Lng.Einstellungen(86) ' Zeile Löschen
                     ' SelectedRow was recorded from the hit test when the menu opened, so the row
                     ' deleted is the one right-clicked, not the current cell's row.
                     MyDGV.Rows.RemoveAt(SelectedRow)
+                    For Each row As DataGridViewRow In MyDGV.Rows
+                        row.HeaderCell.Value = (row.Index + 1).ToString
+                    Next row
 
                 Case Is = Lng.Einstellungen(87) 'Zelle Bearbeiten
                     ' Editing starts only when the current cell, captured in point when the menu
@@ -276,8 +281,9 @@ Partial Public Class FrmEinstellungen
                     AddHandler item.MouseLeave, AddressOf Menu_MouseLeave
                     taskmenu.Items.Add(item)
 
-                    ' The current cell's column and row are kept in point for the Edit command's
-                    ' first-column check.
+                    ' The clicked cell is made current, and its column and row are kept in point
+                    ' for the Edit command's first-column check.
+                    MyDGV.CurrentCell = MyDGV.Rows(hti.RowIndex).Cells(hti.ColumnIndex)
                     point = MyDGV.CurrentCellAddress
                     taskmenu.Show(MyDGV, e.Location)
 
@@ -622,10 +628,11 @@ Partial Public Class FrmEinstellungen
         Try
             Dim maxlenght As Single = 0.0
             Dim myCbx As ComboBox = DirectCast(sender, ComboBox)
-            Dim myGraphic As Graphics = myCbx.CreateGraphics
-            ' Math.Max against the starting value 0 keeps the width non-negative; the Single
-            ' result is converted when it is assigned to DropDownWidth.
-            maxlenght = Math.Max(maxlenght, CSng(myGraphic.MeasureString(myCbx.Text, myCbx.Font).Width))
+            Using myGraphic As Graphics = myCbx.CreateGraphics
+                ' Math.Max against the starting value 0 keeps the width non-negative; the Single
+                ' result is converted when it is assigned to DropDownWidth.
+                maxlenght = Math.Max(maxlenght, CSng(myGraphic.MeasureString(myCbx.Text, myCbx.Font).Width))
+            End Using
             myCbx.DropDownWidth = maxlenght
         Catch ex As Exception
 
