@@ -441,15 +441,20 @@ Partial Public Class FrmHaupt
                 rbt_AnsichtListen.Checked = False
                 dgvMessauftragMehrfachlauf.Visible = True
                 dgvMessauftragListen.Visible = False
+            Else
+                ListeBoxWirdResetet = False
+                Return False
             End If
             'Mit False wird das bei Änderung (in der Listebox) der Event ausgelost und somie die Aktualisierung gestartet
             ListeBoxWirdResetet = False
 
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
+            ListeBoxWirdResetet = False
+            Return False
         End Try
-        ' True is returned after any matched barcode, whether or not the file existed, and also
-        ' after a logged exception. False is returned only for an unknown or unmatched barcode.
+        ' True is returned after a matched barcode whose list file existed. False is returned for
+        ' an unknown or unmatched barcode, a missing list file or a logged exception.
         Return True
     End Function
 
