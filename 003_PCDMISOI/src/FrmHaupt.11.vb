@@ -341,6 +341,7 @@ Partial Public Class FrmHaupt
             Dim aPP As Label = sender
             If LblCurrentPallet.InvokeRequired Then
                 LblCurrentPallet.Invoke(Sub() Lbl_AusgewaehltesProgramm_TextChanged(sender, e))
+                Exit Sub
             End If
             StartPictureShowed = False
             If aPP.Text.Length > 3 Then
