@@ -601,7 +601,10 @@ Partial Public Class FrmHaupt
     Private Sub TextDurchsuchen(tb As TextBox)
         Try
 
-            If tb.InvokeRequired Then tb.Invoke(Sub() Me.TextDurchsuchen(tb))
+            If tb.InvokeRequired Then
+                tb.Invoke(Sub() Me.TextDurchsuchen(tb))
+                Return
+            End If
             Dim _tb As String = ""
             ' Commas become dots and minus signs are dropped, so "-1,5" becomes "1.5". The
             ' caret is then moved to the end of the text.
