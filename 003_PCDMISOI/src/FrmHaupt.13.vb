@@ -189,10 +189,11 @@ Partial Public Class FrmHaupt
         Catch exuna As UnauthorizedAccessException
             ' The error dialog is owned by a new TopMost form so it is not hidden behind this
             ' window when APPImmerVorne is set.
-            Dim frm_Msg = New Form With {
+            Using frm_Msg = New Form With {
                 .TopMost = True
             }
-            MessageBox.Show(frm_Msg, exuna.Message, rndName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(frm_Msg, exuna.Message, rndName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
 
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
@@ -400,7 +401,9 @@ Partial Public Class FrmHaupt
                 End If
             End With
         Catch exuna As UnauthorizedAccessException
-            MessageBox.Show(New Form With {.TopMost = True}, exuna.Message, rndName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using frmMsg As New Form With {.TopMost = True}
+                MessageBox.Show(frmMsg, exuna.Message, rndName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -482,8 +485,8 @@ Partial Public Class FrmHaupt
                         Dim startPlace As Integer
                         Dim partCount As Integer
                         ' If either text box does not hold a whole number, the click is ignored.
-                        If Int32.TryParse(tbx_AktuellerLauf.Text, startPlace) = False Then Exit Sub
-                        If Int32.TryParse(tbx_AnzahlDerTeile.Text, partCount) = False Then Exit Sub
+                        If Int32.TryParse(tbx_AktuellerLauf.Text, startPlace) = False Then DGV.ResumeLayout() : Exit Sub
+                        If Int32.TryParse(tbx_AnzahlDerTeile.Text, partCount) = False Then DGV.ResumeLayout() : Exit Sub
                         ' Valid places run from the start place to start + count - 1. With a start
                         ' of 1 and 12 parts, places 1 to 12 are accepted and place 13 gets the
                         ' NotEnabled picture.
