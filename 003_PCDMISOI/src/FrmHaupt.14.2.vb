@@ -81,7 +81,9 @@ Partial Public Class FrmHaupt
     Catch ex As UnauthorizedAccessException
       ' Access errors go to the operator in a topmost owner so the box is not hidden behind other
       ' windows. All other errors are only logged.
-      MessageBox.Show(New Form() With {.TopMost = True}, ex.Message, subName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+      Using owner As New Form() With {.TopMost = True}
+        MessageBox.Show(owner, ex.Message, subName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+      End Using
     Catch ex As Exception
       WriteError(ex.StackTrace, True, False)
     End Try
@@ -119,7 +121,7 @@ Partial Public Class FrmHaupt
               ' be changed. With current run 3 and 5 parts, that is places 3 to 7. Any other place
               ' gets the NotEnabled picture.
               Case Is < CInt(tbx_AktuellerLauf.Text), Is > CInt(tbx_AktuellerLauf.Text) + CInt(tbx_AnzahlDerTeile.Text) - 1
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
                 SetPictureInFictureBox(e.RowIndex, e.ColumnIndex, "NotEnabled")
               Case Else
                 Select Case e.Button
