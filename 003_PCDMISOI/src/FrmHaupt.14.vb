@@ -463,10 +463,10 @@ Partial Public Class FrmHaupt
                     tbx_AnzahlDerTeile.Text = PartsCount()
                     AddHandler tbx_AnzahlDerTeile.TextChanged, AddressOf Tbx_AnzahlDerTeile_TextChanged
                 Else
-                    tb.Text = tbx_AnzahlSpalten
+                    tb.Text = Math.Max(tbx_AnzahlSpalten, 1)
                 End If
 
-                ' With a dimension of 0 the clamp above yields 0, which is raised to 1 here.
+                ' The clamp above never goes below 1; an entered start place of 0 is raised to 1 here.
                 If CInt(tb.Text) = 0 Then
                     tb.Text = 1
                 End If
@@ -666,6 +666,7 @@ Partial Public Class FrmHaupt
 
                     Dim t = Task.Delay(100)
                     t.Wait()
+                    processes = Process.GetProcessesByName("PCDLRN")
                     I += 1
 
                 End While
