@@ -37,7 +37,7 @@ Partial Public Class FrmHaupt
                     ' The current run cannot exceed the total number of places, which is the
                     ' clamping-direction count times the row count.
                     anzahl = CInt(Val(tbx_SpannplatzRichtungAnzahlDerVersaetze.Text)) * CInt(Val(tbx_ReihenRichtungAnzahlDerVersaetze.Text))
-                    If CInt(tb.Text) > anzahl Then
+                    If anzahl >= 1 AndAlso CInt(tb.Text) > anzahl Then
                         tb.Text = anzahl
                     Else
                         ' The handler is detached while the part count is rewritten. Otherwise
