@@ -302,6 +302,8 @@ Partial Public Class FrmHaupt
                             ' Only the first line of the file is used as the barcode.
                             BCdata = sr.ReadLine()
                         End Using
+                    Else
+                        Return True
                     End If
 
                     AddOnIsRunning = True
