@@ -503,11 +503,13 @@ Partial Public Class FrmHaupt
                 If File.Exists(APPSetting.BarcodeFileForReading) Then
                     If isInEditMode Then
                         ' Only the first line of the file is used. If WaitUntilFileNotInUse
-                        ' returns False, tmpBarcode stays Nothing and the steps below still run.
+                        ' returns False, the file is left in place and read on a later call.
                         If WaitUntilFileNotInUse(APPSetting.BarcodeFileForReading) Then
                             Using SRin As New StreamReader(APPSetting.BarcodeFileForReading)
                                 tmpBarcode = SRin.ReadLine()
                             End Using
+                        Else
+                            Return True
                         End If
                         ' The flag set around RunAddOns is what
                         ' TimerMonitoringBarcodeFileExists_Tick checks before polling again.
@@ -537,7 +539,9 @@ Partial Public Class FrmHaupt
         Catch ex As UnauthorizedAccessException
             ' A new TopMost form owns the message box, so the access error shows above other
             ' windows.
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message, currentMethodName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using ownerForm As New Form With {.TopMost = True}
+                MessageBox.Show(ownerForm, ex.Message, currentMethodName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
