@@ -279,6 +279,7 @@ Partial Public Class FrmHaupt
 		Dim rb As RadioButton = CType(sender, RadioButton)
 		RegisterKarten.SuspendLayout()
 		Call SetMultiPallet(rb)
+		RegisterKarten.ResumeLayout()
 
 	End Sub
 
@@ -455,8 +456,8 @@ Partial Public Class FrmHaupt
 			For Each ctrl As Control In grb_StartOffsets.Controls
 				ctrl.Enabled = Not disable
 				If Not ctrl.HasChildren Then Continue For
-				For Each c In ctrl.Controls
-					ctrl.Enabled = Not disable
+				For Each c As Control In ctrl.Controls
+					c.Enabled = Not disable
 				Next
 			Next
 
@@ -679,7 +680,7 @@ Partial Public Class FrmHaupt
 			' Only the left mouse button opens the dialog.
 			If e.Button = MouseButtons.Left Then
 
-				Dim fd As OpenFileDialog = New OpenFileDialog With {
+				Using fd As OpenFileDialog = New OpenFileDialog With {
 					.Filter = "MultiPallet files (*.json)|*.json",
 					.DefaultExt = ".json",
 					.InitialDirectory = APPSetting.MultiplePallet.InitDir,
@@ -703,15 +704,18 @@ Partial Public Class FrmHaupt
 						' The grid is bound before the pallet values are set.
 						SetMultiPalletDgvSource(MultiPallet.Pallets, 0)
 
-						SetPalletValues(0)
+						If MultiPallet.Pallets.Count > 0 Then
+							SetPalletValues(0)
 
-						MultiPallet.CurPallet = MultiPallet.Pallets(0)
+							MultiPallet.CurPallet = MultiPallet.Pallets(0)
+						End If
 
 					Else
 						NotMultiPalletFile()
 
 					End If
 				End If
+				End Using
 			End If
 
 		Catch ex As Exception
