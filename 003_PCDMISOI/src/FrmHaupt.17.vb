@@ -76,11 +76,12 @@ Partial Public Class FrmHaupt
                 ' When no pallet qualifies, the dialog is skipped and the result falls through to
                 ' the pallet count check.
                 If newList.Count > 0 Then
-                    Dim FormVar As New FrmVariablesMultiPallet(MultiPallet, newList, position)
-                    FormVar.ShowDialog()
-                    ' Only an OK from the dialog lets the run proceed; any other result returns
-                    ' False.
-                    Return FormVar.DialogResult = System.Windows.Forms.DialogResult.OK
+                    Using FormVar As New FrmVariablesMultiPallet(MultiPallet, newList, position)
+                        FormVar.ShowDialog()
+                        ' Only an OK from the dialog lets the run proceed; any other result returns
+                        ' False.
+                        Return FormVar.DialogResult = System.Windows.Forms.DialogResult.OK
+                    End Using
                 End If
             End If
             Return MultiPallet.Pallets.Count > 0
@@ -143,16 +144,24 @@ Partial Public Class FrmHaupt
                     myMenu.Items.AddRange(New ToolStripItem() {New ToolStripMenuItem(Lng.Context(1)), New ToolStripMenuItem(Lng.Context(2))})
                 End If
 
+                Dim itemFont As New Font("Open Sans", 9.75, FontStyle.Regular)
                 ' Every item gets the same styling and the shared click handler, which tells the
                 ' entries apart by their text.
                 For Each item As ToolStripMenuItem In myMenu.Items
                     item.ForeColor = Color.White
                     item.BackColor = Color.FromArgb(19, 46, 53)
-                    item.Font = New Font("Open Sans", 9.75, FontStyle.Regular)
+                    item.Font = itemFont
                     AddHandler item.Click, AddressOf ImgPalletMenuChoice
                     AddHandler item.MouseEnter, AddressOf Menu_MouseEnter
                     AddHandler item.MouseLeave, AddressOf Menu_MouseLeave
                 Next
+
+                AddHandler myMenu.Closed, Sub(s, ev)
+                                              BeginInvoke(New MethodInvoker(Sub()
+                                                                                myMenu.Dispose()
+                                                                                itemFont.Dispose()
+                                                                            End Sub))
+                                          End Sub
 
                 Dim clientLocation = pb.ClientRectangle.Location
                 ' Places the menu 10 pixels right of and 25 pixels below the picture's top-left
