@@ -346,9 +346,10 @@ Partial Public Class FrmHaupt
                 Next
                 'show FrmVariablesMultiPallet form
                 If starterList.Count > 0 Then
-                    Dim formVariablesMultiPal As New FrmVariablesMultiPallet(MultiPallet, starterList, frmRect)
-                    formVariablesMultiPal.ShowDialog()
-                    Return formVariablesMultiPal.DialogResult = DialogResult.OK
+                    Using formVariablesMultiPal As New FrmVariablesMultiPallet(MultiPallet, starterList, frmRect)
+                        formVariablesMultiPal.ShowDialog()
+                        Return formVariablesMultiPal.DialogResult = DialogResult.OK
+                    End Using
                 End If
             End If
             ' No variable dialog is needed here. The run can go ahead only if at least one pallet
@@ -437,6 +438,9 @@ Partial Public Class FrmHaupt
                 AddHandler menuItem.MouseEnter, AddressOf Menu_MouseEnter
                 AddHandler menuItem.MouseLeave, AddressOf Menu_MouseLeave
             Next
+
+            ' Release the menu after it has closed and the item click has been handled
+            AddHandler pbContext.Closed, Sub(o, ev) Me.BeginInvoke(New MethodInvoker(Sub() pbContext.Dispose()))
 
             ' Show the ContextMenuStrip 
             Dim location As Point = s.ClientRectangle.Location
