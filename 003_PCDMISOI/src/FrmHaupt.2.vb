@@ -200,11 +200,8 @@ Partial Public Class FrmHaupt
             ' For example, entry 59 of Registerkarten becomes "🛇 " followed by that text.
             ToolTipFirst.SetToolTip(PbSaveMultiPallet, If(MdlDeclarations.Freigabe, MdlDeclarations.Lng.Registerkarten(59), String.Format("🛇 {0}", MdlDeclarations.Lng.Registerkarten(59))))
             ToolTipFirst.SetToolTip(ChSavePlaceStatus, If(MdlDeclarations.Freigabe, MdlDeclarations.Lng.Registerkarten(63), String.Format("🛇 {0}", MdlDeclarations.Lng.Registerkarten(63))))
-            ' The menu handlers are attached on a thread-pool task, so Load returns without
-            ' waiting for the recursive menu walk.
-            Task.Run(Sub()
-                         AddMenuItemsHandler()
-                     End Sub)
+            ' The menu handlers are attached on the UI thread, which owns the menu items.
+            AddMenuItemsHandler()
             RunUpdateCheckAsync()
         Catch ex As Exception
             Mdl_ErrorLog.WriteError(ex.StackTrace, True, False)
@@ -296,7 +293,9 @@ Partial Public Class FrmHaupt
             ' A rights error is shown to the user above all other windows, using a new TopMost
             ' form as owner. Other errors are only logged. Both cases fall through to Return
             ' False.
-            MessageBox.Show(New Form() With {.TopMost = True}, ex.Message, procName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            Using ownerForm As New Form() With {.TopMost = True}
+                MessageBox.Show(ownerForm, ex.Message, procName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            End Using
         Catch ex As Exception
             Mdl_ErrorLog.WriteError(ex.StackTrace, True, False)
         End Try
