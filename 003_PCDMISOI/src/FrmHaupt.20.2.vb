@@ -79,7 +79,7 @@ Partial Public Class FrmHaupt
                         FrmWarten.Close()
                     End If
                     InfoProgrammNichtGefunden(SelPallet.Routine)
-                    If Pallets.Count > 0 Then aTimer.Enabled = True Else BereicheNachMessungFreigeben()
+                    If Pallets.Count > 1 Then aTimer.Enabled = True Else BereicheNachMessungFreigeben()
                 End If
 
                 ' The pallet is removed from the queue only after the work above. A Windows Forms
@@ -431,7 +431,10 @@ Partial Public Class FrmHaupt
 
             'Distance between labels and button
             Dim bSender = DirectCast(sender, ToolStripStatusLabel)
-            Dim textWidth = TextRenderer.MeasureText(labelText, New Font("Open Sans", 9.75F, FontStyle.Regular))
+            Dim textWidth As Size
+            Using measureFont As New Font("Open Sans", 9.75F, FontStyle.Regular)
+                textWidth = TextRenderer.MeasureText(labelText, measureFont)
+            End Using
             ' The label is placed to the left of the button and overlaps it by 5 pixels. For
             ' example, with Left 400 and a text width of 120, X is 285. The width is measured in
             ' Open Sans 9.75, so a different tooltip font will shift the label.
