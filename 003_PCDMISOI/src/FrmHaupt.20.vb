@@ -242,10 +242,9 @@ Partial Public Class FrmHaupt
                 Return
             End If
             Dim valFile As String = Path.ChangeExtension(prgFile, ".val")
-            ' Setting the check box to Indeterminate raises ChSavePlaceStatus_CheckStateChanged.
-            ' That handler maps Indeterminate to a SavePlaceStatus of Nothing, which the next line
-            ' then tests.
-            If SavePlaceStatus Then ChSavePlaceStatus.CheckState = CheckState.Indeterminate
+            ' The check box is kept Checked while SavePlaceStatus is True. An Indeterminate box
+            ' maps to a SavePlaceStatus of Nothing, which the next line then tests.
+            If SavePlaceStatus Then ChSavePlaceStatus.CheckState = CheckState.Checked
             If SavePlaceStatus Is Nothing Then Return
             If SavePlaceStatus = False Then
                 PalletReleaseStatus.DeleteFixtureReleaseStatusFromVal(valFile)
@@ -437,6 +436,10 @@ Partial Public Class FrmHaupt
                         ' A new 100 ms System.Timers.Timer is assigned to the WithEvents field
                         ' each time. Assigning it moves the Handles binding of
                         ' TimerPcdAutoContinueMsg_Tick onto the new instance.
+                        If TimerPcdAutoContinueMsg IsNot Nothing Then
+                            TimerPcdAutoContinueMsg.Stop()
+                            TimerPcdAutoContinueMsg.Dispose()
+                        End If
                         TimerPcdAutoContinueMsg = New Timers.Timer With {.Interval = 100}
                         TimerPcdAutoContinueMsg.Start()
                     End If
