@@ -521,8 +521,10 @@ Partial Public Class FrmHaupt
 
 
                     If TotalItems > 0 AndAlso PercentComplete > 0 Then
-                        PP_Fortschritt.Maximum = TotalItems
-                        Me.BeginInvoke(Sub() PP_Fortschritt.Value = PercentComplete)
+                        Me.BeginInvoke(Sub()
+                                           PP_Fortschritt.Maximum = TotalItems
+                                           PP_Fortschritt.Value = PercentComplete
+                                       End Sub)
                     End If
 
 
