@@ -29,7 +29,7 @@ Partial Public Class FrmHaupt
 
             Dim lResult As New List(Of Boolean)
             ' The source is scaled to 16 x 16, so the hash always has 256 entries, row by row.
-            Dim bmpMin As New Bitmap(bmpSource, New Size(16, 16))
+            Using bmpMin As New Bitmap(bmpSource, New Size(16, 16))
 
             For j As Integer = 0 To bmpMin.Height - 1
                 For i As Integer = 0 To bmpMin.Width - 1
@@ -39,6 +39,7 @@ Partial Public Class FrmHaupt
             Next
 
             Return lResult
+            End Using
 
         Catch ex As Exception
             WriteError(ex.StackTrace)
@@ -493,7 +494,7 @@ Partial Public Class FrmHaupt
                                                                 ' below.
                                                                 If Deviation_Percent > CDbl(WarnGrenzeLocal) Then
 
-                                                                    APPSetting.Result = EnumResult.Good
+                                                                    APPSetting.Result = EnumResult.Critical
 
                                                                     If DebugMode = True Then Mdl_ErrorLog.WriteLogFile($"PRC: {CurrentMethodName}; ID={ .ID}, ResultColorIndex=2, TolUsage={FormatNumber(Deviation_Percent, 1)}, WarnLimit={WarnGrenzeLocal}", "PCD_Events_OnObjectExecuted")
 
