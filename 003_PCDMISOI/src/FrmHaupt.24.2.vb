@@ -252,7 +252,9 @@ Partial Public Class FrmHaupt
         Catch ex As Exception
             ' A new topmost form as owner keeps the message above other windows; the method name
             ' serves as caption.
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message, M, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, ex.Message, M, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         End Try
 
     End Sub
