@@ -124,12 +124,12 @@ Partial Public Class FrmHaupt
     ''' string passed in must already hold at least cch characters. Text goes through the system
     ''' ANSI code page, so characters outside it come back as question marks.
     ''' </summary>
-    Private Declare Ansi Function GetWindowText Lib "user32.dll" Alias "GetWindowTextA" (ByVal hwnd As Long, ByVal lpString As String, ByVal cch As Long) As Long
+    Private Declare Ansi Function GetWindowText Lib "user32.dll" Alias "GetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
     ''' <summary>
     ''' Returns the title length without the terminating null. Example: a title of 12 characters
     ''' returns 12, so the buffer and cch for GetWindowText must be 13 to get the whole title.
     ''' </summary>
-    Private Declare Ansi Function GetWindowTextLength Lib "user32.dll" Alias "GetWindowTextLengthA" (ByVal hwnd As Long) As Long
+    Private Declare Ansi Function GetWindowTextLength Lib "user32.dll" Alias "GetWindowTextLengthA" (ByVal hwnd As Integer) As Integer
 
 
 #End Region
