@@ -406,7 +406,7 @@ Partial Public Class FrmHaupt
                     Case lng.Registerkarten(17) '  Palettenlauf_Auto
 
                         ' Eingabefeld Barkodeeigabe löschen
-                        tbxBarkodeStart.Text = ""
+                        tbxBarkodeProgrammListePalettenlauf.Text = ""
                         tbxBarkodeProgrammListePalettenlauf.Focus()
 
                 End Select
