@@ -210,7 +210,7 @@ Partial Public Class FrmHaupt
             Dim NeuerString As String = ""
             Dim VariablenZaehler As Integer = 0
             Dim AuswanlVariable As String = 0
-            Dim Versatzkodes() As String = Nothing
+            Dim Versatzkodes() As String = {}
             Dim Versatz As String
 
 
@@ -242,7 +242,7 @@ Partial Public Class FrmHaupt
 
                                     ' The array only grows to the current index. Sections with no
                                     ' start or no length stay Nothing, and if no section is
-                                    ' defined at all Versatzkodes itself stays Nothing.
+                                    ' defined at all Versatzkodes itself stays empty.
                                     ReDim Preserve Versatzkodes(counter)
 
                                     Versatzkodes(counter) = Versatz
@@ -288,7 +288,7 @@ Partial Public Class FrmHaupt
                                 'Enhalt die Variable eine Variablennummer
                                 If Not .VariablenNummern(ArrayZahl) = "" Then
                                     'Bei nachfolgender Variablennummer den Inhalt des Versatzkodes an den Suchsting anhängen
-                                    If AuswanlVariable + 1 = CDbl(.VariablenNummern(ArrayZahl)) Then
+                                    If AuswanlVariable + 1 = CDbl(.VariablenNummern(ArrayZahl)) AndAlso ArrayZahl <= Versatzkodes.Length - 1 Then
                                         NeuerString += Versatzkodes(ArrayZahl)
                                         AuswanlVariable = AuswanlVariable + 1
 
@@ -577,6 +577,9 @@ Partial Public Class FrmHaupt
             'Falls ein Kontrollfile vorhanden waren Dieses löschen 
             DelErKoFile()
 
+            Dim EingabeAnzahlDerTeile As Integer = CInt(tbx_AnzahlDerTeile.Text)
+            Dim EingabeStartSpannplatz As Integer = CInt(tbx_AktuellerLauf.Text)
+
             FrmWarten.Show()
 
             Try
@@ -595,8 +598,8 @@ Partial Public Class FrmHaupt
             BereicheVorMessungSperren()
 
             'Felddeklaration
-            AnzahlDerTeile = CInt(tbx_AnzahlDerTeile.Text)
-            StartSpannplatz = CInt(tbx_AktuellerLauf.Text)
+            AnzahlDerTeile = EingabeAnzahlDerTeile
+            StartSpannplatz = EingabeStartSpannplatz
             ' Index of the last fixture place in this run. Example: start place 3 with 5 parts
             ' gives 7, so places 3 to 7 are measured.
             AnzahlProgramme = StartSpannplatz + AnzahlDerTeile - 1
