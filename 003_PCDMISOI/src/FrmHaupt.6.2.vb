@@ -300,7 +300,7 @@ Partial Public Class FrmHaupt
                     End If
                     curGrid.ReadOnly = True
                     ' The table is hidden when it is empty or when a multi-pallet run is in use.
-                    grb_VariablenTabelle.Visible = (curGrid.RowCount > 0) AndAlso MultiPallet?.Use <> True
+                    grb_VariablenTabelle.Visible = (curGrid.RowCount > 0) AndAlso Not If(MultiPallet?.Use, False)
                     curGrid.ResumeLayout()       ' ResumeLayout
                 End If
 
@@ -329,13 +329,13 @@ Partial Public Class FrmHaupt
                 Next     ' Bereiche
 
                 curGrid1.ReadOnly = True
-                grb_BereicheTabelle.Visible = (curGrid1.RowCount > 0) AndAlso MultiPallet?.Use <> True
+                grb_BereicheTabelle.Visible = (curGrid1.RowCount > 0) AndAlso Not If(MultiPallet?.Use, False)
 
                 curGrid1.ResumeLayout()      ' ResumeLayout
             End If
 
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             WriteError(ex.StackTrace, True, True)
         End Try
     End Sub
@@ -520,11 +520,18 @@ Partial Public Class FrmHaupt
             Else
                 contextMenuStrip1.Items.Add(New ToolStripMenuItem(Lng.Context(1)))
             End If
+            Dim menuFont As New Font("Open Sans", 9.75!, FontStyle.Regular)
+            AddHandler contextMenuStrip1.Closed, Sub(s, ev)
+                                                     BeginInvoke(New Action(Sub()
+                                                                                contextMenuStrip1.Dispose()
+                                                                                menuFont.Dispose()
+                                                                            End Sub))
+                                                 End Sub
             ' Every item must be a ToolStripMenuItem, or the cast in the loop throws.
             For Each CurMenu As ToolStripMenuItem In contextMenuStrip1.Items
                 CurMenu.ForeColor = Color.White
                 CurMenu.BackColor = Color.FromArgb(19, 46, 53)
-                CurMenu.Font = New Font("Open Sans", 9.75!, FontStyle.Regular)
+                CurMenu.Font = menuFont
                 AddHandler CurMenu.Click, AddressOf ImgMenuChoice
                 AddHandler CurMenu.MouseEnter, AddressOf Menu_MouseEnter
                 AddHandler CurMenu.MouseLeave, AddressOf Menu_MouseLeave
