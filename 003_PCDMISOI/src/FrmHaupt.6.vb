@@ -339,6 +339,7 @@ Partial Public Class FrmHaupt
                             ' FileClose must run to release the file.
                             Dim iFreeFile As Integer = FreeFile()
                             FileOpen(iFreeFile, ErKoFile, OpenMode.Append)
+                            Try
                             PrintLine(iFreeFile, "New Part")
                             PrintLine(iFreeFile, "Name=" & PCD.Part.PartName & " (" & Lng.Einstellungen(44) & ")")
                             PrintLine(iFreeFile, "OOT=0")
@@ -346,7 +347,9 @@ Partial Public Class FrmHaupt
                             PrintLine(iFreeFile, "Critical=0")
                             PrintLine(iFreeFile, "File OK=no file")
                             PrintLine(iFreeFile, "File OOT=no file")
+                            Finally
                             FileClose(iFreeFile)
+                            End Try
 
                         End If
 
@@ -356,6 +359,7 @@ Partial Public Class FrmHaupt
                         ' OpenMode.Output creates the file; the branch above uses Append so
                         ' earlier entries are kept.
                         FileOpen(iFreeFile, ErKoFile, OpenMode.Output)
+                        Try
                         PrintLine(iFreeFile, "New Part")
                         PrintLine(iFreeFile, "Name=" & PCD.Part.PartName & " (" & Lng.Einstellungen(44) & ")")
                         PrintLine(iFreeFile, "OOT=0")
@@ -363,7 +367,9 @@ Partial Public Class FrmHaupt
                         PrintLine(iFreeFile, "Critical=0")
                         PrintLine(iFreeFile, "File OK=no file")
                         PrintLine(iFreeFile, "File OOT=no file")
+                        Finally
                         FileClose(iFreeFile)
+                        End Try
                     End If
 
                     If PartTerminationType = 1 Then My.Forms.FrmAnzeigeKurzReport.Show()
