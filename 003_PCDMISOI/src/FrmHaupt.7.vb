@@ -374,6 +374,10 @@ Partial Public Class FrmHaupt
             ' AutoReset defaults to True, so the timer is stopped first to prevent further Elapsed
             ' events during the check.
             TimerEndProgram.Stop()
+            If Me.InvokeRequired Then
+                Me.Invoke(Sub() TimerEndProgram_Tick(sender, e))
+                Exit Sub
+            End If
             Dim Complete As Boolean = AlleProcesseGeschlossen()
             If Complete = True Then
                 ClosePrcForm()
