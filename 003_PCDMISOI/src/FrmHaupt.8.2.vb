@@ -433,8 +433,8 @@ Partial Public Class FrmHaupt
                 Me.Invoke(New MYObjektText(AddressOf MYObjektTextSetzen), {ObjektID, sMyString})
             Else
                 ObjektID.Text = sMyString
+                ObjektID.Refresh()
             End If
-            ObjektID.Refresh()
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -583,6 +583,7 @@ Partial Public Class FrmHaupt
                 Me.Invoke(Sub()
                               BereicheVorMessungSperren()
                           End Sub)
+                Return
             End If
             LblRemote.Visible = True
             ' --- Datenfelder Sperren, dass Keine Eingaben erfolgen vor dem Anmelden
