@@ -421,10 +421,10 @@ Partial Public Class FrmHaupt
                 Invoke(New MYObjektText(AddressOf MYObjektTextSetzen), ObjektID, sMyString)
             Else
                 ObjektID.Text = sMyString
+                ' Refresh runs after the text has been set, so the control repaints at once even while
+                ' a long task is running.
+                ObjektID.Refresh()
             End If
-            ' Refresh runs after the text has been set, so the control repaints at once even while
-            ' a long task is running.
-            ObjektID.Refresh()
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -575,7 +575,7 @@ Partial Public Class FrmHaupt
             PCD.Parts = PCD.App?.PartPrograms
 
             ' The close menu is enabled only when at least one part program is open.
-            ProgrammSchließenMenu.Enabled = (PCD.Parts?.Count > 0)
+            ProgrammSchließenMenu.Enabled = (If(PCD.Parts?.Count, 0) > 0)
 
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
