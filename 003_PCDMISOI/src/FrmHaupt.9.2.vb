@@ -338,7 +338,7 @@ Partial Public Class FrmHaupt
 
             End If
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             WriteError(ex.StackTrace, True, False)
         Finally
             ' Finally may run off the UI thread, so the restore is marshalled with Invoke.
@@ -376,7 +376,7 @@ Partial Public Class FrmHaupt
 
 
         Catch ex As Exception
-
+            WriteError(ex.StackTrace, True, False)
         End Try
         Return False
 
