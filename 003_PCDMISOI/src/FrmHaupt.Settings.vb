@@ -439,8 +439,12 @@ Partial Public Class FrmHaupt
                         ' a Nothing list.
                         MultiPallet.Pallets = If(data.MultiPallet.Pallets, New BindingList(Of ClsPallets))
                         SetMultiPalletDgvSource(MultiPallet.Pallets, 0)
-                        SetPalletValues(0)
-                        MultiPallet.CurPallet = MultiPallet.Pallets(0)
+                        If MultiPallet.Pallets.Count > 0 Then
+                            SetPalletValues(0)
+                            MultiPallet.CurPallet = MultiPallet.Pallets(0)
+                        Else
+                            MultiPallet.CurPallet = Nothing
+                        End If
 
                     End If
                 End If
