@@ -264,11 +264,11 @@ Partial Public Class FrmHaupt
     ''' or control text into the buffer lpString, including the terminating null, and returns
     ''' the number of characters copied without the null.
     ''' </summary>
-    Private Declare Function GetWindowText Lib "user32.dll" Alias "GetWindowTextA" (ByVal hwnd As Long, ByVal lpString As String, ByVal cch As Long) As Long
+    Private Declare Function GetWindowText Lib "user32.dll" Alias "GetWindowTextA" (ByVal hwnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
     ''' <summary>
     ''' Returns the text length in characters without the terminating null, so a buffer for
     ''' GetWindowText must be one larger than this value to hold the whole text.
     ''' </summary>
-    Private Declare Function GetWindowTextLength Lib "user32.dll" Alias "GetWindowTextLengthA" (ByVal hwnd As Long) As Long
+    Private Declare Function GetWindowTextLength Lib "user32.dll" Alias "GetWindowTextLengthA" (ByVal hwnd As Integer) As Integer
 
 End Class
