@@ -50,7 +50,7 @@ Partial Public Class FrmHaupt
                             ' The mini routine XML is moved back beside ProgrammQuelle,
                             ' overwriting any file already there. After the move the local file no
                             ' longer exists, so the delete below skips it.
-                            If Not localFile.Equals(sourceFile_Inside_sourceDirectory) Then My.Computer.FileSystem.MoveFile(localFile, sourceFile_Inside_sourceDirectory, True)
+                            If Not localFile.Equals(sourceFile_Inside_sourceDirectory) Then My.Computer.FileSystem.MoveFile(localFile, sourceFile_Inside_sourceDirectory, True) Else Continue For
                         End If
 
                         If File.Exists(localFile) Then File.Delete(localFile)
@@ -65,7 +65,7 @@ Partial Public Class FrmHaupt
             If APPSetting.MessungMitLokalerProgrammKopie AndAlso ExtraFiles?.Items.Count > 0 Then
 
                 Dim fileName_ExtraFiles As String = Path.GetFileName(ExtraFiles.ForRoutine)
-                Dim name As String = If(sourceRoutine IsNot Nothing, Path.GetFileName(sourceRoutine), mrName)
+                Dim name As String = Path.GetFileName(If(sourceRoutine, mrName))
                 ' Extra files are removed only when they belong to the routine being cleaned up.
                 If fileName_ExtraFiles.Equals(name) Then
                     For Each item As Item In ExtraFiles.Items
@@ -238,16 +238,18 @@ Partial Public Class FrmHaupt
                         MsgboxAngezeigt = True
                         AlteListeDerNichtGeschlossenenProzesse = ListeDerNichtGeschlossenenProzesse
                         If Not PCD.Part?.OldBasic Is Nothing Then AnzahlDerOOTMerkmale = PCD.Part.OldBasic.GetDimOutTol()
-                        FrmAnzeigeDerProzesse.Show()
-                        TimerRahmenFarbeProzesseUmschalten.Enabled = True
-                        With FrmAnzeigeDerProzesse.lbxProzesse
-                            Dim list As New List(Of String)
-                            list = ListeDerNichtGeschlossenenProzesse.Split(";").ToList
-                            .BeginUpdate()
-                            .Items.Clear()
-                            .Items.AddRange((From itm In list Select itm).ToArray)
-                            .EndUpdate()
-                        End With
+                        Me.Invoke(New MethodInvoker(Sub()
+                                                        FrmAnzeigeDerProzesse.Show()
+                                                        TimerRahmenFarbeProzesseUmschalten.Enabled = True
+                                                        With FrmAnzeigeDerProzesse.lbxProzesse
+                                                            Dim list As New List(Of String)
+                                                            list = ListeDerNichtGeschlossenenProzesse.Split(";").ToList
+                                                            .BeginUpdate()
+                                                            .Items.Clear()
+                                                            .Items.AddRange((From itm In list Select itm).ToArray)
+                                                            .EndUpdate()
+                                                        End With
+                                                    End Sub))
                     End If
                     ' Assigning a new instance to the WithEvents field rewires the Elapsed handler
                     ' to it. This timer raises Elapsed on a thread pool thread, not the UI thread.
