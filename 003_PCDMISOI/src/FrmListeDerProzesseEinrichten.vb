@@ -24,6 +24,7 @@ Partial Public Class FrmListeDerProzesseEinrichten
                 ' margin, so the names fill the visible area.
                 .Columns("Liste").Width = .Width - .RowHeadersWidth - 2
 
+                Try
                 Using objReader As New IO.StreamReader(IO.Path.Combine(APPSetting.FolderAlleUserEinstellungen, "ProcessList.prl"))
                     Do While Not objReader.EndOfStream
                         Zeile = objReader.ReadLine
@@ -36,6 +37,9 @@ Partial Public Class FrmListeDerProzesseEinrichten
                         End If
                     Loop
                 End Using
+                Catch exLesen As Exception
+                    WriteError(exLesen.StackTrace, True, False)
+                End Try
             End With
             MdlDGV.DgvFormat(grt_ProzesslisteEinrichtung)
 
