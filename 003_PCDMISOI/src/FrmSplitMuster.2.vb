@@ -461,10 +461,10 @@ Public Class FrmSplitMuster
 
                         End Select
 
-                    Case ValueIsCorrect
+                    Case True
 
                         Select Case curStr < 1
-                            Case ValueIsCorrect
+                            Case True
                                 Select Case Propertie
                                     Case "Value"
                                         .Value = ValueIsCorrect
@@ -651,10 +651,10 @@ Public Class FrmSplitMuster
                                             NameExists = False
                                             ' Names are matched case-insensitively, so a name
                                             ' differing only in case from an existing VariableID
-                                            ' is not added twice. Every row needs a VariableID
-                                            ' here; an empty one ends the import in the catch.
+                                            ' is not added twice. A row with an empty VariableID
+                                            ' does not end the import.
                                             For C = 0 To .RowCount - 1
-                                                If .Rows(C).Cells(0).Value.ToString.ToUpper = Variablenname.ToUpper Then
+                                                If .Rows(C).Cells(0).Value?.ToString.ToUpper = Variablenname.ToUpper Then
                                                     NameExists = True
                                                     Exit For
                                                 End If
@@ -693,7 +693,7 @@ Public Class FrmSplitMuster
 
                                     'Alle größeren müssen kleiner werden
                                     Dim CellToChange As DataGridViewCell = .Rows(R).Cells("VariableNumber")
-                                    If CellToChange.FormattedValue > CellToDelete.FormattedValue Then
+                                    If IsNumeric(CellToChange.Value) AndAlso IsNumeric(CellToDelete.Value) AndAlso CInt(CellToChange.Value) > CInt(CellToDelete.Value) Then
                                         CellToChange.Value = CellToChange.Value - 1
                                     End If
                                 Next
