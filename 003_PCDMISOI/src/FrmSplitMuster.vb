@@ -350,13 +350,13 @@ Partial Public Class FrmSplitMuster
                 Else
                     Select Case Propertie
                         Case "Value"
-                            ' An emptied cell stays empty. OldCell is cleared too, and the numbers
-                            ' above it are shifted down.
+                            ' An emptied cell stays empty. OldCell is cleared too; when it held a
+                            ' variable number, the numbers above it are shifted down first.
                             Select Case curStr
                                 Case Nothing, ""
+                                    If OldCell.OwningColumn.Name = "VariableNumber" AndAlso IsNumeric(OldCell.Value) Then WertGeloeschtEintraegeAktualisieren(OldCell.Value, curStr)
                                     .Value = Nothing
                                     OldCell.Value = Nothing
-                                    WertGeloeschtEintraegeAktualisieren(OldCell.Value, curStr)
                                 Case Else
                                     .Value = 1
                             End Select
@@ -535,7 +535,7 @@ Partial Public Class FrmSplitMuster
                         Dim selCell As DataGridViewCell = .Rows(OldCell.RowIndex).Cells("VariableNumber")
                         For i As Integer = 0 To .RowCount - 1
                             Dim nextCell As DataGridViewCell = .Rows(i).Cells("VariableNumber")
-                            If nextCell.FormattedValue > selCell.FormattedValue Then
+                            If IsNumeric(selCell.Value) AndAlso IsNumeric(nextCell.Value) AndAlso CInt(nextCell.Value) > CInt(selCell.Value) Then
                                 nextCell.Value -= 1
                             End If
                         Next
