@@ -61,6 +61,7 @@ Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
             ' 861 - 129 - 6 - 4 = 722.
             butWeiter.Location = New Point(butAbbrechen.Location.X - butWeiter.Size.Width - butWeiter.Margin.Right * 2 - (butWeiter.FlatAppearance.BorderSize * 2), butWeiter.Location.Y)
             SuspendLayout()
+            ResumeLayout()
             ' The tick runs after Load has finished, so any automatic accept sees the filled
             ' grids.
             TimerEventButtonClick.Start()
@@ -217,11 +218,13 @@ Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
                         If GesetztBereiche.Count <= i Then
                             GesetztBereiche.Add(True)
                         End If
+                        Dim ZuletztGesetztBereich As String = ""
                         If APPSetting.ZuletztVerwendeteVariablenwertFuerJedesProgrammVorschlagen = True Then
                             If PalettenDeklarierteBereiche(i).BeimStartNullen = False Then
                                 Dim ZuletztGesetzt As String = IniRead("Areas", grt_MessauftragBereiche.Rows(i).Cells("Bereiche").Value.ToString, "", APPSetting.FolderAlleUserEinstellungen & "LastUsedValues.dat")
                                 If ZuletztGesetzt <> "" Then
                                     .Rows(i).Cells("BereicheWahl").Value = ZuletztGesetzt
+                                    ZuletztGesetztBereich = ZuletztGesetzt
                                 End If
                             End If
                         End If
@@ -260,6 +263,7 @@ Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
                             Case Else
                                 .Rows(i).Cells("BereicheWahl").Value = True
                         End Select
+                        If ZuletztGesetztBereich <> "" Then .Rows(i).Cells("BereicheWahl").Value = ZuletztGesetztBereich
                     Next
                     Try
                         If PalettenDeklarierteBereiche.Length Then
@@ -648,7 +652,7 @@ Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
                     If PalettenDeklarierteVariablen?.Length > 0 Then
                         ' Variables with a pick list are read-only, so they can only be changed
                         ' through the menu.
-                        ClickPoint.ReadOnly = PalettenDeklarierteVariablen(CurCell.Row).VorauswahlString <> ""
+                        ClickPoint.ReadOnly = PalettenDeklarierteVariablen(ClickPoint.CurrentCell.RowIndex).VorauswahlString <> ""
                     End If
 
                 End If
