@@ -101,6 +101,7 @@ Partial Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
             'Weiterknopf an Abbrechen anfügen
             butWeiter.Location = New System.Drawing.Point(butAbbrechen.Location.X - butWeiter.Size.Width - CType(butWeiter.Margin.Right, Integer) * 2 - CType(butWeiter.FlatAppearance.BorderSize, Integer) * 2, butWeiter.Location.Y)
             Me.SuspendLayout()
+            Me.ResumeLayout()
 
             ' The tick handler stops this timer first, so it fires once per opening.
             TimerEventButtonClick.Start()
