@@ -445,17 +445,20 @@ Public Class FrmVariablePalettenlaufEinrichten
                         ' the entry is read below.
                         If Not (GesetztBereiche.Count > Pos) Then GesetztBereiche.Add(True)
 
+                        Dim gespeichertesBereichsWert As String = ""
                         If APPSetting.ZuletztVerwendeteVariablenwertFuerJedesProgrammVorschlagen Then
                             ' Last-used area states are keyed by the area's shown text, in section
                             ' Areas of LastUsedValues.dat.
-                            Dim gespeichertesBereichsWert = IniRead("Areas", .Rows(Pos).Cells("Bereiche").Value.ToString(), "", APPSetting.FolderAlleUserEinstellungen & "LastUsedValues.dat")
+                            gespeichertesBereichsWert = IniRead("Areas", .Rows(Pos).Cells("Bereiche").Value.ToString(), "", APPSetting.FolderAlleUserEinstellungen & "LastUsedValues.dat")
                             If gespeichertesBereichsWert <> "" Then
                                 .Rows(Pos).Cells("BereicheWahl").Value = gespeichertesBereichsWert
                             End If
                         End If
 
-                        ' Areas with BeimStartNullen always start unchecked. Otherwise a stored
-                        ' "0" or "False" unchecks the area and any other entry checks it.
+                        ' Areas with BeimStartNullen always start unchecked. Otherwise a last-used
+                        ' state is kept; without one, a stored "0" or "False" unchecks the area and
+                        ' any other entry checks it.
+                        If gespeichertesBereichsWert = "" OrElse PalettenDeklarierteBereiche(Pos).BeimStartNullen Then
                         Select Case Pos
                             Case <= GesetztBereiche.Count
                                 Select Case PalettenDeklarierteBereiche(Pos).BeimStartNullen
@@ -473,6 +476,7 @@ Public Class FrmVariablePalettenlaufEinrichten
                             Case Else
                                 .Rows(Pos).Cells("BereicheWahl").Value = True
                         End Select
+                        End If
 
 
                     Next
@@ -787,8 +791,8 @@ Public Class FrmVariablePalettenlaufEinrichten
             Dim offsetText As String = TxbValue.Text.Replace(","c, "."c)
 
             Dim getal As Double
-            If Double.TryParse(offsetText, getal) Then
-                Dim parse As Double = Double.Parse(offsetText)
+            If Double.TryParse(offsetText, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, getal) Then
+                Dim parse As Double = getal
                 If parse > 0 Then APPSetting.OffsetWertZumHochzaehlen = parse
             End If
 
@@ -1231,9 +1235,15 @@ Public Class FrmVariablePalettenlaufEinrichten
                                 If ReleasedStatus Then
                                     .ClearSelection()
                                     Try
-                                        .CurrentCell = .Rows(0).Cells(CelPos)
+                                        Dim nextCol As Integer = CelPos
+                                        Dim grid As DataGridView = CType(sender, DataGridView)
+                                        grid.BeginInvoke(New MethodInvoker(Sub()
+                                                                               Try
+                                                                                   grid.CurrentCell = grid.Rows(0).Cells(nextCol)
+                                                                               Catch
+                                                                               End Try
+                                                                           End Sub))
                                     Catch
-                                        Debugger.Break()
                                     End Try
                                     Exit For
                                 End If
@@ -1469,14 +1479,14 @@ Public Class FrmVariablePalettenlaufEinrichten
                                     MenuPosition.X += .Columns(pos).Width
                                 End If
                             Next
-                            If MenuPosition.X > .Width Then MenuPosition.X += .Width
+                            If MenuPosition.X > .Width Then MenuPosition.X = .Width
 
                             For pos As Integer = 0 To CurCell.Row
                                 If .Rows(pos).Displayed Then
                                     MenuPosition.Y += .Rows(pos).Height
                                 End If
                             Next
-                            If MenuPosition.Y > .Height Then MenuPosition.Y += .Height
+                            If MenuPosition.Y > .Height Then MenuPosition.Y = .Height
 
                             taskmenu.Show(dgvVariablePalettenlaufEinrichten, MenuPosition.X, MenuPosition.Y)
                     End Select
@@ -1505,7 +1515,7 @@ Public Class FrmVariablePalettenlaufEinrichten
                         Case -1, 0
                             .CurrentCell = .Item(FirstVisibleColumn, .CurrentCell.RowIndex)
                         Case Else
-                            .CurrentCell.ReadOnly = If(PalettenDeklarierteVariablen(CurCell.Row).VorauswahlString <> "", True, False)
+                            .CurrentCell.ReadOnly = If(PalettenDeklarierteVariablen(.CurrentCell.RowIndex).VorauswahlString <> "", True, False)
                     End Select
                 End If
             End With
