@@ -322,7 +322,7 @@ Public Class FrmVariablesMultiPallet
                 End Select
             End With
             ' Only cells whose value actually changed mark the grid as differing from the default.
-            BtnLoadDefault.Enabled = changeUserValue
+            If changeUserValue Then BtnLoadDefault.Enabled = True
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -369,10 +369,12 @@ Public Class FrmVariablesMultiPallet
             ' routine-based image is tried.
             Dim palletImg = If(IO.File.Exists(pallet.Image), pallet.Image, ImageFileRoutineBased(pallet.Routine))
             If palletImg IsNot Nothing AndAlso IO.File.Exists(palletImg) Then
-                Using fs As New IO.FileStream(palletImg, IO.FileMode.Open)
+                Using fs As New IO.FileStream(palletImg, IO.FileMode.Open, IO.FileAccess.Read)
                     ' The picture is copied into a new Bitmap because an Image from FromStream
                     ' needs its stream open. The copy lets the file be closed right away.
-                    image = New Bitmap(Drawing.Image.FromStream(fs))
+                    Using src As Drawing.Image = Drawing.Image.FromStream(fs)
+                        image = New Bitmap(src)
+                    End Using
                 End Using
             End If
         Catch ex As Exception
@@ -1613,12 +1615,12 @@ Public Class FrmVariablesMultiPallet
                     For i As Integer = 0 To curCell.ColumnIndex
                         If dgv.Columns(i).Displayed Then p.X += dgv.Columns(i).Width
                     Next
-                    If p.X > dgv.Width Then p.X += dgv.Width
+                    If p.X > dgv.Width Then p.X = dgv.Width
 
                     For i As Integer = 0 To curCell.RowIndex
                         If dgv.Rows(i).Displayed Then p.Y += dgv.Rows(i).Height
                     Next
-                    If p.Y > dgv.Height Then p.Y += dgv.Height
+                    If p.Y > dgv.Height Then p.Y = dgv.Height
 
                     taskmenu.Show(dgv, p.X, p.Y)
 
