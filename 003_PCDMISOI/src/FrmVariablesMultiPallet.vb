@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports System.Globalization
 Imports System.IO
 Imports System.Text
 Imports System.Threading
@@ -263,8 +264,8 @@ Partial Public Class FrmVariablesMultiPallet
             Dim valOffsetTemp = valOffset.Replace(","c, "."c)
             Dim myNumber As Double
 
-            If Double.TryParse(valOffsetTemp, myNumber) Then
-                Dim zw As Double = Double.Parse(valOffsetTemp)
+            If Double.TryParse(valOffsetTemp, NumberStyles.Float, CultureInfo.InvariantCulture, myNumber) Then
+                Dim zw As Double = myNumber
                 ' Only positive numbers replace the stored offset; zero, empty or unparseable text
                 ' leaves the previous setting in place.
                 If zw > 0 Then
@@ -418,7 +419,9 @@ Partial Public Class FrmVariablesMultiPallet
                 Using fs = New FileStream(imgPath, FileMode.Open)
                     ' The decoded image is copied into a new Bitmap so it stays usable after the
                     ' stream is closed at End Using.
-                    imgPallet = New Bitmap(Image.FromStream(fs))
+                    Using src = Image.FromStream(fs)
+                        imgPallet = New Bitmap(src)
+                    End Using
                 End Using
             End If
 
@@ -945,7 +948,7 @@ Partial Public Class FrmVariablesMultiPallet
             ' into the same objects the grid was built from.
             Return userValues(index).Variables
         Catch ex As Exception
-            Stop
+            If Debugger.IsAttached Then Stop
             WriteError(ex.StackTrace, True, False)
         End Try
         Return New BindingList(Of ClsVariable)
@@ -1076,7 +1079,7 @@ Partial Public Class FrmVariablesMultiPallet
                             dgv.Item(place, dgv.CurrentCell.RowIndex).Selected = True
                         End If
                     Catch ex As Exception
-                        Stop
+                        If Debugger.IsAttached Then Stop
                     End Try
                 End If
             End If
@@ -1594,13 +1597,13 @@ Partial Public Class FrmVariablesMultiPallet
                             p.X += dgv.Columns(x).Width
                         End If
                     Next
-                    If p.X > dgv.Width Then p.X += dgv.Width
+                    If p.X > dgv.Width Then p.X = dgv.Width
                     For y = 0 To curCell.RowIndex
                         If dgv.Rows(y).Displayed Then
                             p.Y += dgv.Rows(y).Height
                         End If
                     Next
-                    If p.Y > dgv.Height Then p.Y += dgv.Height
+                    If p.Y > dgv.Height Then p.Y = dgv.Height
                     taskmenu.Show(dgv, p.X, p.Y)
 
                 End If
@@ -1665,12 +1668,14 @@ Partial Public Class FrmVariablesMultiPallet
 #Region "Speichervorgang"
     ''' <summary>
     ''' Writes a value file for every pallet. A pallet that was never shown still has empty lists in
-    ''' userValues, so its file records 0 areas and 0 values.
+    ''' userValues, so its file is left as it is.
     ''' </summary>
     Private Sub SaveValValues()
         Try
             For i = 0 To possiblePallets.Count - 1
-                SaveSingleVal(i, False)
+                If userValues(i).Variables.Count > 0 OrElse userValues(i).Areas.Count > 0 Then
+                    SaveSingleVal(i, False)
+                End If
             Next
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
