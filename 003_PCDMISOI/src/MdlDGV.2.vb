@@ -113,7 +113,7 @@ Module MdlDGV
                             'Breite dgv
                             'Rand Spalte Programm, Pfad, Barcode
                             'Rand für senkrechte Scrollbar
-                            Dim restBreite As Double = (.Width + 70 - PictureSize.Einzellauf.Breite) - (4 * Rand + 33.0)
+                            Dim restBreite As Double = (.Width + 70 - PictureSize.Mehrfachlauf.Breite) - (4 * Rand + 33.0)
                             .Columns("Liste_Liste").Width = restBreite / 4
                             .Columns("Pfad_Liste").Width = restBreite / 2
                             .Columns("Barcode_Liste").Width = restBreite / 4
@@ -174,7 +174,7 @@ Module MdlDGV
                             'Breite dgv
                             'Rand Spalte Programm, Pfad, Barcode
                             'Rand für senkrechte Scrollbar
-                            Dim restBreite As Double = (.Width + 70 - PictureSize.Einzellauf.Breite) - (4 * Rand + 33.0)
+                            Dim restBreite As Double = (.Width + 70 - PictureSize.Palettenlauf.Breite) - (4 * Rand + 33.0)
                             .Columns("Programm_Liste").Width = restBreite / 4
                             .Columns("Pfad_Liste").Width = restBreite / 2
                             .Columns("Barcode_Liste").Width = restBreite / 4
@@ -207,7 +207,7 @@ Module MdlDGV
 
         Try
             ' The main form stays hidden while the file dialog is open and is shown again at the
-            ' end of the Try block.
+            ' end, also after an error.
             FrmHaupt.Visible = False
             Dim dgv As DataGridView = Nothing
             Dim filter As String = String.Empty
@@ -225,13 +225,14 @@ Module MdlDGV
                     filter = Lng.SpeichernLadenMenu(2) & " (*.SIP)|*.SIP||"
             End Select
 
-            With New OpenFileDialog() With {
+            Using dlg As New OpenFileDialog() With {
                 .InitialDirectory = Listenpfad,
                 .RestoreDirectory = True,
                 .Filter = filter,
                 .FileName = "",
                 .Multiselect = False
             }
+            With dlg
 
                 If .ShowDialog() = DialogResult.OK Then
                     ' The tab is read again after the dialog. It is the same tab that chose the
@@ -349,7 +350,7 @@ Module MdlDGV
                                 FrmHaupt.SchowTitle()
                             End If
                         Case Lng.Registerkarten(17) 'Palettenlauf
-                            GeladeneListeListeGeaendert = False
+                            GeladenePalettenlaufProgrammListeGeaendert = False
                             'Datei einlesen
                             Dim fileContent() As String = GetFileContent(fName, .FileName, Nothing)
                             'Datagrid wieder beschreiben
@@ -396,8 +397,10 @@ Module MdlDGV
                     End Select
                 End If
             End With
+            End Using
             FrmHaupt.Visible = True
         Catch ex As Exception
+            FrmHaupt.Visible = True
             WriteError(ex.StackTrace, True, False)
         End Try
     End Sub
@@ -797,9 +800,10 @@ Module MdlDGV
                 ' This compares exact types, so cells of a class derived from
                 ' DataGridViewImageCell are left out.
                 If cell.GetType Is GetType(DataGridViewImageCell) Then
-                    Dim myBackBrush As New SolidBrush(dgv.DefaultCellStyle.BackColor)
-                    e.Paint(e.CellBounds, DataGridViewPaintParts.All)
-                    e.Graphics.FillRectangle(myBackBrush, e.CellBounds.Left, e.CellBounds.Top, e.CellBounds.Width, e.CellBounds.Height)
+                    Using myBackBrush As New SolidBrush(dgv.DefaultCellStyle.BackColor)
+                        e.Paint(e.CellBounds, DataGridViewPaintParts.All)
+                        e.Graphics.FillRectangle(myBackBrush, e.CellBounds.Left, e.CellBounds.Top, e.CellBounds.Width, e.CellBounds.Height)
+                    End Using
                 End If
                 dgv.ResumeLayout()
             End If
@@ -899,7 +903,7 @@ Module MdlDGV
                 BildGroesseBerechnen(dgv)
                 If dgv.Columns(e.Column.Index).Name.StartsWith("Grafik_") Then
                     For i As Integer = 0 To dgv.RowCount - 1
-                        dgv.Rows(i).Height = PictureSize.Palettenlauf.Hoehe
+                        dgv.Rows(i).Height = dgv.RowTemplate.Height
                     Next
                     Dim restBreite As Double = (dgv.Width + 70 - PictureSize.Einzellauf.Breite) - (4 * Rand + 33.0)
                     dgv.Columns(1).MinimumWidth = 150
