@@ -341,7 +341,7 @@ Partial Module MdlDGV
                     ' The pallet tab uses the same parsing, filling the pallet program-list grid
                     ' and remembering the file as the pallet list.
                     Case Lng.Registerkarten(17)
-                        GeladeneListeListeGeaendert = False
+                        GeladenePalettenlaufProgrammListeGeaendert = False
                         Dim inhalt() As String = GetFileContent(myMehode, dlg.FileName, Nothing)
                         If inhalt.Count > 0 Then
                             dgv.SuspendLayout()
@@ -382,6 +382,7 @@ Partial Module MdlDGV
             ' Shows the form again after the dialog is closed or cancelled.
             FrmHaupt.Visible = True
         Catch ex As Exception
+            FrmHaupt.Visible = True
             Mdl_ErrorLog.WriteError(ex.StackTrace, True, False)
         End Try
     End Sub
@@ -835,9 +836,10 @@ Partial Module MdlDGV
                 Dim currentCell As DataGridViewCell = dgv.Item(e.ColumnIndex, e.RowIndex)
                 dgv.SuspendLayout()
                 If currentCell.[GetType]() Is GetType(DataGridViewImageCell) Then
-                    Dim brush As New SolidBrush(dgv.DefaultCellStyle.BackColor)
-                    e.Paint(e.CellBounds, DataGridViewPaintParts.All)
-                    e.Graphics.FillRectangle(brush, e.CellBounds.Left, e.CellBounds.Top, e.CellBounds.Width, e.CellBounds.Height)
+                    Using brush As New SolidBrush(dgv.DefaultCellStyle.BackColor)
+                        e.Paint(e.CellBounds, DataGridViewPaintParts.All)
+                        e.Graphics.FillRectangle(brush, e.CellBounds.Left, e.CellBounds.Top, e.CellBounds.Width, e.CellBounds.Height)
+                    End Using
                 End If
                 dgv.ResumeLayout()
             End If
@@ -935,7 +937,7 @@ Partial Module MdlDGV
             BildGroesseBerechnen(dgv)
             If dgv.Columns(e.Column.Index).Name.StartsWith("Grafik_") Then
                 For i As Integer = 0 To dgv.RowCount - 1
-                    dgv.Rows.Item(i).Height = PictureSize.Palettenlauf.Hoehe
+                    dgv.Rows.Item(i).Height = dgv.RowTemplate.Height
                 Next
 
                 ' Same share formula as GridBreiteHoeheSetzen: half the remaining width for the
