@@ -13,8 +13,10 @@ Module MdlFiles
                 Return lstread.Where(Function(x) Not String.IsNullOrEmpty(x)).ToArray
             End If
         Catch ex As System.UnauthorizedAccessException
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message, prc,
-                            MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, ex.Message, prc,
+                                MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
