@@ -477,6 +477,7 @@ Module MdlMessages
             ' Any failure returns False, the same as answering No.
             Return dr = DialogResult.Yes
         Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
         End Try
         Return False
     End Function
