@@ -185,7 +185,7 @@ Module MdlPreparePallet
 
                 ' PalettenVariablenImProgrammErsetzen reads the command at this index and changes
                 ' its Marked state only if it is a goto to GotoLabelName.
-                IndexLABELCMDForPalRun = pcdCommand.FIRSTTIP.Position
+                IndexLABELCMDForPalRun = pcdCommand.FIRSTTIP.Position + 1
 
                 PCD.Cmd = PCD.Cmds.Item(pcdCommand.FIRSTTIP.Position)
                 PCD.Cmds.InsertionPointAfter(PCD.Cmd)
@@ -572,12 +572,12 @@ Module MdlPreparePallet
     ''' </summary>
     Private Function AlleVariablenGefunden(ByVal BereichGefunden As Array, ByVal VariableGefunden As Array) As Boolean
         Try
-            For Index = 0 To BereichGefunden.Length - 1
+            For Index = 0 To If(BereichGefunden Is Nothing, 0, BereichGefunden.Length) - 1
                 If BereichGefunden(Index) = False Then
                     Return False
                 End If
             Next
-            For Index = 0 To VariableGefunden.Length - 1
+            For Index = 0 To If(VariableGefunden Is Nothing, 0, VariableGefunden.Length) - 1
                 If VariableGefunden(Index) = False Then
                     Return False
                 End If
