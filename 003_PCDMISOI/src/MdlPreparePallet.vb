@@ -380,10 +380,10 @@ Partial Module MdlPreparePallet
                 PCD.Cmd.Marked = True
                 retval = PCD.Cmd.PutText(GotoLabelName, ENUM_FIELD_TYPES.ID, 0)
                 Dim iGoToPosition As Integer = pcdStruktur.FIRSTTIP.Position
-                ' The tip's scan index is stored for the per-run pass. That pass checks type and
-                ' label at this index before touching anything, so a shifted index leaves the GOTO
-                ' unchanged.
-                IndexLABELCMDForPalRun = iGoToPosition
+                ' The GOTO is inserted right after the command at this index, so it lands at the
+                ' next index, which is stored for the per-run pass. That pass checks type and
+                ' label there before touching anything.
+                IndexLABELCMDForPalRun = iGoToPosition + 1
 
                 PCD.Cmd = PCD.Cmds.Item(iGoToPosition)
                 PCD.Cmds.InsertionPointAfter(PCD.Cmd)
@@ -579,6 +579,7 @@ Partial Module MdlPreparePallet
             ' *************************************************************************
 
             If Not String.IsNullOrEmpty(WKSFileFuerPalettenVersatz) Then
+                If First_AfterDCC Is Nothing Then Return False
                 ' WKS - Datei extern anwenden
                 WKSExtern()
 
@@ -721,23 +722,23 @@ Partial Module MdlPreparePallet
                                 bMesswerteUebernehmen = True
                             End If
                             ' Math.Round uses banker's rounding by default, so 1.005 can give 1.
-                            ' CStr formats with the current culture, so the decimal separator
-                            ' follows system settings.
-                            strNew = CStr(Math.Round(ImPP_dX, 2))
+                            ' The value is formatted with the invariant culture, so the decimal
+                            ' separator is always a point.
+                            strNew = Math.Round(ImPP_dX, 2).ToString(InvariantCulture)
                             DoIt(Cmd, teststring, strNew)
                         Case "VY"
                             If Not bMesswerteUebernehmen Then
                                 AchsenErmitteln()
                                 bMesswerteUebernehmen = True
                             End If
-                            strNew = CStr(Math.Round(ImPP_dY, 2))
+                            strNew = Math.Round(ImPP_dY, 2).ToString(InvariantCulture)
                             DoIt(Cmd, teststring, strNew)
                         Case "VZ"
                             If Not bMesswerteUebernehmen Then
                                 AchsenErmitteln()
                                 bMesswerteUebernehmen = True
                             End If
-                            strNew = CStr(Math.Round(ImPP_dZ, 2))
+                            strNew = Math.Round(ImPP_dZ, 2).ToString(InvariantCulture)
                             DoIt(Cmd, teststring, strNew)
                         Case "CURRUN"
                             ' The 1-based run number, the same value that gave row current.
@@ -826,7 +827,7 @@ Partial Module MdlPreparePallet
 
             Dim oCMDs As Commands = PCD.Part.Commands
             PCD.Cmds = oCMDs
-            For idx As Integer = 1 To oCMDs.Count - 1
+            For idx As Integer = 1 To oCMDs.Count
                 ' get the current step
                 Dim Cmd2 As Command = oCMDs.Item(idx)
                 If Cmd2.IsFlowControl Then
@@ -838,9 +839,13 @@ Partial Module MdlPreparePallet
                     If hasCheckboxen Then
                         iStep = Variablennummer(Bereiche, teststring, "Bereich")
                         If iStep <> -1 Then
-                            ' The selection value is taken directly by index, without the bounds
-                            ' check the pallet pass uses.
-                            strNew = CStr(AuflistungDerAuswahlDerChckBoxen(iStep))
+                            ' A selection shorter than the declared areas gives "0" for the
+                            ' missing ones, as in the pallet pass.
+                            If iStep <= AuflistungDerAuswahlDerChckBoxen.GetUpperBound(0) Then
+                                strNew = CStr(AuflistungDerAuswahlDerChckBoxen(iStep))
+                            Else
+                                strNew = "0"
+                            End If
                             DoIt(Cmd, teststring, strNew)
                         End If
                     End If
