@@ -7,7 +7,7 @@ Module Mdl_ErrorLog
     ''' <summary>Write error message to logfile and display message</summary>
 
     Sub WriteError(ByVal MessageString As String, Optional ByVal showMessage As Boolean = True, Optional ByVal closeApp As Boolean = True)
-        Dim MyCallerName As String = (New Diagnostics.StackTrace()).GetFrame(0).GetMethod().Name
+        Dim MyCallerName As String = (New Diagnostics.StackTrace()).GetFrame(1).GetMethod().Name
         Try
             Dim datei As Integer = 0
 
