@@ -17,7 +17,7 @@ Module Mdl_NetworkPath
 					Return pathRoot.DriveType = DriveType.Network
 				End If
 			Catch ex As ArgumentException
-				Stop
+				Return False
 			End Try
 		End If
 		Return False
@@ -38,7 +38,7 @@ Module Mdl_NetworkPath
 				Return checkTask.Wait(timeout) AndAlso checkTask.Result
 			End If
 		Catch ex As Exception
-			Stop
+			Return False
 		End Try
 		Return False
 	End Function
