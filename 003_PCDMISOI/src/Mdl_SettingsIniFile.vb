@@ -451,7 +451,7 @@ Module Mdl_SettingsIniFile
         IniWrite("AppSettings", "CancelTraceName", .CancelTraceName, inidatei)
 
         ' The loaded list names are written only when Freigabe is set. Otherwise these keys keep
-        ' whatever the target file already holds.
+        ' whatever the shared file already holds.
         If Freigabe Then
           'Liste speichern:
           Dim tmpfrgbnr As String = .GeladeneListe.Einzellauf
@@ -462,6 +462,11 @@ Module Mdl_SettingsIniFile
           IniWrite("AppSettings", "GeladeneListe.Mehrfachlauf.Messauftrag", tmpfrgbnr, inidatei)
           tmpfrgbnr = .GeladeneListe.Palettenlauf
           IniWrite("AppSettings", "GeladeneListe.Palettenlauf", tmpfrgbnr, inidatei)
+        ElseIf inidateiAlle IsNot Nothing Then
+          IniWrite("AppSettings", "GeladeneListe.Einzellauf", IniRead("AppSettings", "GeladeneListe.Einzellauf", "", inidateiAlle), inidatei)
+          IniWrite("AppSettings", "GeladeneListe.Mehrfachlauf.Liste", IniRead("AppSettings", "GeladeneListe.Mehrfachlauf.Liste", "", inidateiAlle), inidatei)
+          IniWrite("AppSettings", "GeladeneListe.Mehrfachlauf.Messauftrag", IniRead("AppSettings", "GeladeneListe.Mehrfachlauf.Messauftrag", "", inidateiAlle), inidatei)
+          IniWrite("AppSettings", "GeladeneListe.Palettenlauf", IniRead("AppSettings", "GeladeneListe.Palettenlauf", "", inidateiAlle), inidatei)
         End If
 
         IniWrite("AppSettings", "MessungMitLokalerProgrammKopie", .MessungMitLokalerProgrammKopie, inidatei)
@@ -566,9 +571,12 @@ Module Mdl_SettingsIniFile
         IniWrite("AppSettings", "ShowClampingNumber", .ShowClampingNumber, inidatei)
         ' ClampingNumSize is only written when the target file has no entry, and then always as
         ' 52. An existing value is left alone, and the property itself is never written here. On
-        ' the network path the check reads the temp file, not the shared one.
-        If IniRead("AppSettings", "ClampingNumSize", "", inidatei) = "" Then
+        ' the network path the check reads the shared file and carries its value into the temp file.
+        Dim clampingNumSize As String = IniRead("AppSettings", "ClampingNumSize", "", If(inidateiAlle, inidatei))
+        If clampingNumSize = "" Then
           IniWrite("AppSettings", "ClampingNumSize", CStr(52), inidatei)
+        ElseIf inidateiAlle IsNot Nothing Then
+          IniWrite("AppSettings", "ClampingNumSize", clampingNumSize, inidatei)
         End If
 
         IniWrite("AppSettings", "OriginAfterAbortMulti", .OriginAfterAbortMulti, inidatei)
@@ -616,6 +624,7 @@ Module Mdl_SettingsIniFile
         IniWrite("MultiPallet", "UseAtStart", .MultiplePallet.UseAtStart, inidatei)
         IniWrite("MultiPallet", "UseDefinedStartOffset", .MultiplePallet.UseDefinedStartOffset, inidatei)
         IniWrite("MultiPallet", "PresetDefinedStartOffset", .MultiplePallet.PresetDefinedStartOffset, inidatei)
+        IniWrite("MultiPallet", "IgnoreDefinedStartOffsetCount", .MultiplePallet.IgnoreDefinedStartOffsetCount, inidatei)
 
         ' The count is written before the per-index keys so that the reader knows how many keys to
         ' read. Each array must hold at least VariablenAnzahl elements, because a shorter one
