@@ -101,7 +101,7 @@ Module Mdl_SettingsRegistry
                         Lng.CurLanguage = "English"
                     Case "040C" 'Franzoesisch
                         Lng.CurLanguage = "French"
-                    Case "040E" 'Polnisch
+                    Case "0415" 'Polnisch
                         Lng.CurLanguage = "Polish"
                     Case "0413" 'Niederlaendisch
                         Lng.CurLanguage = "Dutch"
@@ -360,6 +360,7 @@ Module Mdl_SettingsRegistry
 
             SaveSetting(MainKey, SubKey, "ParameterEingabemoeglichkeitBeiPalettenlaufSperren", CStr(APPSetting.ParameterEingabemoeglichkeitBeiPalettenlaufSperren))
             SaveSetting(MainKey, SubKey, "ShowClampingNumber", CStr(APPSetting.ShowClampingNumber))
+            SaveSetting(MainKey, SubKey, "ClampingNumSize", CStr(APPSetting.ClampingNumSize))
             SaveSetting(MainKey, SubKey, "OriginAfterAbortMulti", CStr(APPSetting.OriginAfterAbortMulti))
             SaveSetting(MainKey, SubKey, "OriginAfterAbortPallet", CStr(APPSetting.OriginAfterAbortPallet))
             SaveSetting(MainKey, SubKey, "AbortOptionsMulti.Restart", CStr(APPSetting.AbortOptionsMulti.Restart))
@@ -709,6 +710,7 @@ Module Mdl_SettingsRegistry
             SaveSetting(MainKey, CStr(SubKey), "UseDefinedStartOffset", CStr(APPSetting.MultiplePallet.UseDefinedStartOffset))
             SaveSetting(MainKey, CStr(SubKey), "PresetDefinedStartOffset", CStr(APPSetting.MultiplePallet.PresetDefinedStartOffset))
             SaveSetting(MainKey, CStr(SubKey), "UseAtStart", CStr(APPSetting.MultiplePallet.UseAtStart))
+            SaveSetting(MainKey, CStr(SubKey), "IgnoreDefinedStartOffsetCount", CStr(APPSetting.MultiplePallet.IgnoreDefinedStartOffsetCount))
             ' ProbeValidation is stored under "ControlProbeCalibration", the name
             ' ReadSettingsFromRegistry reads.
             SaveSetting(MainKey, CStr(SubKey), "ControlProbeCalibration", CStr(APPSetting.ProbeValidation))
