@@ -172,7 +172,7 @@ Public Module Mdl_MultiPalletHelper
     ''' </summary>
     Public Function CalculatedPlaces(dgv As DataGridView, index As Integer) As BindingList(Of Multi.ClsPlace)
         Try
-            If MultiPallet.Pallets?.Count = index Then Stop
+            If MultiPallet.Pallets?.Count = index Then Return New BindingList(Of Multi.ClsPlace)
             If MultiPallet.Pallets?.Count > 0 Then
                 ' An index of Count or more throws, which is caught below and yields an empty
                 ' list.
@@ -296,7 +296,7 @@ Public Module Mdl_MultiPalletHelper
                             ' Stelle den Programmnamen für das Plugin richtig
                             If sNewFile.EndsWith(".QdasData.xml") Then
                                 System.Threading.Thread.Sleep(10)
-                                XmlChangeValue(sNewFile, "PartData", "K1802", IO.Path.ChangeExtension(sNewFile, ".PRG"))
+                                XmlChangeValue(sNewFile, "PartData", "K1802", IO.Path.Combine(PalletPath, String.Format("{0}{1}", sFileBase, IO.Path.GetExtension(pallet.Routine))))
                             End If
                             ' A missing copy ends the run with False; copies made up to this point
                             ' stay listed in TempData.
