@@ -207,7 +207,7 @@ Module Mdl_MultiPalletHelper
     Public Function CalculatedPlaces(dgv As DataGridView, index As Integer) As BindingList(Of Multi.ClsPlace)
         Try
             If MultiPallet.Pallets?.Count = index Then
-                Stop
+                Return New BindingList(Of Multi.ClsPlace)
             End If
             'Rechnet die Anzahl der Paletten-Platzte und Belegungsstatus aus
             If MultiPallet.Pallets?.Count > 0 Then
