@@ -33,17 +33,17 @@ Class ProgressBarWithCaption
         MyBase.WndProc(m)
         ' &HF is WM_PAINT. Drawing after the base paint puts the text over the bar.
         If m.Msg = &HF Then
-            Using g As Graphics = Graphics.FromHwnd(Handle)
+            Using g As Graphics = Graphics.FromHwnd(Handle), f As New Font(backgroundName, 12)
                 If DisplayStyle = ProgressBarDisplayText.Percentage Then
                     ' Value above zero means Maximum is positive, so the division below cannot
                     ' divide by zero.
                     If Value > 0 Then
                         ' CInt rounds half to even: Value 1 of Maximum 8 gives 12.5, shown as "12
                         ' %".
-                        TextRenderer.DrawText(g, $"{CInt(Value / Maximum * 100)} %", New Font(backgroundName, 12), ClientRectangle, Color.Black, flags)
+                        TextRenderer.DrawText(g, $"{CInt(Value / Maximum * 100)} %", f, ClientRectangle, Color.Black, flags)
                     End If
                 Else
-                    TextRenderer.DrawText(g, CustomText, New Font(backgroundName, 12), ClientRectangle, Color.Black, flags)
+                    TextRenderer.DrawText(g, CustomText, f, ClientRectangle, Color.Black, flags)
                 End If
             End Using
         End If
