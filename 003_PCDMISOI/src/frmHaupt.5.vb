@@ -414,7 +414,7 @@ Partial Public Class FrmHaupt
             End With
 
         Catch ex As Exception
-            Stop
+            If Debugger.IsAttached Then Stop
             WriteError(ex.StackTrace, True, True)
         End Try
 
@@ -630,11 +630,19 @@ Partial Public Class FrmHaupt
                 cms_img.Items.Add(New ToolStripMenuItem(Lng.Context(1)))
             End If
 
+            Dim itemFont As New Font("Open Sans", 9.75F, FontStyle.Regular)
+            AddHandler cms_img.Closed, Sub()
+                                           BeginInvoke(New MethodInvoker(Sub()
+                                                                             cms_img.Dispose()
+                                                                             itemFont.Dispose()
+                                                                         End Sub))
+                                       End Sub
+
             ' EventHandler allen Menüitems zuweisen:
             For Each item As ToolStripMenuItem In cms_img.Items
                 item.ForeColor = Color.White
                 item.BackColor = Color.FromArgb(19, 46, 53)
-                item.Font = New Font("Open Sans", 9.75F, FontStyle.Regular)
+                item.Font = itemFont
 
                 ' Every entry shares ImgMenuChoice, which tells the entries apart by the sender;
                 ' the enter and leave handlers handle hover styling.
