@@ -39,6 +39,7 @@ Module mdlContext
             ' show Strip
             ShowContext(csPosition)
 
+            RemoveHandler FrmContext.Lbl1.MouseClick, AddressOf Lbl_MouseClick
             AddHandler FrmContext.Lbl1.MouseClick, AddressOf Lbl_MouseClick
 
         Catch ex As Exception
