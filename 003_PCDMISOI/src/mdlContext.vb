@@ -24,13 +24,13 @@ Partial Module mdlContext
 
     Public Sub CreateContext(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
         Try
-            ' TempDgv is updated even when the click is ignored below, while eventDgv keeps the
-            ' previous cell.
-            TempDgv = DirectCast(sender, DataGridView)
+            ' TempDgv and eventDgv are both updated only when the click is accepted below.
+            Dim clickedDgv As DataGridView = DirectCast(sender, DataGridView)
             ' Clicks on columns 1 or 5 of the grid's new-row placeholder open nothing.
-            If e.RowIndex = TempDgv.NewRowIndex AndAlso (e.ColumnIndex = 1 Or e.ColumnIndex = 5) Then
+            If e.RowIndex = clickedDgv.NewRowIndex AndAlso (e.ColumnIndex = 1 Or e.ColumnIndex = 5) Then
                 Exit Sub
             Else
+                TempDgv = clickedDgv
                 eventDgv = e
                 ' GetCellDisplayRectangle returns client coordinates, and PointToScreen turns them
                 ' into the screen point where FrmContext appears.
@@ -146,6 +146,9 @@ Partial Module mdlContext
             Dim clickedLbl As Label = TryCast(sender, Label)
             If clickedLbl Is Nothing Then Exit Sub
 
+            If MenuStrip IsNot Nothing Then
+                MenuStrip.Dispose()
+            End If
             MenuStrip = New ContextMenuStrip
             With MenuStrip
                 .Padding = New Padding(0)
