@@ -288,8 +288,11 @@ Module mdlEinzelllauf
                     ' the loop, so it never becomes a row.
                     strPfad = LineInput(intDatei)
 
-                Catch ex As Exception
+                Catch ex As EndOfStreamException
 
+                Catch ex As Exception
+                    FrmHaupt.Visible = True
+                    Throw
                 End Try
                 Do While Not EOF(intDatei)
                     Try
