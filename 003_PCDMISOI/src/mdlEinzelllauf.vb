@@ -131,7 +131,7 @@ Friend Module mdlEinzelllauf
     Private Sub ProgrammEinrichten(ByVal sender As Object, ByVal row As Integer, Optional insertRow As Boolean = False)
         Try
             Dim myDataGrid As DataGridView = CType(sender, DataGridView)
-            Dim ofd As New OpenFileDialog()
+            Using ofd As New OpenFileDialog()
 
             ofd.Filter = $"{Lng.SpeichernLadenMenu(3)} (*.prg)|*.PRG|{Lng.SpeichernLadenMenu(9)}|*.*"
             ofd.InitialDirectory = PfadPPStarten
@@ -164,6 +164,7 @@ Friend Module mdlEinzelllauf
 
                 ResetLoadedList(myDataGrid)
             End If
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -279,12 +280,12 @@ Friend Module mdlEinzelllauf
                 Next
             End If
 
-            myDataGrid.ResumeLayout()
-
-            FilterGestartet = False
-
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
+        Finally
+            frmHaupt.dgvMessauftragEinzell.ResumeLayout()
+
+            FilterGestartet = False
         End Try
     End Sub
 
@@ -313,6 +314,7 @@ Friend Module mdlEinzelllauf
                 ' Despite its name, this variable holds the free file number used by FileOpen,
                 ' LineInput and FileClose.
                 Dim RowCount As Integer = FreeFile()
+                Dim DateiOffen As Boolean = False
                 Try
                     Dim Split As Array = Strings.Split(Dateiname, "\")
                     ' Remembers the import folder by cutting off the last path segment:
@@ -322,11 +324,16 @@ Friend Module mdlEinzelllauf
                     frmHaupt.tbx_PPFilter.Text = ""
                     'Auf die Datei zugreifen mit dem Dateisystemobjekt
                     FileOpen(RowCount, Dateiname, OpenMode.Input)
+                    DateiOffen = True
                     ' The first line of the file is read here and then overwritten by the loop, so
                     ' it never becomes a row.
                     Dateiname = LineInput(RowCount)
 
                 Catch ex0 As Exception
+                    If Not DateiOffen Then
+                        frmHaupt.Visible = True
+                        Throw
+                    End If
                 End Try
 
                 ' Each step is wrapped in its own empty Catch, so a bad line is skipped or only
