@@ -35,6 +35,7 @@ Module mdlFunktionenBerechnungen
     Private Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hWnd As Int32, ByVal wIndx As Int32) As Int32
     Private Declare Function GetWindowTextLength Lib "user32" Alias "GetWindowTextLengthA" (ByVal hWnd As Int32) As Int32
     Private Declare Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hWnd As Int32, ByVal lpString As String, ByVal cch As Int32) As Int32
+    Private Declare Function DeleteObject Lib "gdi32" Alias "DeleteObject" (ByVal hObject As IntPtr) As Boolean
 
 #End Region
 
@@ -245,6 +246,8 @@ Module mdlFunktionenBerechnungen
             Using gr As Graphics = Graphics.FromImage(DestBitmap)
                 gr.DrawString(txt, MyFont, Pinsel, CharPosition)
             End Using
+            MyFont.Dispose()
+            Pinsel.Dispose()
             Return DestBitmap
         Catch ex As Exception
         End Try
@@ -1503,7 +1506,10 @@ Module mdlFunktionenBerechnungen
             Dim img_width As Integer = img.Width
             Dim img_height As Integer = img.Height
             Dim bm As New Bitmap(img_width, img_height)
-            Dim dest_image As Image = Bitmap.FromHbitmap(bm.GetHbitmap)
+            Dim hBmp As IntPtr = bm.GetHbitmap
+            Dim dest_image As Image = Bitmap.FromHbitmap(hBmp)
+            DeleteObject(hBmp)
+            bm.Dispose()
 
             ' Draw the result on the destination image.
             Using gr As Graphics = Graphics.FromImage(dest_image)
@@ -1530,12 +1536,16 @@ Module mdlFunktionenBerechnungen
         ' "G" format of ToString. The caller's culture is restored at the end.
         Thread.CurrentThread.CurrentCulture = NewCultur
 
-        ' NoCurrentDateDefault gives a time-only input the date of DateTime.MinValue instead of
-        ' today.
-        Dim NewDateTime As DateTime = DateTime.Parse(sDateTime, NewCultur, Globalization.DateTimeStyles.NoCurrentDateDefault)
-        Thread.CurrentThread.CurrentCulture = MyCultur
-        Dim out As String = NewDateTime.ToString
-        Thread.CurrentThread.CurrentCulture = MyCurrentCultur
+        Dim out As String = Nothing
+        Try
+            ' NoCurrentDateDefault gives a time-only input the date of DateTime.MinValue instead of
+            ' today.
+            Dim NewDateTime As DateTime = DateTime.Parse(sDateTime, NewCultur, Globalization.DateTimeStyles.NoCurrentDateDefault)
+            Thread.CurrentThread.CurrentCulture = MyCultur
+            out = NewDateTime.ToString
+        Finally
+            Thread.CurrentThread.CurrentCulture = MyCurrentCultur
+        End Try
 
         Return out
     End Function
@@ -1933,7 +1943,10 @@ Module mdlFunktionenBerechnungen
                 Dim decScaling As Decimal = newWidth / oImg.Width
                 Dim intHeight = Convert.ToInt32(decScaling * oImg.Height)
 
-                Return New Bitmap(oImg, newWidth, intHeight)
+                Dim resized As New Bitmap(oImg, newWidth, intHeight)
+                oImg.Dispose()
+                IncomingImageStream.Dispose()
+                Return resized
             Else
                 Return oImg
             End If
@@ -2008,9 +2021,9 @@ Module mdlFunktionenBerechnungen
         e.DrawBackground()
         e.DrawBorder()
 
-        Dim MyFont As New Font("Open Sans", 14.25F)
-
-        e.Graphics.DrawString(e.ToolTipText, MyFont, Brushes.White, e.Bounds)
+        Using MyFont As New Font("Open Sans", 14.25F)
+            e.Graphics.DrawString(e.ToolTipText, MyFont, Brushes.White, e.Bounds)
+        End Using
 
         If TypeOf (e.AssociatedControl) Is DataGridView Then
             Dim Dgv = DirectCast(e.AssociatedControl, DataGridView)
@@ -2022,7 +2035,9 @@ Module mdlFunktionenBerechnungen
         Dim tt As ToolTip = CType(sender, ToolTip)
         ' The size is measured from Tag with the same font as ToolTip_Draw, so the drawn text fits
         ' the window.
-        e.ToolTipSize = TextRenderer.MeasureText(tt.Tag, New Font("Open Sans", 14.25F))
+        Using ttFont As New Font("Open Sans", 14.25F)
+            e.ToolTipSize = TextRenderer.MeasureText(tt.Tag, ttFont)
+        End Using
     End Sub
 
     Public Sub SetBarcodeFocusIfNeeded()
@@ -2115,9 +2130,9 @@ Module mdlFunktionenBerechnungen
                     xRootElement.Add(xEl)
             End Select
 
-            ' The VB Value property on a sequence sets only the first matching element in document
-            ' order, wherever it sits in the document.
-            xDoc.Descendants(xElem).Value = xElemValue
+            ' The VB Value property on a sequence sets only the first matching element inside the
+            ' group element.
+            xDoc.Root.Element(xRoot).Elements(xElem).Value = xElemValue
             xDoc.Save(xmlFile)
         Catch uaex As UnauthorizedAccessException
             MessageBox.Show(New Form With {.TopMost = True}, uaex.Message, processID, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -2207,7 +2222,7 @@ Module mdlFunktionenBerechnungen
                 Return CBool(curProp.GetValue(cls, arguments))
             End If
         Catch
-            Stop
+            If System.Diagnostics.Debugger.IsAttached Then Stop
         End Try
 
         Return False
@@ -2262,10 +2277,12 @@ Module mdlFunktionenBerechnungen
             If imgFile IsNot Nothing AndAlso IO.File.Exists(imgFile) Then
                 Dim bmp As Bitmap = Nothing
                 'work around to prevent file locking
-                Using stream = New IO.FileStream(imgFile, IO.FileMode.Open)
+                Using stream = New IO.FileStream(imgFile, IO.FileMode.Open, IO.FileAccess.Read)
                     ' The image is copied into a new Bitmap so the stream, and with it the file,
                     ' can be closed while the image stays usable.
-                    bmp = New Bitmap(Image.FromStream(stream))
+                    Using srcImg As Image = Image.FromStream(stream)
+                        bmp = New Bitmap(srcImg)
+                    End Using
                 End Using
 
                 Return bmp
