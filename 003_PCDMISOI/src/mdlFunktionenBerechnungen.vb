@@ -25,6 +25,7 @@ Partial Module mdlFunktionenBerechnungen
     Private Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hWnd As Integer, ByVal wIndx As Integer) As Integer
     Private Declare Function GetWindowTextLength Lib "user32" Alias "GetWindowTextLengthA" (ByVal hWnd As Integer) As Integer
     Private Declare Function GetWindowText Lib "user32" Alias "GetWindowTextA" (ByVal hWnd As Integer, ByVal lpString As String, ByVal cch As Integer) As Integer
+    Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Boolean
 #End Region
 
     Public LicenseValid As Engine_PCDLRN.License.LicenseInfos
@@ -335,11 +336,16 @@ Partial Module mdlFunktionenBerechnungen
 
             Dim curPosition As New Point(0, 0)
             Dim curFont As New Font("Open Sans", fontSize, FontStyle.Regular, GraphicsUnit.Pixel)
-            Dim waitBitmap As New Bitmap(CType(CType(curBmp, Bitmap).Clone, Bitmap))
+            Dim cloneBitmap As Bitmap = CType(CType(curBmp, Bitmap).Clone, Bitmap)
+            Dim waitBitmap As New Bitmap(cloneBitmap)
+            cloneBitmap.Dispose()
 
             Using g As Graphics = Graphics.FromImage(waitBitmap)
                 g.DrawString(txt, curFont, myBrush, curPosition)
             End Using
+
+            curFont.Dispose()
+            myBrush.Dispose()
 
             Return waitBitmap
 
@@ -1058,7 +1064,7 @@ Partial Module mdlFunktionenBerechnungen
                     End If
 
                 Catch ex As Exception
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                 End Try
 
                 ' Success is judged only by whether an App object exists, whatever happened inside
@@ -1264,14 +1270,14 @@ Partial Module mdlFunktionenBerechnungen
             ReDim PalettenDeklarierteVariablen(-1)
             ReDim PalettenDeklarierteBereiche(-1)
 
+            ' ExtraFiles is tied to the .PRG with the same base name and starts with an empty
+            ' list, so files from an earlier .cfg do not carry over.
+            ExtraFiles = New AdditionalFiles(IO.Path.ChangeExtension(cfgFile, ".PRG")) With {
+                .Items = New BindingList(Of Item)}
+
             If System.IO.File.Exists(cfgFile) Then
 
                 Dim AllLoadedData As String() = GetFileContent(StrFunctionName, cfgFile, Nothing)
-
-                ' ExtraFiles is tied to the .PRG with the same base name and starts with an empty
-                ' list, so files from an earlier .cfg do not carry over.
-                ExtraFiles = New AdditionalFiles(IO.Path.ChangeExtension(cfgFile, ".PRG")) With {
-                    .Items = New BindingList(Of Item)}
 
 
                 For Each Datensatz In AllLoadedData
@@ -2102,7 +2108,11 @@ Partial Module mdlFunktionenBerechnungen
             Dim iHight As Integer = img.Width
             Dim iWidth As Integer = img.Height
 
-            Dim curImage = Image.FromHbitmap(New Bitmap(iHight, iWidth).GetHbitmap())
+            Dim tmpBitmap As New Bitmap(iHight, iWidth)
+            Dim hBitmap As IntPtr = tmpBitmap.GetHbitmap()
+            Dim curImage = Image.FromHbitmap(hBitmap)
+            DeleteObject(hBitmap)
+            tmpBitmap.Dispose()
 
             Using g As Graphics = Graphics.FromImage(curImage)
 
@@ -2134,11 +2144,14 @@ Partial Module mdlFunktionenBerechnungen
         Dim oldCulture As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = inputCulture
 
-        Dim dt As DateTime = DateTime.Parse(sDateTime, inputCulture, System.Globalization.DateTimeStyles.NoCurrentDateDefault)
-        System.Threading.Thread.CurrentThread.CurrentCulture = OutputCulture
+        Try
+            Dim dt As DateTime = DateTime.Parse(sDateTime, inputCulture, System.Globalization.DateTimeStyles.NoCurrentDateDefault)
+            System.Threading.Thread.CurrentThread.CurrentCulture = OutputCulture
 
-        ConvertDateTimeToCulture = dt.ToString()
-        System.Threading.Thread.CurrentThread.CurrentCulture = oldCulture
+            ConvertDateTimeToCulture = dt.ToString()
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = oldCulture
+        End Try
 
     End Function
 
@@ -2711,8 +2724,8 @@ Partial Module mdlFunktionenBerechnungen
     Public Sub AddToolTip(ctr As Control, txt As String)
 
         ' A tooltip is created only when the shared Tool_Tip is Nothing or inactive; while an
-        ' active one exists the call does nothing, and this control gets no tooltip. Tag keeps txt
-        ' so that ToolTip_Popup can size the box, and OwnerDraw hands painting to ToolTip_Draw.
+        ' active one exists it is reused, and this control is added to it. Tag keeps the first txt,
+        ' and OwnerDraw hands painting to ToolTip_Draw.
         Try
 
             If Tool_Tip Is Nothing OrElse Tool_Tip.Active = False Then
@@ -2731,9 +2744,9 @@ Partial Module mdlFunktionenBerechnungen
                 AddHandler Tool_Tip.Draw, AddressOf ToolTip_Draw
                 AddHandler Tool_Tip.Popup, AddressOf ToolTip_Popup
 
-                Tool_Tip.SetToolTip(ctr, txt)
-
             End If
+
+            Tool_Tip.SetToolTip(ctr, txt)
 
         Catch ex As Exception
 
@@ -2759,8 +2772,9 @@ Partial Module mdlFunktionenBerechnungen
         e.DrawBackground()
         e.DrawBorder()
 
-        Dim CurFont As New Font("Open Sans", 14.25)
-        e.Graphics.DrawString(e.ToolTipText, CurFont, Brushes.White, e.Bounds)
+        Using CurFont As New Font("Open Sans", 14.25)
+            e.Graphics.DrawString(e.ToolTipText, CurFont, Brushes.White, e.Bounds)
+        End Using
 
         If TypeOf e.AssociatedControl Is DataGridView Then
 
@@ -2775,13 +2789,15 @@ Partial Module mdlFunktionenBerechnungen
     End Sub
 
     ''' <summary>
-    ''' Sizes the box from Tag with the same font ToolTip_Draw uses, so the drawn text fits; Tag
-    ''' holds the text given when the tooltip was created.
+    ''' Sizes the box from the control's own tooltip text with the same font ToolTip_Draw uses, so
+    ''' the drawn text fits.
     ''' </summary>
     Public Sub ToolTip_Popup(sender As Object, e As PopupEventArgs)
 
         Dim ToolTp As ToolTip = CType(sender, ToolTip)
-        e.ToolTipSize = TextRenderer.MeasureText(CStr(ToolTp.Tag), New Font("Open Sans", 14.25))
+        Using CurFont As New Font("Open Sans", 14.25)
+            e.ToolTipSize = TextRenderer.MeasureText(ToolTp.GetToolTip(e.AssociatedControl), CurFont)
+        End Using
 
     End Sub
 
@@ -2898,9 +2914,8 @@ Partial Module mdlFunktionenBerechnungen
 
         ' Sets the text of element xElem under section xRoot of the root and saves the file. A
         ' missing section is created together with the element; a missing element is first added
-        ' empty. The write goes to the first element named xElem anywhere in the document, so the
-        ' same name in an earlier section is changed instead. Nothing as the value is written as
-        ' "0".
+        ' empty. The write goes to the first element named xElem in that section. Nothing as the
+        ' value is written as "0".
         Dim StrFunctionName As String = (New StackTrace).GetFrame(0).GetMethod().Name
 
         Try
@@ -2931,7 +2946,7 @@ Partial Module mdlFunktionenBerechnungen
 
                     End Select
 
-                    doc.Descendants(xElem).Value = xElemValue
+                    ICAFRoot.Elements(xElem).Value = xElemValue
                     doc.Save(xmlFile)
 
             End Select
@@ -3094,7 +3109,7 @@ Partial Module mdlFunktionenBerechnungen
 
         Catch ex As Exception
 
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
 
         Return False
