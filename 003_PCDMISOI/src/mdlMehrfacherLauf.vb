@@ -491,6 +491,10 @@ Partial Module mdlMehrfacherLauf
 
                     GridEmpty()
                     FrmHaupt.but_MessungStarten.Enabled = True
+                    ' The queue no longer comes from a saved sequence, so the recorded file is
+                    ' cleared.
+                    APPSetting.GeladeneListe.Mehrfachlauf.Messauftrag = Nothing
+                    FrmHaupt.SchowTitle()
 
                     ' FreeFile supplies an unused file number for the FileOpen, LineInput and EOF
                     ' calls. curZeile is reused for each line read.
@@ -728,19 +732,17 @@ Partial Module mdlMehrfacherLauf
 
                                     If insertRow Then
                                         InsertDgvRow(_sender, row)
-                                    Else
-                                        ' Keeps in dateityp the path from the last pic line that
-                                        ' names an existing file. With insertRow this scan is
-                                        ' skipped, so the row gets no picture path.
-                                        For Each elem As String In _textLesen
-                                            Dim _split = elem.Split(";"c)
-                                            If _split(0).Equals("pic", StringComparison.InvariantCultureIgnoreCase) Then
-                                                If Not String.IsNullOrEmpty(_split(1)) AndAlso IO.File.Exists(_split(1)) Then
-                                                    dateityp = _split(1)
-                                                End If
-                                            End If
-                                        Next
                                     End If
+                                    ' Keeps in dateityp the path from the last pic line that
+                                    ' names an existing file.
+                                    For Each elem As String In _textLesen
+                                        Dim _split = elem.Split(";"c)
+                                        If _split(0).Equals("pic", StringComparison.InvariantCultureIgnoreCase) Then
+                                            If Not String.IsNullOrEmpty(_split(1)) AndAlso IO.File.Exists(_split(1)) Then
+                                                dateityp = _split(1)
+                                            End If
+                                        End If
+                                    Next
 
                                     'Zeile erzeugen
                                     If row + 1 = .RowCount Then .RowCount += 1
