@@ -14,6 +14,8 @@ Partial Friend Module mdlNotifyIcon
     ''' Properties, Variables and Settings for NotifyIcons
     ''' </summary>
 
+    Private ReadOnly menuFont As Font = New Font("Open Sans", 9, FontStyle.Regular)
+
     '####################################################################################################
 #Region " Notify Icon "
 
@@ -74,7 +76,7 @@ Partial Friend Module mdlNotifyIcon
                 ' Define Menu Design
                 mnu.ForeColor = Color.White
                 mnu.BackColor = Color.FromArgb(19, 46, 53)
-                mnu.Font = New Font("Open Sans", 9, FontStyle.Regular)
+                mnu.Font = menuFont
 
                 ' Add handlers
                 AddHandler mnu.Click, New EventHandler(AddressOf MenuChoice)
@@ -85,7 +87,9 @@ Partial Friend Module mdlNotifyIcon
             Next mnu
 
             ' Assign the newly created contextmenu to the notifyicon
+            Dim oldMenu As ContextMenuStrip = n.ContextMenuStrip
             n.ContextMenuStrip = ctxMenu
+            If oldMenu IsNot Nothing AndAlso oldMenu IsNot ctxMenu Then oldMenu.Dispose()
 
         Catch ex As Exception
             ' Only the stack trace is logged, not the exception message.
