@@ -5,6 +5,8 @@ Module mdlPalettenLauf
 
     Private TextFarbe As Color
 
+    Private StartBild As Image
+
     ''' <summary>
     ''' Gets the data for all the pallet places which are enabled
     ''' </summary>
@@ -614,6 +616,18 @@ Module mdlPalettenLauf
         Return False
     End Function
 
+    ''' <summary>
+    ''' Returns the start picture, loaded once into memory and shared by all rows.
+    ''' </summary>
+    Private Function StartBildLaden() As Image
+        If StartBild Is Nothing Then
+            Using img As Image = Image.FromFile(APPAdresse & "Start.jpg")
+                StartBild = New Bitmap(img)
+            End Using
+        End If
+        Return StartBild
+    End Function
+
     Public Sub SchaltflaechePalettenprogrammListeLaden()
 
         ' [Goto] is simply True, so Case Not [Goto] is the False branch.
@@ -682,7 +696,7 @@ Module mdlPalettenLauf
 
                         dgv.Item("BildPfad_Liste", WarWert - 1).Value = Zeile(3)
                     Else
-                        dgv.Item("Grafik_Liste", WarWert - 1).Value = Image.FromFile(APPAdresse & "Start.jpg")
+                        dgv.Item("Grafik_Liste", WarWert - 1).Value = StartBildLaden()
                     End If
                 Next
                 dgv.ResumeLayout()
@@ -776,7 +790,7 @@ Module mdlPalettenLauf
 
                     dgv.Rows(Zeile).Cells("BildPfad_Liste").Value = ListeBild(Zeile)
                 Else
-                    dgv.Rows(Zeile).Cells("Grafik_Liste").Value = Image.FromFile(APPAdresse & "Start.jpg")
+                    dgv.Rows(Zeile).Cells("Grafik_Liste").Value = StartBildLaden()
                 End If
             Next
             ' The rebuild leaves one row more than there are entries; removing it gives the
