@@ -59,11 +59,11 @@ Partial Module mdlRegAustausch
                         Lng.CurLanguage = "English"
                     Case "040C"
                         Lng.CurLanguage = "French"
-                    Case "040E"
+                    Case "0415"
                         Lng.CurLanguage = "Polish"
                     Case "0413"
                         Lng.CurLanguage = "Dutch"
-                    Case "0c0a", "040a"
+                    Case "0c0a", "040a", "0C0A", "040A"
                         Lng.CurLanguage = "Spanish"
                     Case Else
                         Lng.CurLanguage = "English"
