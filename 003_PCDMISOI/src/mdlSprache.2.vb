@@ -277,9 +277,9 @@ Module mdlSprache
 						.MenuFranzoesisch.Checked = True
 						.MenuFranzoesisch.Text = "Français"
 						.MenuNiederlaendisch.Text = "Néerlandais (Nederlands)"
-						.MenuDeutsch.Text = "Duits (Deutsch)"
-						.MenuEnglisch.Text = "Engels (Englisch)"
-						.MenuPolnisch.Text = "Pools (Polski)"
+						.MenuDeutsch.Text = "Allemand (Deutsch)"
+						.MenuEnglisch.Text = "Anglais (Englisch)"
+						.MenuPolnisch.Text = "Polonais (Polski)"
 						.MenuSpanisch.Text = "Espagnol (Español)"
 
 					Case "Spanish", "Spanisch"
