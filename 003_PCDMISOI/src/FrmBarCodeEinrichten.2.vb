@@ -328,4 +328,8 @@ Public NotInheritable Class FrmBarCodeEinrichten
         AddHandler dgv.CellMouseEnter, AddressOf MdlDGV.DgvJob_CellMouseEnter
     End Sub
 
+    Private Sub FrmBarCodeEinrichten_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        toolTip?.Dispose()
+    End Sub
+
 End Class
