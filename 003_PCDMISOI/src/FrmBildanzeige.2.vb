@@ -140,20 +140,20 @@ Public Class FrmBildanzeige
                             Case True
                                 If meVisible = False Then
                                     'Timer zum Schliessen des Formes
-                                    Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = APPSetting.AnzeigeDauerBarcodeStart * 1000)
+                                    Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = Math.Max(1, APPSetting.AnzeigeDauerBarcodeStart * 1000))
                                     TimerFormSchliessenUndMessungStarten.Enabled = True
                                 End If
                             Case False
                                 If meVisiblePN = False Then
                                     'Timer zum Schliessen des Formes
-                                    Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = APPSetting.AnzeigeDauerBarcodeStart * 1000)
+                                    Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = Math.Max(1, APPSetting.AnzeigeDauerBarcodeStart * 1000))
                                     TimerFormSchliessenUndMessungStarten.Enabled = True
                                 End If
                         End Select
                     Case selectedTab Is FrmHaupt.MehrfacheLaufRegister
                         If APPSetting.BestaetigungBeiPPStartMitBCOhneBestaetigungMehrfachlauf = False Then
                             'Timer zum Schliessen des Formes
-                            Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = APPSetting.AnzeigeDauerBarcodeStart * 1000)
+                            Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = Math.Max(1, APPSetting.AnzeigeDauerBarcodeStart * 1000))
                             TimerFormSchliessenUndMessungStarten.Enabled = True
                         End If
                     Case selectedTab Is FrmHaupt.PalettenLaufRegister
@@ -161,13 +161,13 @@ Public Class FrmBildanzeige
                             Case True
                                 If meVisibleP = False Then
                                     'Timer zum Schliessen des Formes
-                                    Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = APPSetting.AnzeigeDauerBarcodeStart * 1000)
+                                    Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = Math.Max(1, APPSetting.AnzeigeDauerBarcodeStart * 1000))
                                     TimerFormSchliessenUndMessungStarten.Enabled = True
                                 End If
                             Case False
                                 If meVisiblePNP = False Then
                                     'Timer zum Schliessen des Formes
-                                    Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = APPSetting.AnzeigeDauerBarcodeStart * 1000)
+                                    Invoke(Sub() TimerFormSchliessenUndMessungStarten.Interval = Math.Max(1, APPSetting.AnzeigeDauerBarcodeStart * 1000))
                                     TimerFormSchliessenUndMessungStarten.Enabled = True
                                 End If
                         End Select
