@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports PCDMIS_OI.CustControl
 
 ''' <summary>
@@ -199,7 +200,7 @@ Partial Public Class FrmChangePath
                     ' Every occurrence in the line is replaced, e.g. old C:\A and new D:\B turn
                     ' C:\A\x;C:\A\y into D:\B\x;D:\B\y.
                     If Line.ToUpper.Contains(changing.OldPath.ToUpper) Then
-                        Line = Strings.Replace(Line, changing.OldPath, changing.NewPath, 1, -1, CompareMethod.Text)
+                        Line = ReplacePath(Line)
                         changedOne = True
                     End If
                     neow.Add(Line)
@@ -237,7 +238,7 @@ Partial Public Class FrmChangePath
             Dim neow As New List(Of String)
             For Each Line As String In fileContent
                 If Line.ToUpper.Contains(changing.OldPath.ToUpper) Then
-                    Line = Strings.Replace(Line, changing.OldPath, changing.NewPath, 1, -1, CompareMethod.Text)
+                    Line = ReplacePath(Line)
                     changedOne = True
                 End If
                 neow.Add(Line)
@@ -255,6 +256,13 @@ Partial Public Class FrmChangePath
             WriteError(ex.StackTrace, True, False)
         End Try
         Return Task.FromResult(False)
+    End Function
+
+    Private Function ReplacePath(line As String) As String
+        Dim pattern As String = Regex.Escape(changing.OldPath)
+        ' A match must not run on into a longer folder or file name.
+        If Not changing.OldPath.EndsWith("\") AndAlso Not changing.OldPath.EndsWith("/") Then pattern &= "(?![\w.-])"
+        Return Regex.Replace(line, pattern, Function(m) changing.NewPath, RegexOptions.IgnoreCase)
     End Function
 
     Private Sub BtCancel_Click(sender As Object, e As EventArgs) Handles BtCancel.Click
