@@ -72,7 +72,7 @@ Partial Public Class FrmEinstellungen
 
         Try
             Dim MyControl As CheckBox = sender
-            but_PfadSaetzen.Enabled = MyControl.Checked
+            but_PfadSaetzen.Enabled = MyControl.Checked AndAlso chk_ProgrammkopieAnlegen.Checked
             TbRoutineKopiePath.Enabled = MyControl.Checked
             ' Unchecking empties the box. Checking shows the stored path again and does not keep
             ' the text typed earlier.
