@@ -211,6 +211,22 @@ Public Class MiscJobsTests
     End Sub
 
     <Fact>
+    Public Sub J30_PictureBeforeABarcodeStart_WithADisplayTimeOfZero_ArmsItsCloseTimer()
+        Dim folder = NewSettingsFolder()
+        Dim main = MainForm()
+        Dim grid = SingleRunGrid(folder, $"part.prg;{folder};P1;")
+        main.RegisterKarten.SelectedTab = main.EinzelllaufRegister
+        APPSetting.StartMitBarCodeActiv = True
+        APPSetting.BestaetigungBeiPPStartMitBCOhneBestaetigungEinfachlauf = False
+        APPSetting.AnzeigeDauerBarcodeStart = 0
+        Assert.Empty(ClosingMessageBoxes(Sub() Bildanzeigen(grid, 0)))
+        Dim shown = PCDMIS_OI.My.MyProject.Forms.FrmBildanzeige
+        Assert.True(shown.TimerFormSchliessenUndMessungStarten.Enabled)
+        shown.TimerFormSchliessenUndMessungStarten.Stop()
+        shown.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub J31_GridContextWindow_OverARoutineCell_OffersItsEntries_AndRemovesTheRow()
         Dim folder = NewSettingsFolder()
         Dim main = MainForm()
