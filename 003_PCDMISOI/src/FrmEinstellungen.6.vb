@@ -481,14 +481,14 @@ Partial Public Class FrmEinstellungen
     ''' </summary>
     Private Sub ButApplikationPfadSetzen_Click(sender As Object, e As EventArgs) Handles butApplikationPfadSetzen.Click
         Try
-            Dim OpenFileDialog As New OpenFileDialog()
+            Using OpenFileDialog As New OpenFileDialog()
             If Not IsNothing(APPSetting.RunExternalApplication.AplicationFullName) Then OpenFileDialog.InitialDirectory = IO.Path.GetDirectoryName(APPSetting.RunExternalApplication.AplicationFullName)
             Select Case OpenFileDialog.ShowDialog
                 Case DialogResult.OK
                     TbAplicationFullName.Text = OpenFileDialog.FileName
             End Select
 
-            OpenFileDialog = Nothing
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True)
         End Try
