@@ -308,12 +308,17 @@ Partial Public Class FrmEinstellungen
             Select Case sender.ToString
                 Case Is = Lng.Einstellungen(85)
                     MyDGV.Rows.Add()
-                    ' The new row is headed with the new count, so the third row reads "3".
-                    MyDGV.Rows(MyDGV.Rows.Count - 1).HeaderCell.Value = MyDGV.Rows.Count.ToString
+                    ' Every row is headed with its 1-based position, so the third row reads "3".
+                    For Each row As DataGridViewRow In MyDGV.Rows
+                        row.HeaderCell.Value = (row.Index + 1).ToString
+                    Next
                 Case Is = Lng.Einstellungen(86)
                     ' SelectedRow comes from the right-clicked cell. Remove is only offered with
                     ' more than one row, so the menu never empties a grid.
                     MyDGV.Rows.RemoveAt(SelectedRow)
+                    For Each row As DataGridViewRow In MyDGV.Rows
+                        row.HeaderCell.Value = (row.Index + 1).ToString
+                    Next
                 Case Is = Lng.Einstellungen(87)
                     ' point was taken when the menu opened, so editing starts only if the current
                     ' cell was then in the first column.
@@ -383,8 +388,8 @@ Partial Public Class FrmEinstellungen
                     AddHandler menuItem.MouseEnter, AddressOf Menu_MouseEnter
                     AddHandler menuItem.MouseLeave, AddressOf Menu_MouseLeave
                     taskmenu.Items.Add(menuItem)
-                    ' CurrentCellAddress.X is the column index, or -1 when there is no current
-                    ' cell.
+                    ' The clicked cell is made current; CurrentCellAddress.X is its column index.
+                    MyDGV.CurrentCell = MyDGV.Rows(HTI.RowIndex).Cells(HTI.ColumnIndex)
                     point = MyDGV.CurrentCellAddress
                     taskmenu.Show(MyDGV, e.Location)
 
