@@ -110,13 +110,17 @@ Partial Public Class FrmHaupt
                 rbt_AnsichtListen.Checked = False
                 dgvMessauftragMehrfachlauf.Visible = True
                 dgvMessauftragListen.Visible = False
+            Else
+                ListeBoxWirdResetet = False
+                Return False
             End If
             ListeBoxWirdResetet = False
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
+            ListeBoxWirdResetet = False
+            Return False
         End Try
-        ' True means a barcode row matched, not that a list was opened; a missing list file and a
-        ' logged exception both end here too.
+        ' True means a barcode row matched and its list was opened.
         Return True
     End Function
 
