@@ -371,6 +371,7 @@ Partial Public Class FrmHaupt
                         Sub()
                             Lbl_AusgewaehltesProgramm_TextChanged(sender, e)
                         End Sub))
+                Exit Sub
             End If
 
             ' Any change of the selected program resets StartPictureShowed.
