@@ -293,7 +293,8 @@ Partial Public Class FrmHaupt
     Private Sub TextDurchsuchen(tb As TextBox)
         Try
             If tb.InvokeRequired Then
-                tb.Invoke(Sub() tb.Focus())
+                tb.Invoke(Sub() TextDurchsuchen(tb))
+                Exit Sub
             End If
 
             Dim A As String = ""
