@@ -521,9 +521,10 @@ Partial Public Class FrmHaupt
         Catch ex As UnauthorizedAccessException
             ' The message box gets a TopMost owner, so the access error is not hidden behind
             ' this window.
-            Dim frm As New Form()
+            Using frm As New Form()
             frm.TopMost = True  ' Stellt sicher, dass das Fenster oben angezeigt wird
             MessageBox.Show(frm, ex.Message, MethodName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
