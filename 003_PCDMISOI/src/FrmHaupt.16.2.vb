@@ -328,7 +328,9 @@ Partial Public Class FrmHaupt
             Return True
         Catch exAccess As UnauthorizedAccessException
             ' The top-most owner form keeps the message in front of other windows.
-            MessageBox.Show(New Form() With {.TopMost = True}, exAccess.Message, procedureName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New Form() With {.TopMost = True}
+                MessageBox.Show(owner, exAccess.Message, procedureName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             Mdl_ErrorLog.WriteError(ex.StackTrace)
         End Try
