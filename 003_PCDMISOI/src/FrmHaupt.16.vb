@@ -870,6 +870,7 @@ Partial Public Class FrmHaupt
         ' before SetMultiPallet gets the button.
         RegisterKarten.SuspendLayout()
         SetMultiPallet(tmpBtn)
+        RegisterKarten.ResumeLayout()
     End Sub
 #End Region
 End Class
