@@ -198,8 +198,8 @@ Partial Public Class FrmHaupt
                 ctr.Enabled = Not disable
 
                 If ctr.HasChildren Then
-                    For Each c In ctr.Controls
-                        ctr.Enabled = Not disable
+                    For Each c As Control In ctr.Controls
+                        c.Enabled = Not disable
                     Next
                 End If
             Next
