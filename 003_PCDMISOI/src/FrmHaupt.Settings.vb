@@ -417,7 +417,7 @@ Partial Public Class FrmHaupt
     Private Sub PbLoadMultiPallet_MouseDown(sender As Object, e As MouseEventArgs) Handles PbLoadMultiPallet.MouseDown
         Try
             If e.Button = MouseButtons.Left Then
-                Dim ofd As New OpenFileDialog With {
+                Using ofd As New OpenFileDialog With {
                     .Filter = $"MultiPallet files (*.json)|*.json",
                     .DefaultExt = ".json",
                     .InitialDirectory = APPSetting.MultiplePallet.InitDir,
@@ -448,6 +448,7 @@ Partial Public Class FrmHaupt
 
                     End If
                 End If
+                End Using
             End If
 
         Catch ex As Exception
