@@ -129,9 +129,8 @@ Partial Public Class FrmHaupt
 
             Me.DoubleBuffered = True
             FormIsLoaded = True
-            ' Runs only after FormIsLoaded is set. It is not awaited, so Load returns before the
-            ' menu handlers are attached.
-            Task.Run(Sub() Add_Handler())
+            ' Runs only after FormIsLoaded is set, on the UI thread, which owns the menu items.
+            Add_Handler()
 
         Catch ex As Exception
             ' Any failure in Load is only logged with its stack trace, and the form still opens.
@@ -230,7 +229,9 @@ Partial Public Class FrmHaupt
 
         Catch ex As UnauthorizedAccessException
             ' Both catch branches fall through to Return False, so Load exits.
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message, PRC, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, ex.Message, PRC, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
