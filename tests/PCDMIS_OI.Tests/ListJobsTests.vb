@@ -276,6 +276,26 @@ Public Class ListJobsTests
     End Sub
 
     <Fact>
+    Public Sub J18_BarcodeOfAListWhoseFileIsGone_StartsNoRunOfTheQueueShown()
+        PartProgram("A.PRG")
+        IO.File.WriteAllLines(Folder & "seq.QMA", {$"1;A.PRG;{Dir};1;;False", $"2;A.PRG;{Dir};1;;False"})
+        AblaufDateiOeffnen(Folder & "seq.QMA")
+        Dim grid = F.dgvMessauftragListen
+        grid.RowCount = 2
+        grid("Liste_Liste", 0).Value = "gone.QMA"
+        grid("Pfad_Liste", 0).Value = Dir
+        grid("Barcode_Liste", 0).Value = "L2"
+        F.RegisterKarten.SelectedTab = F.MehrfacheLaufRegister
+        F.rbt_AnsichtListen.Checked = True
+        APPSetting.BarcodeNichtSplitten = True
+        APPSetting.BestaetigungBeiPPStartMitBCOhneBestaetigungMehrfachlauf = False
+        F.tbxBarkodeStart.Text = "L2"
+        ClosingMessageBoxes(Sub() CallPrivate("ProgramStartViaBarcode"))
+        Assert.False(MessauftragLaeuft)
+        Assert.False(APPSetting.WirdGemessen)
+    End Sub
+
+    <Fact>
     Public Sub J18_ListOfLists_EditSaveReloadAndLoadListIntoQueue()
         Dim pic = Folder & "group.jpg"
         IO.File.Copy(Folder & "Start.jpg", pic)
