@@ -268,7 +268,10 @@ Partial Public Class FrmHaupt
             ' The sender is cast to a ToolStripStatusLabel, so this handler only works for a
             ' status strip label.
             Dim lbl As ToolStripStatusLabel = sender
-            Dim size As Size = TextRenderer.MeasureText(text, New Font("Open Sans", 9.75!, FontStyle.Regular))
+            Dim size As Size
+            Using measureFont As New Font("Open Sans", 9.75!, FontStyle.Regular)
+                size = TextRenderer.MeasureText(text, measureFont)
+            End Using
             ' The tip's right edge is placed about at the label's left edge; e.g. a label at Left
             ' 400 and a measured width of 120 gives x = 400 - 120 + 5 = 285.
             Dim location As New Point(lbl.Bounds.Left - size.Width + 5, lbl.Bounds.Top)
