@@ -206,6 +206,10 @@ Partial Public Class FrmHaupt
                     If PcdAutoContinueMsg Then
                         ' Assigning a new instance to the WithEvents field moves the Handles
                         ' wiring to it and drops the previous timer.
+                        If TimerPcdAutoContinueMsg IsNot Nothing Then
+                            TimerPcdAutoContinueMsg.Stop()
+                            TimerPcdAutoContinueMsg.Dispose()
+                        End If
                         TimerPcdAutoContinueMsg = New Timers.Timer With {.Interval = 100}
                         TimerPcdAutoContinueMsg.Start()
                     End If
