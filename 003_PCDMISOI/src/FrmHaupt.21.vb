@@ -428,9 +428,9 @@ Partial Public Class FrmHaupt
                     progValue = CInt(Val(progValue.ToString.Remove(progValue.ToString.Length - 1)))
                 End If
                 If progMax > 0 AndAlso progValue > 0 Then
-                    PP_Fortschritt.Maximum = progMax
                     Me.BeginInvoke(Sub()
                                        Try
+                                           PP_Fortschritt.Maximum = progMax
                                            PP_Fortschritt.Value = progValue
                                        Catch
                                        End Try
