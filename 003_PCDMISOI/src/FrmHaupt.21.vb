@@ -515,13 +515,14 @@ Partial Public Class FrmHaupt
     Public Function GetHash(ByVal bmpSource As Bitmap) As List(Of Boolean)
         Try
             Dim lResult As New List(Of Boolean)
-            Dim bmpMin As Bitmap = New Bitmap(bmpSource, New Size(16, 16))
+            Using bmpMin As Bitmap = New Bitmap(bmpSource, New Size(16, 16))
             For j As Integer = 0 To bmpMin.Height - 1
                 For i As Integer = 0 To bmpMin.Width - 1
                     lResult.Add(bmpMin.GetPixel(i, j).GetBrightness() < 0.5F)
                 Next
             Next
             Return lResult
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, False, False)
         End Try
