@@ -292,7 +292,9 @@ Partial Public Class FrmHaupt
         Catch exp As Exception
             ' A new topmost form is passed as owner so that the error box shows above other
             ' windows.
-            MessageBox.Show(New Form With {.TopMost = True}, exp.Message, strCurrentMethodName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, exp.Message, strCurrentMethodName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         End Try
     End Sub
 
