@@ -370,7 +370,7 @@ Partial Public Class FrmHaupt
                         tbxBarkodeStart.Focus()
 
                     Case Lng.Registerkarten(17)
-                        tbxBarkodeStart.Text = ""
+                        tbxBarkodeProgrammListePalettenlauf.Text = ""
                         tbxBarkodeProgrammListePalettenlauf.Focus()
                 End Select
                 Invoke(Sub() TimerProgrammLaufEnde.Enabled = True)
