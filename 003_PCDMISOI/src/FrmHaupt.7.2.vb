@@ -217,6 +217,7 @@ Partial Public Class FrmHaupt
                             ' Output mode creates the file. The block written is the same as the
                             ' one appended below.
                             FileOpen(createFile, path, OpenMode.Output)
+                            Try
                             PrintLine(createFile, "New Part")
                             PrintLine(createFile, "Name=" & PCD.Part.PartName & " (" & Lng.Einstellungen(44) & ")")
                             PrintLine(createFile, "OOT=0")
@@ -224,7 +225,9 @@ Partial Public Class FrmHaupt
                             PrintLine(createFile, "Critical=0")
                             PrintLine(createFile, "File OK=no file")
                             PrintLine(createFile, "File OOT=no file")
+                            Finally
                             FileClose(createFile)
+                            End Try
                         Case True
                             ' A part block is appended only when the evaluation count in the file
                             ' equals CounterOutputs. Otherwise the file stays unchanged.
@@ -232,6 +235,7 @@ Partial Public Class FrmHaupt
                                 Case True
                                     Dim fInt As Integer = FreeFile()
                                     FileOpen(fInt, path, OpenMode.Append)
+                                    Try
                                     PrintLine(fInt, "New Part")
                                     PrintLine(fInt, "Name=" & PCD.Part.PartName & " (" & Lng.Einstellungen(44) & ")")
                                     PrintLine(fInt, "OOT=0")
@@ -239,7 +243,9 @@ Partial Public Class FrmHaupt
                                     PrintLine(fInt, "Critical=0")
                                     PrintLine(fInt, "File OK=no file")
                                     PrintLine(fInt, "File OOT=no file")
+                                    Finally
                                     FileClose(fInt)
+                                    End Try
                                 Case False
                                     'Do nothing
                             End Select
