@@ -423,7 +423,8 @@ Public Class FrmSplitMuster
     ''' <summary>
     ''' Always returns True; callers use it only for its effect on myObject. With "Text", an empty
     ''' or non-numeric string sets the text to 1. With "Value", a non-numeric string sets the cell
-    ''' to 1, and an empty one clears the cell and OldCell and renumbers the grid.
+    ''' to 1, and an empty one clears the cell and OldCell, renumbering the grid when OldCell held a
+    ''' variable number.
     ''' </summary>
     Private Function EintragGetestetZahlErkannt(ByVal myObject As Object, ByVal curStr As String, ByVal Propertie As String) As Boolean
         Const ValueIsCorrect = 1
@@ -438,11 +439,11 @@ Public Class FrmSplitMuster
                             Case "Value"
                                 Select Case curStr
                                     Case Nothing, ""
+                                        If OldCell.OwningColumn.Name = "VariableNumber" AndAlso IsNumeric(OldCell.Value) Then WertGeloeschtEintraegeAktualisieren(OldCell.Value, curStr)
                                         .Value = Nothing
 
 
                                         OldCell.Value = Nothing
-                                        WertGeloeschtEintraegeAktualisieren(OldCell.Value, curStr)
 
                                     Case Else
                                         .Value = ValueIsCorrect
