@@ -309,6 +309,7 @@ Partial Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
                         If GesetztBereiche.Count <= i Then GesetztBereiche.Add(CStr(True))
 
                         'Feststellen ob beim Start genullt werden soll
+                        Dim WertAusIni As String = ""
                         If APPSetting.ZuletztVerwendeteVariablenwertFuerJedesProgrammVorschlagen Then
                             ' Reads the last-used choice from section "Areas" only for areas that
                             ' are not reset at start, and only when a value is found.
@@ -317,14 +318,14 @@ Partial Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
                                 Dim Item As String = grt_MessauftragBereiche.Rows(i).Cells("Bereiche").Value.ToString
                                 Dim [Default] As String = ""
                                 Dim LastStep As String = APPSetting.FolderAlleUserEinstellungen & "LastUsedValues.dat"
-                                Dim WertAusIni As String = IniRead(Section, Item, [Default], LastStep)
+                                WertAusIni = IniRead(Section, Item, [Default], LastStep)
                                 If Not WertAusIni = "" Then .Rows(i).Cells("BereicheWahl").Value = WertAusIni
                             End If
                         End If
 
                         ' GesetztBereiche was padded with "True" up to this row, so this branch
-                        ' runs for every row, and both of its cases set the checkbox. The value
-                        ' set here replaces the one read from the INI file above.
+                        ' runs for every row, and both of its cases set the checkbox. A value read
+                        ' from the INI file above is put back afterwards.
                         If i <= GesetztBereiche.Count Then
                             ' True only before the first confirmation in this session, and only
                             ' when automatic takeover is switched on.
@@ -371,6 +372,7 @@ Partial Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
                         Else
                             .Rows(i).Cells("BereicheWahl").Value = True
                         End If
+                        If Not WertAusIni = "" Then .Rows(i).Cells("BereicheWahl").Value = WertAusIni
 
                     Next
                     Try
