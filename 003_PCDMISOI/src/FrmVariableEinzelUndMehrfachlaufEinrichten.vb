@@ -847,8 +847,7 @@ Partial Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
     End Function
 
     ''' <summary>
-    ''' Keeps the cursor off the label column and sets read-only for each row. The ReadOnly choice
-    ''' reads CurCell.Row, so the mouse or key handlers must have set it to a valid row first.
+    ''' Keeps the cursor off the label column and sets read-only for each row.
     ''' </summary>
     Private Sub Grt_MessauftragVariablen_SelectionChanged(sender As Object, e As EventArgs) Handles grt_MessauftragVariablen.SelectionChanged
         Try
@@ -865,7 +864,7 @@ Partial Public Class FrmVariableEinzelUndMehrfachlaufEinrichten
                 ElseIf PalettenDeklarierteVariablen?.Length > 0 Then
                     ' Rows with a preset list can only be filled from the menu; the others can be
                     ' typed into.
-                    senderGrid.ReadOnly = PalettenDeklarierteVariablen(CurCell.Row).VorauswahlString <> ""
+                    senderGrid.ReadOnly = PalettenDeklarierteVariablen(senderGrid.CurrentCell.RowIndex).VorauswahlString <> ""
                 End If
             End If
 
