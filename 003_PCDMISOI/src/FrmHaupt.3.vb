@@ -742,6 +742,9 @@ Partial Public Class FrmHaupt
             DelErKoFile()
 
 
+            Dim EingabeAnzahlDerTeile As Integer = CInt(tbx_AnzahlDerTeile.Text)
+            Dim EingabeStartSpannplatz As Integer = CInt(tbx_AktuellerLauf.Text)
+
             ' von vorteil PCDLRN.App zuweisen.
             FrmWarten.Show()
             Try
@@ -763,11 +766,10 @@ Partial Public Class FrmHaupt
 
 
             ' Bereiche und Variablen Tabelle muss zu vor geprüft werden.
-            AnzahlDerTeile = CInt(tbx_AnzahlDerTeile.Text)
-            ' Unlike Val above, CInt throws on bad input. The Catch then ends the run after
-            ' programs were already closed and sections locked. AnzahlProgramme is the last place
-            ' number: start 3 with 5 parts gives 3+5-1 = 7, so places 3 to 7.
-            StartSpannplatz = CInt(tbx_AktuellerLauf.Text)
+            AnzahlDerTeile = EingabeAnzahlDerTeile
+            ' AnzahlProgramme is the last place number: start 3 with 5 parts gives 3+5-1 = 7, so
+            ' places 3 to 7.
+            StartSpannplatz = EingabeStartSpannplatz
             AnzahlProgramme = StartSpannplatz + AnzahlDerTeile - 1
 
             ' Speichert die Anzahl der Reiehnfolge Teile Parallel.
