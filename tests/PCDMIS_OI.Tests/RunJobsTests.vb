@@ -120,6 +120,17 @@ Public Class RunJobsTests
         Assert.Empty(boxes)
     End Sub
 
+    <Fact>
+    Public Sub J21_BarcodeSplitByLength_NumberedVariableWithoutSectionKeepsTheStartCode()
+        Dim boxes = ClosingMessageBoxes(
+            Sub()
+                BarcodeSplitParameter = New Trennmuster With {.MusterType = MusterTypes.NachLaenge, .TrennString = "-", .VariablenAnzahl = 2,
+                    .VariablenIDs = {"PARTNO", "SERIAL"}, .VariablenNummern = {"1", "2"}, .AbschnittStart = {"1", ""}, .AbschnittsLaenge = {"4", ""}}
+                Assert.Equal("P100", CStr(Run("StartstringErmitteln", "P100SN42")))
+            End Sub)
+        Assert.Empty(boxes)
+    End Sub
+
     ''' <summary>Starts part.prg as a single run from row 0, as the program's starts do, and pumps until the host runs it.</summary>
     Private Function StartRun(host As PCDLRN.Application) As PCDLRN.PartProgram
         SingleRunRow("")
