@@ -231,8 +231,7 @@ Public Class FrmVariablesMultiPallet
             Dim myToolStripTextBox As ToolStripTextBox = sender
             Dim wert As String = myToolStripTextBox.Text.Replace(",", ".")
             Dim offset As Double
-            If Double.TryParse(wert, offset) Then
-                offset = Double.Parse(wert)
+            If Double.TryParse(wert, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, offset) Then
                 ' Only a positive value is stored. Zero or text that does not parse leaves the
                 ' previous offset in place.
                 If offset > 0.0 Then APPSetting.OffsetWertZumHochzaehlen = offset
@@ -915,7 +914,7 @@ Public Class FrmVariablesMultiPallet
             End If
             Return userValues(index).Variables
         Catch ex As Exception
-            Stop
+            If Debugger.IsAttached Then Stop
             WriteError(ex.StackTrace, True, False)
         End Try
         Return New BindingList(Of ClsVariable)
@@ -1041,7 +1040,7 @@ Public Class FrmVariablesMultiPallet
                             dgv(i, dgv.CurrentCell.RowIndex).Selected = True
                         End If
                     Catch ex As Exception
-                        Stop
+                        If Debugger.IsAttached Then Stop
                     End Try
                 End If
             End If
@@ -1682,13 +1681,15 @@ Public Class FrmVariablesMultiPallet
 #End Region
 
     ''' <summary>
-    ''' Every pallet is written, not only the one shown. A pallet never selected still has empty
-    ''' lists, so its file gets zero areas and values.
+    ''' Every pallet shown is written, not only the current one. A pallet never selected still
+    ''' has empty lists, so its file is left as it is.
     ''' </summary>
     Private Sub SaveValValues()
         Try
             For i As Integer = 0 To possiblePallets.Count - 1
-                SaveSingleVal(i, False)
+                If userValues(i).Variables.Count > 0 OrElse userValues(i).Areas.Count > 0 Then
+                    SaveSingleVal(i, False)
+                End If
             Next
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
