@@ -358,9 +358,9 @@ Partial Public Class FrmVariablesMultiPallet
                     End If
                 End If
             End With
-            ' Enabled only when a cell actually changed. The button's EnabledChanged handler then
+            ' Enabled when a cell actually changed. The button's EnabledChanged handler then
             ' updates the "default loaded" label.
-            BtnLoadDefault.Enabled = bChanged
+            If bChanged Then BtnLoadDefault.Enabled = True
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -416,7 +416,7 @@ Partial Public Class FrmVariablesMultiPallet
 
             Dim imgPath = If(File.Exists(pallet.Image), pallet.Image, ImageFileRoutineBased(pallet.Routine))
             If imgPath IsNot Nothing AndAlso File.Exists(imgPath) Then
-                Using fs = New FileStream(imgPath, FileMode.Open)
+                Using fs = New FileStream(imgPath, FileMode.Open, FileAccess.Read)
                     ' The decoded image is copied into a new Bitmap so it stays usable after the
                     ' stream is closed at End Using.
                     Using src = Image.FromStream(fs)
