@@ -116,7 +116,7 @@ Partial Module MdlDGV
                     dgv.Columns("Grafik_Liste").MinimumWidth = 150
                     dgv.Columns("Grafik_Liste").Width = PictureSize.Mehrfachlauf.Breite
 
-                    tmp = (dgv.Width + 70 - PictureSize.Einzellauf.Breite) - 121
+                    tmp = (dgv.Width + 70 - PictureSize.Mehrfachlauf.Breite) - 121
 
                     dgv.Columns("Liste_Liste").Width = tmp / 4
                     dgv.Columns("Pfad_Liste").Width = tmp / 2
@@ -178,7 +178,7 @@ Partial Module MdlDGV
                     dgv.Columns("Grafik_Liste").MinimumWidth = 150
                     dgv.Columns("Grafik_Liste").Width = PictureSize.Palettenlauf.Breite
 
-                    tmp = (dgv.Width + 70 - PictureSize.Einzellauf.Breite) - 121
+                    tmp = (dgv.Width + 70 - PictureSize.Palettenlauf.Breite) - 121
 
                     dgv.Columns("Programm_Liste").Width = tmp / 4
                     dgv.Columns("Pfad_Liste").Width = tmp / 2
@@ -233,7 +233,7 @@ Partial Module MdlDGV
 
             ' Starts in the configured list folder, and RestoreDirectory puts the working
             ' directory back after the dialog closes.
-            Dim dlg As New OpenFileDialog With
+            Using dlg As New OpenFileDialog With
                 {
                     .InitialDirectory = Listenpfad,
                     .RestoreDirectory = True,
@@ -379,6 +379,7 @@ Partial Module MdlDGV
                         End If
                 End Select
             End If
+            End Using
             ' Shows the form again after the dialog is closed or cancelled.
             FrmHaupt.Visible = True
         Catch ex As Exception
