@@ -34,8 +34,10 @@ Module MdlFiles
             System.IO.File.WriteAllLines(sFile, content, encoding)
 
         Catch ex As System.UnauthorizedAccessException
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message, prc,
-                            MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, ex.Message, prc,
+                                MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
