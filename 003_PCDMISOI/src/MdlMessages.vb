@@ -493,9 +493,9 @@ Partial Module MdlMessages
             Dim lvar As String = $"{ls}<{s}>"
             Return MessageBox.Show($"{Lng.KommentareFuerMSGBOX(109).Replace("<{0}>", lvar)}{ls}{Lng.KommentareFuerMSGBOX(112)}", AppNameAndVersion, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2, MessageBoxOptions.DefaultDesktopOnly) = DialogResult.Yes
         Catch ex As Exception
+            WriteError(ex.StackTrace, True, False)
         End Try
-        ' Reached only when the dialog throws. This handler logs nothing, so the caller just sees
-        ' False.
+        ' Reached only when the dialog throws. The error is logged and the caller sees False.
         Return False
     End Function ' 109, 112
 
