@@ -463,15 +463,15 @@ Module MdlPreparePallet
                         Case "VX"
                             AchsenErmitteln()
                             ' Rounded to two decimals; for example, 1.2371 becomes 1.24.
-                            ErsetzeDurch = Math.Round(ImPP_dX, 2)
+                            ErsetzeDurch = Math.Round(ImPP_dX, 2).ToString(Globalization.CultureInfo.InvariantCulture)
                             DoIt(GesuchteVariable, ErsetzeDurch)
                         Case "VY"
                             AchsenErmitteln()
-                            ErsetzeDurch = Math.Round(ImPP_dY, 2)
+                            ErsetzeDurch = Math.Round(ImPP_dY, 2).ToString(Globalization.CultureInfo.InvariantCulture)
                             DoIt(GesuchteVariable, ErsetzeDurch)
                         Case "VZ"
                             AchsenErmitteln()
-                            ErsetzeDurch = Math.Round(ImPP_dZ, 2)
+                            ErsetzeDurch = Math.Round(ImPP_dZ, 2).ToString(Globalization.CultureInfo.InvariantCulture)
                             DoIt(GesuchteVariable, ErsetzeDurch)
                         Case "CURRUN"
                             ErsetzeDurch = APPSetting.AktuellerLaufPalette
@@ -517,7 +517,7 @@ Module MdlPreparePallet
 
     ''' <summary>
     ''' Whole-program variant using the first run's values (row 0). It stops once every declared
-    ''' range and variable has been found, and it never searches the last command.
+    ''' range and variable has been found.
     ''' </summary>
     Public Sub VariablenImProgrammErsetzen()
         Try
@@ -533,7 +533,7 @@ Module MdlPreparePallet
             End If
             PCD.Cmds = PCD.Part.Commands
 
-            For cmdNumber = 1 To PCD.Cmds.Count - 1
+            For cmdNumber = 1 To PCD.Cmds.Count
                 PCD.Cmd = PCD.Cmds.Item(cmdNumber)
                 If PCD.Cmd.IsFlowControl Then
                     GesuchteVariable = PCD.Cmd.FlowControlCommand.GetLeftSideOfExpression
@@ -541,7 +541,11 @@ Module MdlPreparePallet
                         If Not IsNothing(PalettenDeklarierteBereiche) Then
                             BereichNummer = Variablennummer(PalettenDeklarierteBereiche, GesuchteVariable, "Bereich")
                             If BereichNummer <> -1 Then
-                                ErsetzeDurch = AuflistungDerAuswahlDerChckBoxen(BereichNummer)
+                                Try
+                                    ErsetzeDurch = AuflistungDerAuswahlDerChckBoxen(BereichNummer)
+                                Catch ex As Exception
+                                    ErsetzeDurch = "0"
+                                End Try
                                 DoIt(GesuchteVariable, ErsetzeDurch)
                             End If
                         End If
