@@ -158,6 +158,7 @@ Partial Module mdlRegAustausch
                 IniWrite("MultiPallet", "UseAtStart", .MultiplePallet.UseAtStart, .FolderAlleEinstellungen & NameInidatei)
                 IniWrite("MultiPallet", "UseDefinedStartOffset", .MultiplePallet.UseDefinedStartOffset, .FolderAlleEinstellungen & NameInidatei)
                 IniWrite("MultiPallet", "PresetDefinedStartOffset", .MultiplePallet.PresetDefinedStartOffset, .FolderAlleEinstellungen & NameInidatei)
+                IniWrite("MultiPallet", "IgnoreDefinedStartOffsetCount", .MultiplePallet.IgnoreDefinedStartOffsetCount, .FolderAlleEinstellungen & NameInidatei)
             End With
 
 
