@@ -109,6 +109,7 @@ Partial Module mdlRegAustausch
 
             SaveSetting(MainKey, SubKey, "ParameterEingabemoeglichkeitBeiPalettenlaufSperren", APPSetting.ParameterEingabemoeglichkeitBeiPalettenlaufSperren)
             SaveSetting(MainKey, SubKey, "ShowClampingNumber", APPSetting.ShowClampingNumber)
+            SaveSetting(MainKey, SubKey, "ClampingNumSize", APPSetting.ClampingNumSize)
             SaveSetting(MainKey, SubKey, "OriginAfterAbortMulti", APPSetting.OriginAfterAbortMulti)
             SaveSetting(MainKey, SubKey, "OriginAfterAbortPallet", APPSetting.OriginAfterAbortPallet)
 
