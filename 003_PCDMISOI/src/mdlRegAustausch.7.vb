@@ -117,6 +117,7 @@ Partial Module mdlRegAustausch
             SaveSetting(MainKey, SubKey, "UseDefinedStartOffset", APPSetting.MultiplePallet.UseDefinedStartOffset)
             SaveSetting(MainKey, SubKey, "PresetDefinedStartOffset", APPSetting.MultiplePallet.PresetDefinedStartOffset)
             SaveSetting(MainKey, SubKey, "UseAtStart", APPSetting.MultiplePallet.UseAtStart)
+            SaveSetting(MainKey, SubKey, "IgnoreDefinedStartOffsetCount", APPSetting.MultiplePallet.IgnoreDefinedStartOffsetCount)
             ' Reached only if every registry write above succeeded; any exception skips it.
             PCDOIINISchreiben()
         Catch ex As System.UnauthorizedAccessException
