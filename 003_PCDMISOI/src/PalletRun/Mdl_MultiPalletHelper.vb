@@ -343,8 +343,8 @@ Module Mdl_MultiPalletHelper
                             If sFileDestination.EndsWith(".QdasData.xml") Then
                                 Threading.Thread.Sleep(10)
                                 ' After the copy, the K1802 entry under PartData in the copied
-                                ' Q-DAS file is set to a path derived from that copy's own name.
-                                XmlChangeValue(sFileDestination, "PartData", "K1802", Path.ChangeExtension(sFileDestination, ".PRG"))
+                                ' Q-DAS file is set to the copied routine.
+                                XmlChangeValue(sFileDestination, "PartData", "K1802", Path.Combine(sDestinationDir, $"{sPpIndexed}{Path.GetExtension(pallet.Routine)}"))
                             End If
                             ' A copy that is still missing stops the whole run with False; files
                             ' copied before it remain listed in TempData.
