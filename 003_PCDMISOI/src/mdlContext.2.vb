@@ -12,13 +12,14 @@ Module mdlContext
     Public Sub CreateContext(sender As Object, e As DataGridViewCellEventArgs)
         Try
 
-            TempDgv = DirectCast(sender, DataGridView)
+            Dim clickedDgv As DataGridView = DirectCast(sender, DataGridView)
 
             '' nicht das Ende eines nicht fertigen Eintrages Anzeigen
-            If e.RowIndex = TempDgv.NewRowIndex Then
+            If e.RowIndex = clickedDgv.NewRowIndex Then
                 ' On the unfinished new row, clicks in columns 1 and 5 open no menu.
                 If e.ColumnIndex = 1 Or e.ColumnIndex = 5 Then Exit Sub
             End If
+            TempDgv = clickedDgv
 
             ' The cell event is kept for GetItems and ItemClick, which run later after the label
             ' is clicked.
@@ -143,6 +144,7 @@ Module mdlContext
 
             If lbl Is Nothing Then Exit Sub
 
+            If MenuStrip IsNot Nothing Then MenuStrip.Dispose()
             MenuStrip = New ContextMenuStrip()
 
             With MenuStrip
