@@ -141,6 +141,24 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
+    Public Sub J19_PalletRun_HitsLearnedByHandSkipsManualAlignmentFromSecondPlace()
+        Dim prg = PalletRoutine()
+        PCD.App = New PCDLRN.Application()
+        Main.Register_2()
+        LearnHitsManualyOnFirstPlace = True
+        Try
+            RunPallet(prg)
+        Finally
+            LearnHitsManualyOnFirstPlace = False
+        End Try
+
+        ' The jump past the manual alignment stays off on the first place and is on for the next.
+        Assert.Contains("~GOTO_COMMAND", PlaceCopy(1))
+        Assert.DoesNotContain("~GOTO_COMMAND", PlaceCopy(2))
+        Assert.Contains("GOTO_COMMAND", PlaceCopy(2))
+    End Sub
+
+    <Fact>
     Public Sub J19_PlaceStepping_WalksTheRowsInSerpentineOrder()
         File.WriteAllLines(Path.Combine(Folder, "ForTestReleasedList.ini"), {"[Settings]", "RowCount=2", "ColumnCount=3"})
         Main.Lbl_SpannplatzRichtung.Text = "X"
