@@ -2675,7 +2675,9 @@ Partial Module mdlFunktionenBerechnungen
                     Dim newHeight As Integer = Convert.ToInt32(CDec(newWidth / img.Width) * img.Height) ' use decimal
 
                     'Return an image, which has the specified new width.
-                    Return New Bitmap(img, newWidth, newHeight)
+                    Dim resized As New Bitmap(img, newWidth, newHeight)
+                    img.Dispose()
+                    Return resized
 
                 End If
             End If
@@ -3179,8 +3181,8 @@ Partial Module mdlFunktionenBerechnungen
         Try
             If imgFile IsNot Nothing AndAlso File.Exists(imgFile) Then
                 Dim img As Image = Nothing
-                Using fs As New FileStream(imgFile, FileMode.Open)
-                    img = New Bitmap(Image.FromStream(fs))
+                Using fs As New FileStream(imgFile, FileMode.Open, FileAccess.Read), srcImg As Image = Image.FromStream(fs)
+                    img = New Bitmap(srcImg)
                 End Using
                 Return img
             End If
