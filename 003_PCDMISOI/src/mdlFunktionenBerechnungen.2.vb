@@ -874,14 +874,14 @@ Module mdlFunktionenBerechnungen
             ' declarations from an earlier program.
             ReDim PalettenDeklarierteVariablen(-1)
             ReDim PalettenDeklarierteBereiche(-1)
+            ' The additional-file list belongs to the .PRG file next to the .cfg and is
+            ' rebuilt from scratch on every read.
+            ExtraFiles = New AdditionalFiles(Path.ChangeExtension(cfgFile, ".PRG"))
+            ExtraFiles.Items = New System.ComponentModel.BindingList(Of Item)
 
             If File.Exists(cfgFile) Then
                 Dim FileContent As String()
                 FileContent = GetFileContent(processID, cfgFile, Nothing)
-                ' The additional-file list belongs to the .PRG file next to the .cfg and is
-                ' rebuilt from scratch on every read.
-                ExtraFiles = New AdditionalFiles(Path.ChangeExtension(cfgFile, ".PRG"))
-                ExtraFiles.Items = New System.ComponentModel.BindingList(Of Item)
                 For Each wert In FileContent
                     Select Case wert
                         Case "[Variablen]"
@@ -1986,7 +1986,7 @@ Module mdlFunktionenBerechnungen
     Public Sub AddToolTip(ByVal ctr As Control, ByVal txt As String)
         Try
             ' A ToolTip is created only when none exists or the current one is inactive. Otherwise
-            ' this call registers nothing for ctr.
+            ' the current one is reused for ctr.
             If Tool_Tip Is Nothing OrElse Not Tool_Tip.Active Then
                 Dim TT As New ToolTip
                 With TT
@@ -2005,9 +2005,8 @@ Module mdlFunktionenBerechnungen
 
                 AddHandler Tool_Tip.Draw, AddressOf ToolTip_Draw
                 AddHandler Tool_Tip.Popup, AddressOf ToolTip_Popup
-
-                Tool_Tip.SetToolTip(ctr, txt)
             End If
+            Tool_Tip.SetToolTip(ctr, txt)
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
@@ -2033,10 +2032,10 @@ Module mdlFunktionenBerechnungen
 
     Public Sub ToolTip_Popup(sender As Object, e As PopupEventArgs)
         Dim tt As ToolTip = CType(sender, ToolTip)
-        ' The size is measured from Tag with the same font as ToolTip_Draw, so the drawn text fits
-        ' the window.
+        ' The size is measured from the control's own text with the same font as ToolTip_Draw, so
+        ' the drawn text fits the window.
         Using ttFont As New Font("Open Sans", 14.25F)
-            e.ToolTipSize = TextRenderer.MeasureText(tt.Tag, ttFont)
+            e.ToolTipSize = TextRenderer.MeasureText(tt.GetToolTip(e.AssociatedControl), ttFont)
         End Using
     End Sub
 
