@@ -101,7 +101,7 @@ Module mdlEinzelllauf
     Private Sub ProgrammEinrichten(sender As Object, row As Integer, Optional insertRow As Boolean = False)
         Try
             With CType(sender, DataGridView)
-                Dim ofdProgramm As New OpenFileDialog With {
+                Using ofdProgramm As New OpenFileDialog With {
                     .Filter = Lng.SpeichernLadenMenu(3) & " (*.prg)|*.PRG|" & Lng.SpeichernLadenMenu(9) & "|*.*",
                     .InitialDirectory = PfadPPStarten,
                     .RestoreDirectory = True,
@@ -128,6 +128,7 @@ Module mdlEinzelllauf
                     PfadPPStarten = Path.GetDirectoryName(ofdProgramm.FileName) & "\"
                     ResetLoadedList((sender))
                 End If
+                End Using
             End With
 
         Catch ex As Exception
@@ -244,12 +245,13 @@ Module mdlEinzelllauf
 
                     Next
                 End If
-                .ResumeLayout()
-                FilterGestartet = False
             End With
 
         Catch ex As Exception
             WriteError(ex.StackTrace)
+        Finally
+            FrmHaupt.dgvMessauftragEinzell.ResumeLayout()
+            FilterGestartet = False
         End Try
 
     End Sub
