@@ -506,6 +506,8 @@ Friend Module mdlMehrfacherLauf
 
                 GridEmpty()
                 FrmHaupt.but_MessungStarten.Enabled = True
+                APPSetting.GeladeneListe.Mehrfachlauf.Messauftrag = Nothing
+                FrmHaupt.SchowTitle()
 
                 Dim Zaehler As Integer
                 Dim iLaenge As Integer
@@ -791,20 +793,17 @@ Friend Module mdlMehrfacherLauf
                                     With DGV
                                         .SuspendLayout()
 
-                                        ' When inserting, the pic lines are not read, so the
-                                        ' new row gets no picture path.
                                         If insertRow Then
                                             InsertDgvRow(DGV, row)
-                                        Else
-                                            For Each curContent In fileContent
-                                                Dim splittedLine As String() = curContent.Split(";")
-                                                If splittedLine(0).Equals("pic", StringComparison.InvariantCultureIgnoreCase) Then
-                                                    If Not String.IsNullOrEmpty(splittedLine(1)) AndAlso File.Exists(splittedLine(1)) Then
-                                                        curFile = splittedLine(1)
-                                                    End If
-                                                End If
-                                            Next
                                         End If
+                                        For Each curContent In fileContent
+                                            Dim splittedLine As String() = curContent.Split(";")
+                                            If splittedLine(0).Equals("pic", StringComparison.InvariantCultureIgnoreCase) Then
+                                                If Not String.IsNullOrEmpty(splittedLine(1)) AndAlso File.Exists(splittedLine(1)) Then
+                                                    curFile = splittedLine(1)
+                                                End If
+                                            End If
+                                        Next
 
                                         ' Fix for "manually" added Row
                                         If row + 1 = DGV.RowCount Then DGV.RowCount += 1
