@@ -1,4 +1,5 @@
 Module mdlNotifyIcon
+    Private ReadOnly menuFont As New System.Drawing.Font("Open Sans", 9, FontStyle.Regular)
     Public Sub NotifyHandler(nf As NotifyIcon)
         AddHandler nf.MouseDown, AddressOf NotifyIcon_MouseDown
     End Sub
@@ -33,13 +34,15 @@ Module mdlNotifyIcon
             For Each item As ToolStripMenuItem In menu.Items
                 item.ForeColor = Color.White
                 item.BackColor = Color.FromArgb(19, 46, 53)
-                item.Font = New System.Drawing.Font("Open Sans", 9, FontStyle.Regular)
+                item.Font = menuFont
                 AddHandler item.Click, AddressOf MenuChoice
                 AddHandler item.MouseEnter, AddressOf Item_MouseEnter
                 AddHandler item.MouseLeave, AddressOf Item_MouseLeave
             Next
 
+            Dim oldMenu As ContextMenuStrip = sender1.ContextMenuStrip
             sender1.ContextMenuStrip = menu
+            If oldMenu IsNot Nothing Then oldMenu.Dispose()
         Catch ex As Exception
             WriteError(ex.StackTrace, True, False)
         End Try
