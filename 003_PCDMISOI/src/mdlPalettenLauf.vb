@@ -16,6 +16,7 @@ Partial Module mdlPalettenLauf
 	''' for the row being written.
 	''' </summary>
 	Dim TextFarbe As Color
+	Private StartBild As Image
 #Region "Palettenlauf"
 
 	''' <summary>
@@ -489,6 +490,18 @@ Raus:
 	End Function
 
 	''' <summary>
+	''' Returns the start picture, loaded once into memory and shared by all rows.
+	''' </summary>
+	Private Function StartBildLaden() As Image
+		If StartBild Is Nothing Then
+			Using img As Image = Image.FromFile(APPAdresse & "Start.jpg")
+				StartBild = New Bitmap(img)
+			End Using
+		End If
+		Return StartBild
+	End Function
+
+	''' <summary>
 	''' Expects lines of the form program;path;barcode;image path;status. A line with fewer than
 	''' four fields throws, which stops loading the remaining lines.
 	''' </summary>
@@ -535,7 +548,7 @@ Raus:
 						Else
 							' A missing picture falls back to the start image loaded at full size,
 							' not scaled like found pictures.
-							.Item("Grafik_Liste", iZaehler - 1).Value = Image.FromFile(APPAdresse & "Start.jpg")
+							.Item("Grafik_Liste", iZaehler - 1).Value = StartBildLaden()
 						End If
 					Next
 					.ResumeLayout()
@@ -604,7 +617,7 @@ Raus:
 					Grafik.Value = PicResizeByWidth(ListeBild(index), 200)
 					dgv.Item("BildPfad_Liste", index).Value = ListeBild(index)
 				Else
-					dgv.Item("Grafik_Liste", index).Value = Image.FromFile(APPAdresse & "Start.jpg")
+					dgv.Item("Grafik_Liste", index).Value = StartBildLaden()
 				End If
 			Next
 			dgv.RowCount -= 1
