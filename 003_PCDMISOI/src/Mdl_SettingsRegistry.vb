@@ -105,7 +105,7 @@ Module Mdl_SettingsRegistry
                         Lng.CurLanguage = "Polish"
                     Case "0413" 'Niederlaendisch
                         Lng.CurLanguage = "Dutch"
-                    Case "0c0a", "040a" 'Spanisch
+                    Case "0c0a", "040a", "0C0A", "040A" 'Spanisch
                         Lng.CurLanguage = "Spanish"
                     Case Else 'Bei unbekannter Sprache, wird Englisch als Default, verwendet.
                         Lng.CurLanguage = "English"
