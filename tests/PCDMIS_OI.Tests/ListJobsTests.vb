@@ -252,6 +252,19 @@ Public Class ListJobsTests
     End Sub
 
     <Fact>
+    Public Sub J16_ImportAfterOpeningSequence_QueueNoLongerNamesTheSequence()
+        Dim a = PartProgram("A.PRG")
+        IO.File.WriteAllLines(Folder & "seq.QMA", {$"1;A.PRG;{Dir};1;;False"})
+        IO.File.WriteAllLines(Folder & "list.PLF", {a})
+        AblaufDateiOeffnen(Folder & "seq.QMA")
+        Assert.Equal(Folder & "seq.QMA", APPSetting.GeladeneListe.Mehrfachlauf.Messauftrag)
+        Dim boxes = ChoosingFiles({Folder & "list.PLF"}, Sub() CallPrivate("ImportierenMenu_Click", Nothing, EventArgs.Empty))
+        Assert.Empty(boxes)
+        Assert.Equal(a, F.dgvMessauftragMehrfachlauf("Pfad_Mehrfach", 0).Value & F.dgvMessauftragMehrfachlauf("Programm_Mehrfach", 0).Value)
+        Assert.True(String.IsNullOrEmpty(APPSetting.GeladeneListe.Mehrfachlauf.Messauftrag))
+    End Sub
+
+    <Fact>
     Public Sub J17_MultipleRun_StartStepsThroughQueueSkippingLockedRow()
         For Each name In {"A", "B", "C"}
             IO.File.WriteAllLines(Folder & name & ".PRG", {"ASSIGN/CURRUN=0", "ASSIGN/CURCOMMENT="""""}.Concat(Enumerable.Range(1, 15000).Select(Function(i) $"DIM/D{i},10,10.01,0.1,0.1")))
