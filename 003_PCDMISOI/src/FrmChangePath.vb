@@ -195,7 +195,7 @@ Partial Public Class FrmChangePath
             Dim changedOne As Boolean = False
             For Each sFile As String In GetFilesByExtension(Listenpfad, ext, SearchOption.AllDirectories)
                 Dim fileContent As String() = GetFileContent(methodName, sFile, Nothing)
-                Dim neow As New List(Of String)
+                Dim newLines As New List(Of String)
                 For Each Line As String In fileContent
                     ' Every occurrence in the line is replaced, e.g. old C:\A and new D:\B turn
                     ' C:\A\x;C:\A\y into D:\B\x;D:\B\y.
@@ -203,12 +203,12 @@ Partial Public Class FrmChangePath
                         Line = ReplacePath(Line)
                         changedOne = True
                     End If
-                    neow.Add(Line)
+                    newLines.Add(Line)
                 Next
                 ' Only files with at least one hit are rewritten; the flag is reset so the next
                 ' file starts clean.
                 If changedOne Then
-                    WriteFileContent(methodName, sFile, neow, Nothing)
+                    WriteFileContent(methodName, sFile, newLines, Nothing)
                     changedOne = False
                 End If
             Next
@@ -235,16 +235,16 @@ Partial Public Class FrmChangePath
             Dim changedOne As Boolean = False
 
             Dim fileContent As String() = GetFileContent(methodName, sFile, Nothing)
-            Dim neow As New List(Of String)
+            Dim newLines As New List(Of String)
             For Each Line As String In fileContent
                 If Line.ToUpper.Contains(changing.OldPath.ToUpper) Then
                     Line = ReplacePath(Line)
                     changedOne = True
                 End If
-                neow.Add(Line)
+                newLines.Add(Line)
             Next
             If changedOne Then
-                WriteFileContent(methodName, sFile, neow, Nothing)
+                WriteFileContent(methodName, sFile, newLines, Nothing)
                 changedOne = False
             End If
             Return Task.FromResult(True)

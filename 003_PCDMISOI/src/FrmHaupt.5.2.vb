@@ -349,11 +349,11 @@ Partial Public Class FrmHaupt
             '--- Vorab wird auch noch das entsprechende CFG einer geladenen Routine eingelesen,
             '--- in dem sich auch die "QdasData.xml" Angaben befinden.
 
-            Dim ding = APPSetting.ProgrammDefaultPath
-            Dim buschi = Path.GetFileNameWithoutExtension(sourceRoutine)
+            Dim defaultFolder = APPSetting.ProgrammDefaultPath
+            Dim routineName = Path.GetFileNameWithoutExtension(sourceRoutine)
             ' ProgrammDefaultPath must end with a separator. For example "C:\Prg\" with
             ' "D:\Src\Teil.prg" gives "C:\Prg\Teil.PRG".
-            Dim ProgrammVerzeichnisV As String = $"{ding}{buschi}.PRG"
+            Dim ProgrammVerzeichnisV As String = $"{defaultFolder}{routineName}.PRG"
             Dim showCfg = CfgDateiLesen(Path.ChangeExtension(sourceRoutine, ".cfg"))
 
             Dim miniSourceFile As String, miniTargetFile As String
@@ -367,7 +367,7 @@ Partial Public Class FrmHaupt
 
                 File.Copy(sourceRoutine, ProgrammVerzeichnisV, True)
                 '--- "MiniRoutines.XML"
-                miniSourceFile = $"{Path.Combine(RoutineSourcePath, buschi)}.MiniRoutines.xml"
+                miniSourceFile = $"{Path.Combine(RoutineSourcePath, routineName)}.MiniRoutines.xml"
                 ' ChangeExtension replaces ".PRG", so the target becomes
                 ' "C:\Prg\Teil.MiniRoutines.xml".
                 miniTargetFile = Path.ChangeExtension(ProgrammVerzeichnisV, ".MiniRoutines.xml")
@@ -375,7 +375,7 @@ Partial Public Class FrmHaupt
                 If File.Exists(miniSourceFile) Then File.Copy(miniSourceFile, miniTargetFile, True)
 
                 '--- "QdasData.XML"
-                miniSourceFile = $"{Path.Combine(RoutineSourcePath, buschi)}.QdasData.xml"
+                miniSourceFile = $"{Path.Combine(RoutineSourcePath, routineName)}.QdasData.xml"
                 miniTargetFile = Path.ChangeExtension(ProgrammVerzeichnisV, ".QdasData.xml")
 
                 If File.Exists(miniSourceFile) Then
@@ -417,7 +417,7 @@ Partial Public Class FrmHaupt
                     SourceDateiCad = Path.ChangeExtension(sourceRoutine, ".val")
                     ' In a multiple run each run gets its own value file, e.g. "C:\Prg\Teil_3.val"
                     ' for AktuellerLauf 3. The file beside the routine is not overwritten.
-                    TargetDateiCAD = $"{Path.Combine(ding, buschi)}_{AktuellerLauf}.val"
+                    TargetDateiCAD = $"{Path.Combine(defaultFolder, routineName)}_{AktuellerLauf}.val"
                     If File.Exists(SourceDateiCad) Then File.Copy(SourceDateiCad, TargetDateiCAD, True)
 
                 Case "Palettenlauf"
@@ -445,7 +445,7 @@ Partial Public Class FrmHaupt
 
                             ' Items land flat in the working folder under their last name segment.
                             ' Items with the same name overwrite each other.
-                            Dim targetDir = Path.Combine(ding, Path.GetFileName(whatIsThere.Path))
+                            Dim targetDir = Path.Combine(defaultFolder, Path.GetFileName(whatIsThere.Path))
                             My.Computer.FileSystem.CopyDirectory(whatIsThere.Path, targetDir, True)
 
                         End If
@@ -454,7 +454,7 @@ Partial Public Class FrmHaupt
 
                         If File.Exists(whatIsThere.Path) Then
 
-                            Dim targetFile = Path.Combine(ding, Path.GetFileName(whatIsThere.Path))
+                            Dim targetFile = Path.Combine(defaultFolder, Path.GetFileName(whatIsThere.Path))
                             File.Copy(whatIsThere.Path, targetFile, True)
 
                         End If
