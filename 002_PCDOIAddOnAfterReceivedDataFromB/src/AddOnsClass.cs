@@ -21,10 +21,7 @@ namespace PCDOIAddOn_AfterReceivedDataFromBarCodeReader
         {
             try
             {
-                dynamic objScript;
-                objScript = new Object();
-
-                objScript = MyObjects[1];
+                dynamic objScript = MyObjects[1];
 
                 // Saved before the window state is changed so it can be put back after the message
                 // box.

@@ -16,7 +16,7 @@ namespace PCDOIAddOn_AfterReceivedDataFromBarCodeReader
             Interaction.MsgBox(Fehler, MsgBoxStyle.Information | MsgBoxStyle.SystemModal, new AssemblyInfo(System.Reflection.Assembly.GetExecutingAssembly()).ProductName);
             // Folder and Debug.txt are joined directly, so the folder must end with a separator.
             FileSystem.FileOpen(99, (FolderAlleUserEinstellungen + @"Debug.txt"), OpenMode.Append, OpenAccess.Default, OpenShare.Default, -1);
-            FileSystem.PrintLine(99, Strings.Format(DateAndTime.Today, "dd.MM.yyyy").ToString() + "    " + Strings.Format(DateAndTime.TimeOfDay, "HH:mm:ss").ToString() + @"          " + new AssemblyInfo(System.Reflection.Assembly.GetExecutingAssembly()).ProductName + @"          " + @"Version " + new AssemblyInfo(System.Reflection.Assembly.GetExecutingAssembly()).Version.ToString());
+            FileSystem.PrintLine(99, Strings.Format(DateAndTime.Today, "dd.MM.yyyy") + "    " + Strings.Format(DateAndTime.TimeOfDay, "HH:mm:ss") + @"          " + new AssemblyInfo(System.Reflection.Assembly.GetExecutingAssembly()).ProductName + @"          " + @"Version " + new AssemblyInfo(System.Reflection.Assembly.GetExecutingAssembly()).Version.ToString());
             FileSystem.PrintLine(99, new object[] { Fehler });
             // Releases file number 99 so the next call can open it again.
             FileSystem.FileClose(new[] { 99 });
