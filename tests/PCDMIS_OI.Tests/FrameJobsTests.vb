@@ -1,8 +1,8 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The frame of the main window: start arguments (J2), exit (J3), licence (J5), tray icon (J9),
-''' language (J10), help and info (J11), tabs, views and title (J12).
+''' The frame of the main window: start arguments, exit, licence, tray icon,
+''' language, help and info, tabs, views and title.
 ''' </summary>
 Public Class FrameJobsTests
 
@@ -82,9 +82,9 @@ Public Class FrameJobsTests
     End Function
 
     <Fact>
-    Public Sub J2_StartArguments_SetupDialogWritesCmdsList_CommandPutsItsListInPlace_QuitOIClosesAndRestores()
+    Public Sub StartArguments_SetupDialogWritesCmdsList_CommandPutsItsListInPlace_QuitOIClosesAndRestores()
         ' The dialog stores paths in capitals (Windows ignores case), so the list lies in a capital folder.
-        Dim listDir = Path.Combine(Path.GetPathRoot(Folder), "OI-J2-" & Guid.NewGuid().ToString("N").ToUpper()) & Path.DirectorySeparatorChar
+        Dim listDir = Path.Combine(Path.GetPathRoot(Folder), "OI-ARGS-" & Guid.NewGuid().ToString("N").ToUpper()) & Path.DirectorySeparatorChar
         Directory.CreateDirectory(listDir)
         Dim main = Shown()
         Try
@@ -123,7 +123,7 @@ Public Class FrameJobsTests
     End Sub
 
     <Fact>
-    Public Sub J2_DebugAndListArgument_TheRefusedStartWritesItsLog_AndLeavesTheSavedList()
+    Public Sub DebugAndListArgument_TheRefusedStartWritesItsLog_AndLeavesTheSavedList()
         Dim home = Folder & "home"
         ' "x" of the command line names a list in CmdsList.set; the start ends at the licence check.
         Dim settings = Path.Combine(home, "Operator Interface") & Path.DirectorySeparatorChar
@@ -143,7 +143,7 @@ Public Class FrameJobsTests
     End Sub
 
     <Fact>
-    Public Sub J3_ExitMenu_AsksToSaveTheChangedList_SavesListAndSettings()
+    Public Sub ExitMenu_AsksToSaveTheChangedList_SavesListAndSettings()
         Dim main = Shown()
         Try
             main.dgvMessauftragEinzell.RowCount = 2
@@ -165,7 +165,7 @@ Public Class FrameJobsTests
     End Sub
 
     <Fact>
-    Public Sub J5_LicenceGate_StartLeavesLicenceInvalid_LicenceMenuShowsTheRefusal()
+    Public Sub LicenceGate_StartLeavesLicenceInvalid_LicenceMenuShowsTheRefusal()
         Dim main = Shown()
         Try
             Assert.False(CBool(mdlFunktionenBerechnungen.LicenseValid.Valid))
@@ -177,7 +177,7 @@ Public Class FrameJobsTests
     End Sub
 
     <Fact>
-    Public Sub J9_TrayIcon_MenuIsBuiltOnPress_MaximizeShowsTheHiddenWindow()
+    Public Sub TrayIcon_MenuIsBuiltOnPress_MaximizeShowsTheHiddenWindow()
         Dim main = Shown()
         Try
             mdlNotifyIcon.NotifyHandler(main.NotifyIcon1)
@@ -194,7 +194,7 @@ Public Class FrameJobsTests
     End Sub
 
     <Fact>
-    Public Sub J10_LanguageMenu_SwitchesTheTexts_MissingLanguageFallsBackToEnglish()
+    Public Sub LanguageMenu_SwitchesTheTexts_MissingLanguageFallsBackToEnglish()
         Dim main = Shown()
         Try
             Run(main, "AddMenuItemsHandler")
@@ -211,7 +211,7 @@ Public Class FrameJobsTests
     End Sub
 
     <Fact>
-    Public Sub J11_HelpMenu_ShippedReadmeAndManual_AboutShowsTheInfo()
+    Public Sub HelpMenu_ShippedReadmeAndManual_AboutShowsTheInfo()
         Dim main = Shown()
         Dim docs = Path.Combine(Application.StartupPath, ".Docs")
         Try
@@ -233,7 +233,7 @@ Public Class FrameJobsTests
     End Sub
 
     <Fact>
-    Public Sub J12_TabsAndViews_SetMenusRunTypeAndTitle()
+    Public Sub TabsAndViews_SetMenusRunTypeAndTitle()
         Dim main = Shown()
         Try
             ' The start's own next step shows the window: its start timer, stopped in Shown, runs on.

@@ -101,7 +101,7 @@ Public Class ListJobsTests
     End Function
 
     <Fact>
-    Public Sub J14_EditSingleRunList_RoutinePictureBarcode_SaveAsNewLoadImportSave()
+    Public Sub EditSingleRunList_RoutinePictureBarcode_SaveAsNewLoadImportSave()
         Dim prg = PartProgram("Part1.PRG")
         Dim pic = Folder & "Part1.jpg"
         IO.File.Copy(Folder & "Start.jpg", pic)
@@ -153,7 +153,7 @@ Public Class ListJobsTests
     End Function
 
     <Fact>
-    Public Sub J15_SingleRun_GridClickRunsRoutineOnHostToTheEnd()
+    Public Sub SingleRun_GridClickRunsRoutineOnHostToTheEnd()
         ' A routine that runs for some seconds, while the program's watches tick.
         IO.File.WriteAllLines(Folder & "Part1.PRG", Enumerable.Range(1, 40000).Select(Function(i) $"DIM/D{i},10,10.01,0.1,0.1"))
         SingleRunTab("Part1.PRG")
@@ -172,7 +172,7 @@ Public Class ListJobsTests
     End Sub
 
     <Fact>
-    Public Sub J27_LocalCopy_MenuStartRunsCopyKeepsDatedCopyAndCleansUp()
+    Public Sub LocalCopy_MenuStartRunsCopyKeepsDatedCopyAndCleansUp()
         Dim prg = PartProgram("Part1.PRG")
         IO.File.WriteAllText(Folder & "Part1.CAD", "cad")
         Dim host = SingleRunTab("Part1.PRG")
@@ -202,7 +202,7 @@ Public Class ListJobsTests
     End Sub
 
     <Fact>
-    Public Sub J16_MultipleRunQueue_AddSaveOpenImportFolderClearFilter()
+    Public Sub MultipleRunQueue_AddSaveOpenImportFolderClearFilter()
         Dim a = PartProgram("A.PRG"), b = PartProgram("B.PRG")
         Dim grid = F.dgvMessauftragMehrfachlauf
         Dim qma = Folder & "seq.QMA", plf = Folder & "list.PLF"
@@ -252,7 +252,7 @@ Public Class ListJobsTests
     End Sub
 
     <Fact>
-    Public Sub J16_ImportAfterOpeningSequence_QueueNoLongerNamesTheSequence()
+    Public Sub ImportAfterOpeningSequence_QueueNoLongerNamesTheSequence()
         Dim a = PartProgram("A.PRG")
         IO.File.WriteAllLines(Folder & "seq.QMA", {$"1;A.PRG;{Dir};1;;False"})
         IO.File.WriteAllLines(Folder & "list.PLF", {a})
@@ -265,7 +265,7 @@ Public Class ListJobsTests
     End Sub
 
     <Fact>
-    Public Sub J17_MultipleRun_StartStepsThroughQueueSkippingLockedRow()
+    Public Sub MultipleRun_StartStepsThroughQueueSkippingLockedRow()
         For Each name In {"A", "B", "C"}
             IO.File.WriteAllLines(Folder & name & ".PRG", {"ASSIGN/CURRUN=0", "ASSIGN/CURCOMMENT="""""}.Concat(Enumerable.Range(1, 15000).Select(Function(i) $"DIM/D{i},10,10.01,0.1,0.1")))
         Next
@@ -289,7 +289,7 @@ Public Class ListJobsTests
     End Sub
 
     <Fact>
-    Public Sub J18_BarcodeOfAListWhoseFileIsGone_StartsNoRunOfTheQueueShown()
+    Public Sub BarcodeOfAListWhoseFileIsGone_StartsNoRunOfTheQueueShown()
         PartProgram("A.PRG")
         IO.File.WriteAllLines(Folder & "seq.QMA", {$"1;A.PRG;{Dir};1;;False", $"2;A.PRG;{Dir};1;;False"})
         AblaufDateiOeffnen(Folder & "seq.QMA")
@@ -309,7 +309,7 @@ Public Class ListJobsTests
     End Sub
 
     <Fact>
-    Public Sub J18_ListOfLists_EditSaveReloadAndLoadListIntoQueue()
+    Public Sub ListOfLists_EditSaveReloadAndLoadListIntoQueue()
         Dim pic = Folder & "group.jpg"
         IO.File.Copy(Folder & "Start.jpg", pic)
         PartProgram("A.PRG")

@@ -1,8 +1,8 @@
 Imports System.Reflection
 Imports System.Threading
 
-''' <summary>Update check (J7), the barcode add-on of part 002 (J35), part 001 as a library (J34), short report (J29),
-''' pictures (J30), grid context window (J31) and the routine configurator (J32).</summary>
+''' <summary>Update check, the barcode add-on of part 002, part 001 as a library, short report,
+''' pictures, grid context window and the routine configurator.</summary>
 Public Class MiscJobsTests
     Implements IDisposable
 
@@ -76,7 +76,7 @@ Public Class MiscJobsTests
     End Function
 
     <Fact>
-    Public Sub J7_UpdateCheck_NewerSetupShowsTheUpdateRow_OlderKeepsItHidden_CloseHidesIt()
+    Public Sub UpdateCheck_NewerSetupShowsTheUpdateRow_OlderKeepsItHidden_CloseHidesIt()
         NewSettingsFolder()
         Dim main = MainForm()
         Dim handle = main.Handle
@@ -99,7 +99,7 @@ Public Class MiscJobsTests
     End Sub
 
     <Fact>
-    Public Sub J35_BarcodeFromFile_RunsTheAddOnsMain_AndReportsAListedMethodItLacks()
+    Public Sub BarcodeFromFile_RunsTheAddOnsMain_AndReportsAListedMethodItLacks()
         Dim folder = NewSettingsFolder()
         Dim main = MainForm()
         main.RegisterKarten.SelectedTab = main.EinzelllaufRegister
@@ -122,7 +122,7 @@ Public Class MiscJobsTests
     End Sub
 
     <Fact>
-    Public Sub J34_UpdaterLibrary_ThreePartSetupName_TakesTheVersionOfTheExeInTheZip_NoPageNoUpdate()
+    Public Sub UpdaterLibrary_ThreePartSetupName_TakesTheVersionOfTheExeInTheZip_NoPageNoUpdate()
         NewSettingsFolder()
         MainForm()
         Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Newtonsoft.Json.dll")
@@ -153,7 +153,7 @@ Public Class MiscJobsTests
     End Sub
 
     <Fact>
-    Public Sub J29_ShortReport_WithoutTheResultConverterLicence_WritesNoReportAndShowsNone()
+    Public Sub ShortReport_WithoutTheResultConverterLicence_WritesNoReportAndShowsNone()
         Dim folder = NewSettingsFolder()
         Dim main = MainForm()
         APPSetting.FolderForErgebnisKonverterInfos = folder
@@ -169,7 +169,7 @@ Public Class MiscJobsTests
     End Sub
 
     <Fact>
-    Public Sub J30_Pictures_BeforeABarcodeStart_PalletPicture_AndTheGroupPictureMenu()
+    Public Sub Pictures_BeforeABarcodeStart_PalletPicture_AndTheGroupPictureMenu()
         Dim folder = NewSettingsFolder()
         Dim main = MainForm()
         Dim png = Path.Combine(folder, "part.png")
@@ -211,7 +211,7 @@ Public Class MiscJobsTests
     End Sub
 
     <Fact>
-    Public Sub J30_PictureBeforeABarcodeStart_WithADisplayTimeOfZero_ArmsItsCloseTimer()
+    Public Sub PictureBeforeABarcodeStart_WithADisplayTimeOfZero_ArmsItsCloseTimer()
         Dim folder = NewSettingsFolder()
         Dim main = MainForm()
         Dim grid = SingleRunGrid(folder, $"part.prg;{folder};P1;")
@@ -227,7 +227,7 @@ Public Class MiscJobsTests
     End Sub
 
     <Fact>
-    Public Sub J31_GridContextWindow_OverARoutineCell_OffersItsEntries_AndRemovesTheRow()
+    Public Sub GridContextWindow_OverARoutineCell_OffersItsEntries_AndRemovesTheRow()
         Dim folder = NewSettingsFolder()
         Dim main = MainForm()
         Dim grid = SingleRunGrid(folder, $"part.prg;{folder};P1;", $"other.prg;{folder};P2;")
@@ -255,7 +255,7 @@ Public Class MiscJobsTests
     End Sub
 
     <Fact>
-    Public Sub J32_Configurator_GetsAndSendsAssignments_CreatesRemovesAndImportsTheCfg()
+    Public Sub Configurator_GetsAndSendsAssignments_CreatesRemovesAndImportsTheCfg()
         Dim folder = NewSettingsFolder()
         Dim main = MainForm()
         main.RegisterKarten.SelectedTab = main.PalettenLaufRegister

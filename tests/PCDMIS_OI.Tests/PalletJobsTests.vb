@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports System.Threading
 
-''' <summary>Pallet run, multi-pallet, probe check and the variables dialogs (J19, J20, J26, J33), run on the
+''' <summary>Pallet run, multi-pallet, probe check and the variables dialogs, run on the
 ''' host stand-in with a small part program.</summary>
 Public Class PalletJobsTests
 
@@ -114,7 +114,7 @@ Public Class PalletJobsTests
     End Function
 
     <Fact>
-    Public Sub J19_PalletRun_WritesPalletBlockIntoRoutineAndStepsPlaces()
+    Public Sub PalletRun_WritesPalletBlockIntoRoutineAndStepsPlaces()
         Dim prg = PalletRoutine(2)
         PCD.App = New PCDLRN.Application()
         Main.Register_2()
@@ -141,7 +141,7 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J19_PalletRun_HitsLearnedByHandSkipsManualAlignmentFromSecondPlace()
+    Public Sub PalletRun_HitsLearnedByHandSkipsManualAlignmentFromSecondPlace()
         Dim prg = PalletRoutine()
         PCD.App = New PCDLRN.Application()
         Main.Register_2()
@@ -159,7 +159,7 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J19_PlaceStepping_WalksTheRowsInSerpentineOrder()
+    Public Sub PlaceStepping_WalksTheRowsInSerpentineOrder()
         File.WriteAllLines(Path.Combine(Folder, "ForTestReleasedList.ini"), {"[Settings]", "RowCount=2", "ColumnCount=3"})
         Main.Lbl_SpannplatzRichtung.Text = "X"
         Main.Lbl_ReihenRichtung.Text = "Y"
@@ -188,7 +188,7 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J20_MultiPallet_AddsTypedAndDroppedPalletsSavesTheSetAndRunsIt()
+    Public Sub MultiPallet_AddsTypedAndDroppedPalletsSavesTheSetAndRunsIt()
         Dim prg = PalletRoutine()
         PCD.App = New PCDLRN.Application()
         File.WriteAllText(Path.Combine(Folder, "PalettenprogrammeListe.ini"), $"Part.PRG;{Folder};P1;;0")
@@ -239,7 +239,7 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J26_ProbeCheck_UncalibratedTipStopsThePalletRunBeforeTheRoutineOpens()
+    Public Sub ProbeCheck_UncalibratedTipStopsThePalletRunBeforeTheRoutineOpens()
         Dim prg = PalletRoutine()
         File.WriteAllText(Path.Combine(Folder, "PROBE1.prb"), "T1A0B0")
         Dim host As New PCDLRN.Application()
@@ -258,7 +258,7 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
-    Public Sub J33_PalletVariablesDialog_EditedValueLandsInValFileAndSavedRoutine()
+    Public Sub PalletVariablesDialog_EditedValueLandsInValFileAndSavedRoutine()
         Dim prg = PalletRoutine()
         PCD.App = New PCDLRN.Application()
         Main.Register_2()

@@ -1,8 +1,8 @@
 Imports System.Reflection
 Imports System.Threading
 
-''' <summary>Barcode start, execution control, result rating, host process and abort handling (J21–J25), add-on
-''' hooks of a run (J8), run on the host stand-in with a small part program.</summary>
+''' <summary>Barcode start, execution control, result rating, host process and abort handling, add-on
+''' hooks of a run, run on the host stand-in with a small part program.</summary>
 Public Class RunJobsTests
 
     Private ReadOnly Folder As String
@@ -63,7 +63,7 @@ Public Class RunJobsTests
     End Function
 
     <Fact>
-    Public Sub J21_BarcodeFromFile_StartsTheRoutineOfItsRowWithTheSplitValues()
+    Public Sub BarcodeFromFile_StartsTheRoutineOfItsRowWithTheSplitValues()
         Routine("ASSIGN/RUNTYPE=""""", "ASSIGN/PARTNO=""""", "ASSIGN/SERIAL=""""", "DIM/D1,10,10.01,0.05,0.05")
         Dim host As New PCDLRN.Application()
         SingleRunRow("P100")
@@ -101,7 +101,7 @@ Public Class RunJobsTests
     End Function
 
     <Fact>
-    Public Sub J21_BarcodeSplitRules_SetupDialogStoresTheStartCodeTheScanLooksUp()
+    Public Sub BarcodeSplitRules_SetupDialogStoresTheStartCodeTheScanLooksUp()
         SingleRunRow("")
         APPSetting.BarcodeNichtSplitten = False
         Dim boxes = ClosingMessageBoxes(
@@ -121,7 +121,7 @@ Public Class RunJobsTests
     End Sub
 
     <Fact>
-    Public Sub J21_BarcodeSplitByLength_NumberedVariableWithoutSectionKeepsTheStartCode()
+    Public Sub BarcodeSplitByLength_NumberedVariableWithoutSectionKeepsTheStartCode()
         Dim boxes = ClosingMessageBoxes(
             Sub()
                 BarcodeSplitParameter = New Trennmuster With {.MusterType = MusterTypes.NachLaenge, .TrennString = "-", .VariablenAnzahl = 2,
@@ -143,7 +143,7 @@ Public Class RunJobsTests
     End Function
 
     <Fact>
-    Public Sub J22_ExecutionControl_CommentPromptAndMessageBoxAreMirroredAndAnsweredByContinue()
+    Public Sub ExecutionControl_CommentPromptAndMessageBoxAreMirroredAndAnsweredByContinue()
         Routine("SET_COMMENT/,COMMENT_TYPE=3,COMMENT_FIELD[1]=Serial number?,N_HITS=2", "COMMENT/OPER,Clamp the part", "DIM/D1,10,10.01,0.05,0.05")
         Dim host As New PCDLRN.Application()
         ' The window is shown, as the start shows it; the prompt brings it forward.
@@ -172,7 +172,7 @@ Public Class RunJobsTests
     End Sub
 
     <Fact>
-    Public Sub J23_ResultRating_DimensionAboveTheWarnLimitColoursTheRowCritical()
+    Public Sub ResultRating_DimensionAboveTheWarnLimitColoursTheRowCritical()
         Routine("DIM/D1,10,10.01,0.05,0.05", "DIM/D2,20,20.04,0.05,0.05")
         Dim host As New PCDLRN.Application()
         APPSetting.WarnGrenze = "50"
@@ -187,7 +187,7 @@ Public Class RunJobsTests
     End Sub
 
     <Fact>
-    Public Sub J24_HostProcess_RestartedAfterTheSetNumberOfRoutinesThenTheRoutineRuns()
+    Public Sub HostProcess_RestartedAfterTheSetNumberOfRoutinesThenTheRoutineRuns()
         Routine("ASSIGN/RUNTYPE=""""", "DIM/D1,10,10.01,0.05,0.05")
         Dim host As New PCDLRN.Application()
         APPSetting.ShutDownCounter = 2
@@ -211,7 +211,7 @@ Public Class RunJobsTests
     End Sub
 
     <Fact>
-    Public Sub J25_AbortHandling_InterruptedRoutineOffersTheAbortOptionsAndAbortEndsTheRun()
+    Public Sub AbortHandling_InterruptedRoutineOffersTheAbortOptionsAndAbortEndsTheRun()
         Routine("COMMENT/INPUT,Serial number?", "DIM/D1,10,10.01,0.05,0.05")
         File.WriteAllText(Path.Combine(Folder, "seq.QMA"), $"1;part.prg;{Folder};1;;False")
         AblaufDateiOeffnen(Path.Combine(Folder, "seq.QMA"))
@@ -236,7 +236,7 @@ Public Class RunJobsTests
     End Sub
 
     <Fact>
-    Public Sub J8_AddOnHooks_ASingleRunReachesItsFourPoints_AMissingAddOnIsReported()
+    Public Sub AddOnHooks_ASingleRunReachesItsFourPoints_AMissingAddOnIsReported()
         Routine("DIM/D1,10,10.01,0.05,0.05")
         Dim host As New PCDLRN.Application()
         APPSetting.ProgrammAmEndeSchliessen = True

@@ -32,7 +32,7 @@ Public Class SettingsJobsTests
     End Function
 
     <Fact>
-    Public Sub J4_SettingsMenu_OpensTheSettingsDialogAndOkSavesIt()
+    Public Sub SettingsMenu_OpensTheSettingsDialogAndOkSavesIt()
         Dim folder = NewSettingsFolder()
         File.WriteAllText(folder & "DefinedStartOffsets.json", "{""Defined"":{""StartOffsets"":[{""ID"":""A1"",""X"":1.5,""Y"":2,""Z"":0}]}}")
         Dim main = Started()
@@ -58,7 +58,7 @@ Public Class SettingsJobsTests
     End Sub
 
     <Fact>
-    Public Sub J4_SettingsRoundTrip_Registry()
+    Public Sub SettingsRoundTrip_Registry()
         NewSettingsFolder()
         Started()
         APPSetting.APPEinstellungenPfadWaehlbar = False
@@ -78,7 +78,7 @@ Public Class SettingsJobsTests
     End Sub
 
     <Fact>
-    Public Sub J4_SettingsRoundTrip_IniFile()
+    Public Sub SettingsRoundTrip_IniFile()
         Dim folder = NewSettingsFolder()
         Started()
         APPSetting.PCDMIS_AutoStart = True
@@ -95,26 +95,26 @@ Public Class SettingsJobsTests
     End Sub
 
     <Fact>
-    Public Sub J6_Logging_WritesDebugTxtOperatorInterfaceLogAndPPLog()
+    Public Sub Logging_WritesDebugTxtOperatorInterfaceLogAndPPLog()
         Dim folder = NewSettingsFolder()
         Dim main = Started()
         DebugMode = True
-        WriteLogFile("J6 log line")
+        WriteLogFile("log line")
         DebugMode = False
-        Assert.Contains("PRC: J6_Logging_WritesDebugTxtOperatorInterfaceLogAndPPLog; J6 log line", File.ReadAllText(LogFileName))
+        Assert.Contains("PRC: Logging_WritesDebugTxtOperatorInterfaceLogAndPPLog; log line", File.ReadAllText(LogFileName))
 
-        Dim boxes = ClosingMessageBoxes(Sub() WriteError("J6 error text", True, False))
+        Dim boxes = ClosingMessageBoxes(Sub() WriteError("error text", True, False))
         main.Hide()
         Assert.Single(boxes)
-        Assert.Contains("J6 error text", File.ReadAllText(folder & "Debug.txt"))
+        Assert.Contains("error text", File.ReadAllText(folder & "Debug.txt"))
 
         APPSetting.LogDateiSchreiben = True
         StartArt = "Manual-Singles"
         ' The start's own next step reads the user: its start timer, stopped in Started, runs on.
         main.TimerStarttimer.Start()
         WaitFor(Function() Not main.TimerStarttimer.Enabled)
-        Run(main, "LogProgrammSchreiben", "C:\Parts\J6.PRG")
-        Assert.Matches("Manual-Singles    " & Environment.UserName & " +C:\\Parts\\J6.PRG \(", File.ReadAllText(folder & "PP.log"))
+        Run(main, "LogProgrammSchreiben", "C:\Parts\Logging.PRG")
+        Assert.Matches("Manual-Singles    " & Environment.UserName & " +C:\\Parts\\Logging.PRG \(", File.ReadAllText(folder & "PP.log"))
     End Sub
 
     ''' <summary>Answers each plain dialog (the password prompt) with the given entries and OK.</summary>
@@ -138,9 +138,9 @@ Public Class SettingsJobsTests
     End Function
 
     <Fact>
-    Public Sub J13_SecurityPassword_ReleasesTheLockOfAListRow()
+    Public Sub SecurityPassword_ReleasesTheLockOfAListRow()
         Dim folder = NewSettingsFolder()
-        File.WriteAllText(folder & "EinzellaufEinrichtung.ini", "J13;C:\Parts\J13.PRG;;;0" & vbCrLf)
+        File.WriteAllText(folder & "EinzellaufEinrichtung.ini", "Locked;C:\Parts\Locked.PRG;;;0" & vbCrLf)
         Dim main = Started()
         APPSetting.EinstellungenPasswort = "geheim"
         Freigabe = False
@@ -169,7 +169,7 @@ Public Class SettingsJobsTests
     End Sub
 
     <Fact>
-    Public Sub J28_ProcessWatchList_ShowsARunningListedProcess_ClosesWhenItIsDeletedFromTheList()
+    Public Sub ProcessWatchList_ShowsARunningListedProcess_ClosesWhenItIsDeletedFromTheList()
         Dim folder = NewSettingsFolder()
         File.WriteAllText(folder & "ProcessList.prl", "PCDQDAS" & vbCrLf)
         Dim main = Started()
@@ -187,8 +187,8 @@ Public Class SettingsJobsTests
         PCDMIS_OI.My.MyProject.Forms.FrmEinstellungen.Close()
         Assert.Equal({"PCDQDAS", own}, File.ReadAllLines(folder & "ProcessList.prl"))
 
-        File.WriteAllText(folder & "J28.PRG", "DIM/D1,1,1,0.1,0.1" & vbCrLf)
-        PCD.Part = New PCDLRN.Application().PartPrograms.Open(folder & "J28.PRG", "CMM1")
+        File.WriteAllText(folder & "Watch.PRG", "DIM/D1,1,1,0.1,0.1" & vbCrLf)
+        PCD.Part = New PCDLRN.Application().PartPrograms.Open(folder & "Watch.PRG", "CMM1")
         Dim shown = PCDMIS_OI.My.MyProject.Forms.FrmAnzeigeDerProzesse
         Assert.Empty(ClosingMessageBoxes(Sub() Run(main, "TimerProgrammEndeEinfachlauf_Tick", main.TimerProgrammEndeEinfachlauf, EventArgs.Empty)))
         Assert.True(shown.Visible)

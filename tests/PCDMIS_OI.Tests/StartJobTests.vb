@@ -1,10 +1,10 @@
 Public Class StartJobTests
 
     <Fact>
-    Public Sub J1_Start_PreparesTheSettingsAndEndsAtTheLicenceCheck()
+    Public Sub Start_PreparesTheSettingsAndEndsAtTheLicenceCheck()
         ' The program itself, started as the README starts it, in a home of its own (settings
         ' folder and registry); the licence stand-in refuses, so the start ends by itself.
-        Dim home = Path.Combine(Path.GetTempPath(), "oi-j1-" & Guid.NewGuid().ToString("N"))
+        Dim home = Path.Combine(Path.GetTempPath(), "oi-start-" & Guid.NewGuid().ToString("N"))
         Dim start As New ProcessStartInfo("mono", "PCDMIS_OI.exe") With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory}
         start.EnvironmentVariables("HOME") = home
         start.EnvironmentVariables("XDG_DATA_HOME") = home
