@@ -425,9 +425,9 @@ Friend Module mdlMehrfacherLauf
                                 If String.IsNullOrEmpty(APPSetting.WarnGrenze) Then
                                     Select Case AnzahlDerOOTMerkmale > 0
                                         'NIO
-                                        Case 1
+                                        Case True
                                             .Rows.Item(AktuellerLauf - 1).DefaultCellStyle.BackColor = APPSetting.FarbeGemessen_NIO
-                                        Case 0
+                                        Case False
                                             'IO
                                             .Rows.Item(AktuellerLauf - 1).DefaultCellStyle.BackColor = APPSetting.FarbeGemessen_IO
                                     End Select
