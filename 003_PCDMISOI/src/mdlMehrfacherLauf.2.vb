@@ -960,8 +960,8 @@ Friend Module mdlMehrfacherLauf
     End Sub
 
     ''' <summary>
-    ''' Restores the list grid from ListenListe.ini: the per-user folder for setting 0, the
-    ''' common folder for 1. Same field order as the save routines. When the file yields no
+    ''' Restores the list grid from ListenListe.ini: the per-user folder for False, the
+    ''' common folder for True. Same field order as the save routines. When the file yields no
     ''' lines, the grid is left as it is.
     ''' </summary>
     Public Sub SchaltflaecheListenListeLaden()
@@ -974,9 +974,9 @@ Friend Module mdlMehrfacherLauf
                 .Rows(0).Height = PictureSize.Mehrfachlauf.Hoehe
 
                 Select Case APPSetting.APPEinstellungenPfadWaehlbar
-                    Case 0
+                    Case False
                         FilePath = APPSetting.FolderAlleUserEinstellungen & "ListenListe.ini"
-                    Case 1
+                    Case True
                         FilePath = APPSetting.FolderAlleEinstellungen & "ListenListe.ini"
                 End Select
 
