@@ -703,7 +703,7 @@ Public Class FrmPalettenlaufKonfigurieren
                             ' A right-hand side of 0 or 1 classifies the name as an on/off range,
                             ' and anything else as a variable. Only the first assignment of each
                             ' name counts.
-                            Case 0, 1
+                            Case "0", "1"
                                 ListBereiche.Add(VarID)
                                 grtProgrammBereiche.Rows.Add()
                                 ' The placeholder row is always last, so Count - 2 is the row just
