@@ -555,14 +555,15 @@ Public Class FrmPalettenlaufKonfigurieren
         Try
             Dim part As PartProgram = PCD.App.ActivePartProgram
             Dim cmds As Commands = part.Commands
-            ' The search limit is lowered to the program's command count and stays lowered in
-            ' APPSetting after this call.
-            If cmds.Count < APPSetting.AnzahlDerZeilenDieBeimVarieblenInsProgrammSchreibenDurchsuchtWerdenObExistieren Then APPSetting.AnzahlDerZeilenDieBeimVarieblenInsProgrammSchreibenDurchsuchtWerdenObExistieren = cmds.Count
+            ' The search limit is lowered to the program's command count for this call only;
+            ' APPSetting keeps its value.
+            Dim endlines As Integer = APPSetting.AnzahlDerZeilenDieBeimVarieblenInsProgrammSchreibenDurchsuchtWerdenObExistieren
+            If cmds.Count < endlines Then endlines = cmds.Count
             Dim cmd As Command
 
             ' Inclusive range from StartKommando up to the limit. Only flow-control commands are
             ' checked, by their left-hand side.
-            For i As Integer = StartKommando To APPSetting.AnzahlDerZeilenDieBeimVarieblenInsProgrammSchreibenDurchsuchtWerdenObExistieren
+            For i As Integer = StartKommando To endlines
                 cmd = cmds.Item(i)
                 If cmd.IsFlowControl Then
                     If VarID = cmd.FlowControlCommand.GetLeftSideOfExpression() Then
