@@ -467,6 +467,8 @@ Public Class FrmPalettenlaufKonfigurieren
 
         Try
 
+            ' The file follows the program now held in PCD.Part, whose name the question shows.
+            configFile = Path.ChangeExtension(PCD.Part?.FullName, ".cfg")
             If File.Exists(configFile) Then
                 ' The config file is deleted only after RemoveConfig succeeds. The main form's
                 ' palette tables and picture are cleared with it.
