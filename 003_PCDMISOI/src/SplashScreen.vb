@@ -34,9 +34,7 @@ Public Class SplashScreen
         End If
 
         'Ab hier alle Controls untereinander verlinken fuer gleiches Draggen des Formulars
-        AddHandler MouseDown, AddressOf Splash_MouseDown
-        AddHandler MouseMove, AddressOf Splash_MouseMove
-
+        ' The form itself is joined by the Handles clauses of both handlers.
         'Draggen des ganzen Formulares Splash setzen für alle Controls alles was auf dem Splash ist 
         For Each c As Control In ListControls(Me)
             ' Every control that ListControls returns feeds the same handlers, so pressing on a
