@@ -125,10 +125,10 @@ Module mdlTabControl
                     ' The index comes from a fixed table of known pages; pages not listed give 0.
                     Dim ind As Integer = GetTabIndex(tp)
 
-                    ' With enough pages present, the page goes to position ind - 1 (e.g. ind 3
-                    ' with 4 pages inserts at 2); otherwise it is appended.
+                    ' With enough pages present, the page goes to position ind (e.g. ind 3
+                    ' with 4 pages inserts at 3); otherwise it is appended.
                     If tc.TabCount >= ind Then
-                        tc.TabPages.Insert(ind - 1, tp)
+                        tc.TabPages.Insert(ind, tp)
                     Else
                         tc.TabPages.Add(tp)
                     End If

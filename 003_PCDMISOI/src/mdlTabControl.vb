@@ -180,8 +180,8 @@ Partial Module mdlTabControl
 
     ''' <summary>
     ''' Adds tp to tc when opt is in optList and removes it otherwise. A page being added goes to
-    ''' the position from GetTabIndex minus one, or is appended when tc has fewer pages than that
-    ''' number. For example, index 3 with 4 pages inserts at position 2, but with 2 pages it
+    ''' the position from GetTabIndex, or is appended when tc has fewer pages than that
+    ''' number. For example, index 3 with 4 pages inserts at position 3, but with 2 pages it
     ''' appends.
     ''' </summary>
     Public Sub AddRemoveTab(ByVal tc As TabControl, ByVal tp As TabPage, ByVal optList As String(), ByVal opt As String, ByVal tr As String)
@@ -192,7 +192,7 @@ Partial Module mdlTabControl
                 If Not tc.TabPages.Contains(tp) Then
                     Dim idx As Integer = GetTabIndex(tp)
                     If tc.TabCount >= idx Then
-                        tc.TabPages.Insert(idx - 1, tp)
+                        tc.TabPages.Insert(idx, tp)
                     Else
                         tc.TabPages.Add(tp)
                     End If
