@@ -598,13 +598,13 @@ Partial Public Class FrmHaupt
                 Case Lng.Registerkarten(17)
                     Dim PresentBarcode As String
                     PresentBarcode = MyStartBarcodeString(tbxBarkodeStart.Text) '->>>>>>>>>>>>>>>>>>  Ergebnis als string!
-                    ' The file check covers StartProgrammNamePalettenlauf. The run itself uses the
-                    ' path last written into lbl_AusgewaehltesProgramm by a matched pallet
-                    ' barcode.
+                    ' The configured StartProgrammNamePalettenlauf is checked, selected as the
+                    ' pallet routine and run; the scanned value is discarded.
                     If APPSetting.NachEinscannenImmerEinProgrammStartenPalettenlauf Then                      'Immer ein Programm starten und int. PP auf 0
 
                         If File.Exists(APPSetting.StartProgrammNamePalettenlauf) = True Then
-                            ProgrammVerzeichnis = lbl_AusgewaehltesProgramm.Text                                  '-->> Palettenlauf 
+                            ProgrammVerzeichnis = APPSetting.StartProgrammNamePalettenlauf                        '-->> Palettenlauf 
+                            If ProgrammFuerPaletteAuswahl(ProgrammVerzeichnis, False) = False Then Exit Sub
                             dgvMessauftragListenPalettenlauf.Visible = False
                             rbtAnsichtProgrammeinstellungen.Checked = True
                             dgvFictureAssignment.Visible = False
@@ -623,8 +623,6 @@ Partial Public Class FrmHaupt
                             If dgvMessauftragListenPalettenlauf.Rows(myDGVrowPlace).Cells("Barcode_Liste").Value = PresentBarcode Then
                                 ProgrammVerzeichnis = dgvMessauftragListenPalettenlauf.Rows(myDGVrowPlace).Cells("Pfad_Liste").Value & dgvMessauftragListenPalettenlauf.Rows(myDGVrowPlace).Cells("Programm_Liste").Value
                                 tbxBarkodeStart.Text = ""
-                                ' This label text is what the pallet "always start" branch above
-                                ' reads on later scans.
                                 lbl_AusgewaehltesProgramm.Text = ProgrammVerzeichnis
                                 PPIn = myDGVrowPlace
                                 IsBarcodeFound = True

@@ -258,6 +258,37 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
+    Public Sub BarcodeWithAlwaysStart_RunsTheConfiguredPalletRoutine()
+        Dim prg = PalletRoutine()
+        ' An other routine, picked by hand before, is the one the pallet page shows.
+        Dim other = Path.Combine(Folder, "Other.PRG")
+        For Each ext In {".PRG", ".cfg", ".val"}
+            File.Copy(Path.ChangeExtension(prg, ext), Path.ChangeExtension(other, ext))
+        Next
+        PCD.App = New PCDLRN.Application()
+        Main.RegisterKarten.SelectedTab = Main.PalettenLaufRegister
+        Main.Register_2()
+        APPSetting.NachEinscannenImmerEinProgrammStartenPalettenlauf = True
+        APPSetting.StartProgrammNamePalettenlauf = prg
+
+        Dim boxes = ClosingMessageBoxes(Sub()
+                                            Answering(Of Form)(Sub(dlg) ChooseFile(dlg, other), Sub() Run("BtLoadRoutine_MouseDown", Main.BtLoadRoutine, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                                            Assert.Equal(other, Main.lbl_AusgewaehltesProgramm.Text)
+                                            Answering(Of FrmVariablePalettenlaufEinrichten)(
+                                                Sub(dlg) dlg.BtOk.PerformClick(),
+                                                Sub()
+                                                    Main.tbxBarkodeStart.Text = "ANY"
+                                                    Assert.True(WaitFor(Function() Main.tbxBarkodeStart.Text = ""))
+                                                    Assert.True(WaitFor(Function() Not APPSetting.WirdGemessen, 30000))
+                                                End Sub)
+                                        End Sub)
+
+        Assert.Empty(boxes)
+        Assert.Equal(prg, Main.lbl_AusgewaehltesProgramm.Text)
+        Assert.Contains("ASSIGN/SERIAL=""S-200""", PlaceCopy(2))
+    End Sub
+
+    <Fact>
     Public Sub PalletVariablesDialog_EditedValueLandsInValFileAndSavedRoutine()
         Dim prg = PalletRoutine()
         PCD.App = New PCDLRN.Application()
