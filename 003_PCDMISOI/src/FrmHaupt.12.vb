@@ -663,7 +663,7 @@ Partial Public Class FrmHaupt
                             .AnzahlDerTeile = CInt(tbx_AnzahlDerTeile.Text)                                          ' anzahl der Bilder gleich Anzahl der Teile
 
                         End With
-                        Call ProgrammFuerPaletteAuswahl(ProgrammVerzeichnis, False)                              ' Gesetzt Abarbeitung
+                        If ProgrammFuerPaletteAuswahl(ProgrammVerzeichnis, False) = False Then Exit Sub          ' Gesetzt Abarbeitung
 
                         ' Bild bei Barcodeleser anzeigen
                         If APPSetting.BildBeiBCAnzeigen And APPSetting.AnzeigeDauerBarcodeStart >= 0 Then      ' Bild bei Barcodeleser anzeigen

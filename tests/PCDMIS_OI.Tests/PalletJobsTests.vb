@@ -289,6 +289,32 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
+    Public Sub BarcodeOfAPalletRoutineThatCannotBeSelected_StartsNoRun()
+        Dim prg = PalletRoutine()
+        File.WriteAllText(Path.Combine(Folder, "PalettenprogrammeListe.ini"), $"Gone.PRG;{Folder};B1;;0")
+        PalettenlaufProgrammeListeFormatierung()
+        SchaltflaechePalettenprogrammListeLaden()
+        Dim host As New PCDLRN.Application()
+        PCD.App = host
+        Main.RegisterKarten.SelectedTab = Main.PalettenLaufRegister
+        Main.Register_2()
+        APPSetting.NachEinscannenImmerEinProgrammStartenPalettenlauf = False
+        APPSetting.BildBeiBCAnzeigen = False
+
+        ' A routine picked by hand before, then the scan of a row whose routine is gone.
+        Dim boxes = ClosingMessageBoxes(Sub()
+                                            Answering(Of Form)(Sub(dlg) ChooseFile(dlg, prg), Sub() Run("BtLoadRoutine_MouseDown", Main.BtLoadRoutine, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                                            Main.tbxBarkodeStart.Text = "B1"
+                                            Assert.True(WaitFor(Function() Main.tbxBarkodeStart.Text = ""))
+                                        End Sub)
+
+        ' Only the selection's routine-not-found message: no pallet run starts to report it again.
+        Assert.Single(boxes)
+        Assert.False(APPSetting.WirdGemessen)
+        Assert.Equal(0, host.PartPrograms.Count)
+    End Sub
+
+    <Fact>
     Public Sub PalletVariablesDialog_EditedValueLandsInValFileAndSavedRoutine()
         Dim prg = PalletRoutine()
         PCD.App = New PCDLRN.Application()
