@@ -167,7 +167,7 @@ Partial Public Class FrmHaupt
                 ProgrammVerzeichnis = ""
                 StartArt = "Barcode Reader"
                 AddOnIsRunning = True
-                Dim AddOnResult As Boolean = RunAddOns(APPSetting.UseAddOns.UseAddOnAfterReceivedDataFromBarCodeReaderForTextBox.Use, APPSetting.UseAddOns.UseAddOnAfterReceivedDataFromBarCodeReader.ListOfUsedMethod,
+                Dim AddOnResult As Boolean = RunAddOns(APPSetting.UseAddOns.UseAddOnAfterReceivedDataFromBarCodeReaderForTextBox.Use, APPSetting.UseAddOns.UseAddOnAfterReceivedDataFromBarCodeReaderForTextBox.ListOfUsedMethod,
                                  Lng.KommentareFuerMSGBOX.Item(97), "After received data from barcode reader for the text box")
                 AddOnIsRunning = False
                 ' If the add-on returns False, the scan is discarded and nothing is started.
@@ -300,10 +300,10 @@ Partial Public Class FrmHaupt
                         Select Case APPSetting.NachEinscannenImmerEinProgrammStartenPalettenlauf
                             Case True
                                 If System.IO.File.Exists(APPSetting.StartProgrammNamePalettenlauf) Then
-                                    ' Only the configured pallet program file is checked for
-                                    ' existence. The program actually run is the one currently
-                                    ' shown in lbl_AusgewaehltesProgramm.
-                                    ProgrammVerzeichnis = lbl_AusgewaehltesProgramm.Text
+                                    ' The configured pallet program is selected as the pallet
+                                    ' routine and run.
+                                    ProgrammVerzeichnis = APPSetting.StartProgrammNamePalettenlauf
+                                    If Not ProgrammFuerPaletteAuswahl(ProgrammVerzeichnis, False) Then Exit Sub
                                     dgvMessauftragListenPalettenlauf.Visible = False
                                     rbtAnsichtProgrammeinstellungen.Checked = True
                                     dgvFictureAssignment.Visible = False
@@ -353,6 +353,7 @@ Partial Public Class FrmHaupt
                                         End With
 
                                         Dim SuchErg0 As Boolean = ProgrammFuerPaletteAuswahl(ProgrammVerzeichnis, False)
+                                        If Not SuchErg0 Then Exit Sub
                                     End If
                                     'Bildschirmanzeige bei PalettenlaufStart
                                     If APPSetting.BildBeiBCAnzeigen And APPSetting.AnzeigeDauerBarcodeStart >= 0 Then
