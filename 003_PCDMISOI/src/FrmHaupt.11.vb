@@ -431,8 +431,9 @@ Partial Public Class FrmHaupt
                 GewaehlteZeile = e.RowIndex
 
                 Select Case e.Button
+                    ' The click and double-click handlers load the routine; mouse-down does not.
                     Case MouseButtons.Left
-                        LoadMRbyMouseClickPallet(Not APPSetting.ProgrammMitDoppelklickStarten, e)
+                        LoadMRbyMouseClickPallet(False, e)
                     Case MouseButtons.Right
                         ' Right-clicking a data column (index above 0) opens the entry editor.
                         ' This requires a release or an empty settings password.

@@ -315,6 +315,28 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
+    Public Sub SingleLeftClickOnAPalletListRoutine_LoadsItOnce()
+        File.WriteAllText(Path.Combine(Folder, "PalettenprogrammeListe.ini"), $"Gone.PRG;{Folder};B1;;0")
+        PalettenlaufProgrammeListeFormatierung()
+        SchaltflaechePalettenprogrammListeLaden()
+        Main.RegisterKarten.SelectedTab = Main.PalettenLaufRegister
+        Main.Register_2()
+        APPSetting.ProgrammMitDoppelklickStarten = False
+        APPSetting.StartMitBarCodeActiv = False
+        Dim grid = Main.dgvMessauftragListenPalettenlauf
+        Dim click As New DataGridViewCellMouseEventArgs(1, 0, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+
+        ' A left click raises mouse-down, then click.
+        Dim boxes = ClosingMessageBoxes(Sub()
+                                            Run("DgvMessauftragListenPalettenlauf_CellMouseDown", grid, click)
+                                            Run("DgvMessauftragListenPalettenlauf_CellMouseClick", grid, click)
+                                        End Sub)
+
+        ' The routine is gone: one load, so its not-found message once.
+        Assert.Single(boxes)
+    End Sub
+
+    <Fact>
     Public Sub PalletVariablesDialog_EditedValueLandsInValFileAndSavedRoutine()
         Dim prg = PalletRoutine()
         PCD.App = New PCDLRN.Application()
