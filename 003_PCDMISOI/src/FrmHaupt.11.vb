@@ -140,7 +140,7 @@ Partial Public Class FrmHaupt
     ''' <summary>
     ''' Nothing happens until APPSetting.APP_Open is true. The window state is stored only while no
     ''' probe dialog exists, so the minimising done by TimerTasteranzeigeMonitor_Tick does not
-    ''' overwrite it. Position and size are saved only while the stored state is 0, which is
+    ''' overwrite it. Position and size are saved only while the window is in
     ''' FormWindowState.Normal, so a minimised or maximised window keeps the last normal bounds.
     ''' </summary>
     Private Sub Frm_Haupt_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged, Me.Move
@@ -149,7 +149,7 @@ Partial Public Class FrmHaupt
                 If Not APPSetting.ProbeDialogExists Then
                     APPSetting.APP_WindowState = Me.WindowState
                 End If
-                If APPSetting.APP_WindowState = 0 Then
+                If Me.WindowState = FormWindowState.Normal Then
                     APPSetting.APP_Left = Me.Left
                     APPSetting.APP_Top = Me.Top
                     APPSetting.APP_Width = Me.Width
