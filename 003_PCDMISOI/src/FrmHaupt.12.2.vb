@@ -142,9 +142,9 @@ Partial Public Class FrmHaupt
                     APPSetting.APP_WindowState = CInt(Me.WindowState)
                 End If
 
-                ' Zero is FormWindowState.Normal. Width and height are only saved in that state,
+                ' Width and height are only saved while the window is in FormWindowState.Normal,
                 ' so maximized or minimized sizes never replace the restore size.
-                If APPSetting.APP_WindowState = 0 Then
+                If Me.WindowState = FormWindowState.Normal Then
                     APPSetting.APP_Width = Me.Width
                     APPSetting.APP_Height = Me.Height
                 End If
@@ -481,10 +481,10 @@ Partial Public Class FrmHaupt
 #Region "Kontextmenü anzeigen"
     ''' <summary>
     ''' Brings this window to the front, records the row and lets Freigabe decide whether rows may
-    ''' be deleted. A left button loads like a single click, so with double-click start off,
-    ''' LoadMRbyMouseClickPallet is reached from both this handler and CellMouseClick. A right click
-    ''' on a data cell opens ListeEintragEinrichten when Freigabe is set or no settings password
-    ''' exists, and shows the locked notice otherwise. A right click on the row header, column -1,
+    ''' be deleted. A left button goes through LoadMRbyMouseClickPallet without loading; the click
+    ''' and double-click handlers load the routine. A right click on a data cell opens
+    ''' ListeEintragEinrichten when Freigabe is set or no settings password exists, and shows the
+    ''' locked notice otherwise. A right click on the row header, column -1,
     ''' shows that row's image without buttons.
     ''' </summary>
     Private Sub DgvMessauftragListenPalettenlauf_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvMessauftragListenPalettenlauf.CellMouseDown
@@ -496,7 +496,7 @@ Partial Public Class FrmHaupt
 
             Select Case e.Button
                 Case MouseButtons.Left
-                    LoadMRbyMouseClickPallet(Not APPSetting.ProgrammMitDoppelklickStarten, e)
+                    LoadMRbyMouseClickPallet(False, e)
                 Case MouseButtons.Right
                     If e.ColumnIndex > 0 Then
                         If Freigabe Or APPSetting.EinstellungenPasswort = "" Then
