@@ -29,9 +29,6 @@ Public Class AppSplashScreen
             End If
         End If
 
-        AddHandler Me.MouseDown, AddressOf Splash_MouseDown
-        AddHandler Me.MouseMove, AddressOf Splash_MouseMove
-
         ' Child controls get the same handlers, so pressing a label or the picture also drags the
         ' window.
         For Each MyControl In ListControls(Me)

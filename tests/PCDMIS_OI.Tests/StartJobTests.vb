@@ -20,4 +20,18 @@ Public Class StartJobTests
             Select(Function(f) File.ReadAllText(f)).Where(Function(t) t.Contains("WindowText")).Single()
         Assert.Contains(AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar), startup)
     End Sub
+
+    <Fact>
+    Public Sub SplashDraggedByItsBackground_MovesByTheMouseTravel()
+        Using splash As New AppSplashScreen()
+            splash.Show()
+            Application.DoEvents()
+            Dim before = splash.Location
+            Dim raise = Sub(name As String, x As Integer) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(splash, {New MouseEventArgs(MouseButtons.Left, 1, x, 10, 0)})
+            raise("OnMouseDown", 10)
+            raise("OnMouseMove", 30)
+            Assert.Equal(before.X + 20, splash.Location.X)
+        End Using
+    End Sub
 End Class
