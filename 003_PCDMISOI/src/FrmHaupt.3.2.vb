@@ -119,6 +119,7 @@ Partial Public Class FrmHaupt
                                 PCD.Part = PCD.App.PartPrograms.Add(TempPP, PCDLRN.UNITTYPE.INCH, "OFFLINE", "PRESET")
                                 System.Threading.Thread.Sleep(500)
                             Else
+                                PCD.App.Visible = PCDLRNVisible
                                 Return False
                             End If
 
