@@ -365,7 +365,8 @@ Partial Public Class FrmHaupt
 
         Catch ex As Exception
 
-            Stop
+            If Debugger.IsAttached Then Stop
+            Mdl_ErrorLog.WriteError(ex.StackTrace, True, False)
 
         End Try
 
