@@ -148,11 +148,11 @@ Partial Public Class FrmHaupt
             SubKey = "\Settings\"
             ' SubKey must be set before the RegKey calls, because they read below it.
             APPSetting.APPEinstellungenPfadWaehlbar = CBool(RegKey("APPEinstellungenPfadWaehlbar", False))
-            APPSetting.FolderAlleEinstellungen = RegKey("FolderAlleEinstellungen", APPSetting.FolderAlleUserEinstellungen)
 
             ' Appends the trailing backslash the folder lists below rely on, e.g. "D:\OI" becomes
             ' "D:\OI\", so the next entry is "D:\OI\Files".
             If APPSetting.FolderAlleUserEinstellungen <> "" AndAlso Not APPSetting.FolderAlleUserEinstellungen.EndsWith("\") Then APPSetting.FolderAlleUserEinstellungen &= "\"
+            APPSetting.FolderAlleEinstellungen = RegKey("FolderAlleEinstellungen", APPSetting.FolderAlleUserEinstellungen)
 
             Dim MyUserAccessRights2 = New Engine.UserAccessRights(APPSetting.FolderAlleUserEinstellungen)
             ' The first folder that is missing and cannot be created makes the whole check fail.

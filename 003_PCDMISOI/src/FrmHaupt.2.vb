@@ -221,7 +221,6 @@ Partial Public Class FrmHaupt
             ' defaults: True for path selection and the all-user folder for the settings folder.
             MdlDeclarations.SubKey = "\Settings\"
             MdlDeclarations.APPSetting.APPEinstellungenPfadWaehlbar = CBool(Mdl_SettingsRegistry.RegKey("APPEinstellungenPfadWaehlbar", CStr(True)))
-            MdlDeclarations.APPSetting.FolderAlleEinstellungen = Mdl_SettingsRegistry.RegKey("FolderAlleEinstellungen", MdlDeclarations.APPSetting.FolderAlleUserEinstellungen)
             MdlDeclarations.DefaultSettingsFile = Path.Combine(MdlDeclarations.APPSetting.FolderAlleUserEinstellungen, String.Format("{0}.ini", System.Windows.Forms.Application.ProductName))
             Dim folders As List(Of String)
             Dim rights As Engine.UserAccessRights
@@ -233,6 +232,7 @@ Partial Public Class FrmHaupt
             If Not String.IsNullOrEmpty(MdlDeclarations.APPSetting.FolderAlleUserEinstellungen) AndAlso Not MdlDeclarations.APPSetting.FolderAlleUserEinstellungen.EndsWith("\") Then
                 MdlDeclarations.APPSetting.FolderAlleUserEinstellungen &= "\"
             End If
+            MdlDeclarations.APPSetting.FolderAlleEinstellungen = Mdl_SettingsRegistry.RegKey("FolderAlleEinstellungen", MdlDeclarations.APPSetting.FolderAlleUserEinstellungen)
             ' The folders are listed parent first, so each CreateDirectory runs after its parent
             ' already exists.
             folders = New List(Of String) From {MdlDeclarations.APPSetting.FolderAlleUserEinstellungen, MdlDeclarations.APPSetting.FolderAlleUserEinstellungen & "Files", MdlDeclarations.APPSetting.FolderAlleUserEinstellungen & "Files\PalletPictures\"}

@@ -58,6 +58,25 @@ Public Class SettingsJobsTests
     End Sub
 
     <Fact>
+    Public Sub Start_SettingsFolderWithoutSeparator_ReadsTheStartAddOnFromItsIniFile()
+        ' A first start: no settings folder stored yet, and the folder as the engine gives it, without
+        ' a trailing separator; its ini file switches on the add-on at the program's start.
+        Dim folder = NewSettingsFolder()
+        File.WriteAllLines(folder & "PCDMIS-OI.ini", {"[AppSettings]", "UseAddOns.UseAddOnStartOfOperatorInterface=True", "UseAddOnStartOfOperatorInterface.ListOfUsedMethod=Main"})
+        APPSetting.FolderAlleUserEinstellungen = folder.TrimEnd(Path.DirectorySeparatorChar)
+        Dim main = MainForm()
+        MainKey = "PCDMIS-OI\"
+        SaveSetting(MainKey, "\Settings\", "APPEinstellungenPfadWaehlbar", "True")
+        SaveSetting(MainKey, "\Settings\", "FolderAlleEinstellungen", "")
+
+        Dim boxes = ClosingMessageBoxes(Sub() Run(main, "UserRights"))
+
+        ' The start add-on is called, and as it is not installed here, reported missing.
+        Assert.Single(boxes)
+        Assert.StartsWith(Lng.KommentareFuerMSGBOX(85) & ":", boxes(0))
+    End Sub
+
+    <Fact>
     Public Sub SettingsRoundTrip_Registry()
         NewSettingsFolder()
         Started()
