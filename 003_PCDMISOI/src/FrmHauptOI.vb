@@ -130,6 +130,7 @@ Partial Public Class FrmHaupt
                                 PCD.Part = PCD.App.PartPrograms.Add(TempPrgFilePath, PCDLRN.UNITTYPE.INCH, "OFFLINE", "PRESET")
                                 Thread.Sleep(500)
                             Else
+                                PCD.App.Visible = bPCDRNVisible
                                 Return False
                             End If
 
