@@ -22,11 +22,10 @@ Module Mdl_Settings
             APPSetting.APPEinstellungenPfadWaehlbar = CBool(RegKey("APPEinstellungenPfadWaehlbar", CStr(True))) 'kann geändert sein, dann nur für Variablen und definierte Speicherorte
 
             'Den Ini-Key mit dem Speicherpfad lesen.
-            APPSetting.FolderAlleEinstellungen = RegKey("FolderAlleEinstellungen", CStr(APPSetting.FolderAlleUserEinstellungen))
-            ' Only the user folder is normalised, and only after it has served as the default.
-            ' With "C:\Data" the user folder becomes "C:\Data\", while FolderAlleEinstellungen
-            ' keeps "C:\Data" if the registry had no value. An empty path stays empty.
+            ' The user folder is normalised before it serves as the default, so with "C:\Data"
+            ' both folders become "C:\Data\" if the registry had no value. An empty path stays empty.
             If APPSetting.FolderAlleUserEinstellungen.EndsWith("\") = False And APPSetting.FolderAlleUserEinstellungen <> "" Then APPSetting.FolderAlleUserEinstellungen += "\"
+            APPSetting.FolderAlleEinstellungen = RegKey("FolderAlleEinstellungen", CStr(APPSetting.FolderAlleUserEinstellungen))
             ' Alle Variablen des Programms lesen
             LokaleVariableLesen()
 

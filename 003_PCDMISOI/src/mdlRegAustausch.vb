@@ -38,13 +38,13 @@ Partial Module mdlRegAustausch
             'Hierbei oder in Select Case als erste Priorität:
             'APPEinstellungenPfadWaehlbar schreiben, da diese den Pfad wie die Opeelemente beeinflussen
             APPSetting.APPEinstellungenPfadWaehlbar = RegKey("APPEinstellungenPfadWaehlbar", CStr(True))
-            APPSetting.FolderAlleEinstellungen = RegKey("FolderAlleEinstellungen", APPSetting.FolderAlleUserEinstellungen)
 
             ' The trailing backslash lets file names be appended directly. An empty folder stays
             ' empty.
             If Not Right(APPSetting.FolderAlleUserEinstellungen, 1) = "\" And APPSetting.FolderAlleUserEinstellungen <> "" Then
                 APPSetting.FolderAlleUserEinstellungen &= "\"
             End If
+            APPSetting.FolderAlleEinstellungen = RegKey("FolderAlleEinstellungen", APPSetting.FolderAlleUserEinstellungen)
 
             'Lokal:
             LokaleVariableLesen()
