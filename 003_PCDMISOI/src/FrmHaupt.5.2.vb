@@ -51,7 +51,7 @@ Partial Public Class FrmHaupt
             With grb_BereicheTabelle
                 ' The areas table is shown only when areas exist and multi-pallet mode is not in
                 ' use.
-                .Visible = CBool(AnzahlEintraege > 0 AndAlso Not MultiPallet?.Use)
+                .Visible = CBool(AnzahlEintraege > 0 AndAlso Not If(MultiPallet?.Use, False))
             End With
 
             With dgvMessauftragPalettenlaufBereiche
@@ -78,7 +78,7 @@ Partial Public Class FrmHaupt
 
             With grb_VariablenTabelle
 
-                .Visible = CBool(AnzahlEintraege > 0 AndAlso Not MultiPallet?.Use)
+                .Visible = CBool(AnzahlEintraege > 0 AndAlso Not If(MultiPallet?.Use, False))
                 ' The variables box takes the "od" position next to a visible areas table,
                 ' otherwise the slot stored for it.
                 If grb_BereicheTabelle.Visible Then
