@@ -534,6 +534,9 @@ CELL_UPDATED:
                             dgvCell.Value = cbx.Text
                             ' Cast Selected Item as StartOffset
                             Dim selectedOffset As Cls_StartOffset = CType(cbx.SelectedItem, Cls_StartOffset)
+                            MultiPallet.CurPallet.StartOffset.X = selectedOffset.X
+                            MultiPallet.CurPallet.StartOffset.Y = selectedOffset.Y
+                            MultiPallet.CurPallet.StartOffset.Z = selectedOffset.Z
 
                             ' Set BackColor to Red if ID is null or empty; otherwise, set to gridBackground
                             dgvCell.Style.BackColor = If(String.IsNullOrWhiteSpace(selectedOffset.ID),
@@ -544,8 +547,8 @@ CELL_UPDATED:
                             .CurrentCell = .Item(colStartCode, .CurrentCell.RowIndex)
                         End With
                         ' SelectedIndex indexes the combobox list, which is DefinedOffset in the
-                        ' same order, so the boxes show the chosen defined offset. Only the ID was
-                        ' written to the pallet; its X, Y and Z stay as they were.
+                        ' same order, so the boxes show the chosen defined offset. Its ID, X, Y and
+                        ' Z were written to the pallet, so APPSetting receives them as well.
                         ChangeStartOffset(MultiPallet.CurPallet, cbx.SelectedIndex, True)
                     End If
                 End If
