@@ -591,7 +591,8 @@ Partial Public Class FrmHaupt
 
 
     ''' <summary>
-    ''' UseSettings draws the grid from the ini file, and New rewrites it with every place released.
+    ''' UseSettings draws the grid from the ini file, and New rewrites it with every place released or
+    ''' blocked as ChkAllPlaces shows, as the grid is drawn.
     ''' Any other value does nothing.
     ''' </summary>
     Private Sub SetSettings(WriteRead As String)
@@ -663,9 +664,9 @@ Partial Public Class FrmHaupt
 
                             p1 = "ReleaseStatus"
                             sec = CStr(i)
-                            ' The string "True" is written here, and readers turn it back into a
-                            ' Boolean with CBool.
-                            key = CStr(True)
+                            ' The string "True" or "False" is written here, and readers turn it
+                            ' back into a Boolean with CBool.
+                            key = CStr(ChkAllPlaces.Checked)
                             IniWrite(p1, sec, key, MessprogrammName)
 
                             i = CInt(sec)

@@ -337,6 +337,26 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
+    Public Sub FixtureGrid_NewReleaseListBlocksThePlacesTheGridShowsBlocked()
+        Dim prg = PalletRoutine()
+        Dim releaseList = Path.Combine(Folder, "ForTestReleasedList.ini")
+        Main.Register_2()
+        Main.RegisterKarten.SelectedTab = Main.PalettenLaufRegister
+        ClosingMessageBoxes(Sub() Assert.True(Main.ProgrammFuerPaletteAuswahl(prg, False)))
+        If Main.dgvFictureAssignment.Visible Then Run("ButConfigPallet_Click", Main.butConfigPallet, EventArgs.Empty)
+        ' The all places box is unticked and no release list is left when the fixture view opens.
+        Main.ChkAllPlaces.Checked = False
+        File.Delete(releaseList)
+
+        Run("ButConfigPallet_Click", Main.butConfigPallet, EventArgs.Empty)
+
+        Dim pictures = Main.dgvFictureAssignment.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)()).Select(Function(c) CStr(c.Tag)).ToList()
+        Assert.Equal(2, pictures.Count)
+        Assert.All(pictures, Sub(t) Assert.StartsWith("BlockedForMeasure", t))
+        Assert.Equal({"False", "False"}, {IniRead("ReleaseStatus", "1", "", releaseList), IniRead("ReleaseStatus", "2", "", releaseList)})
+    End Sub
+
+    <Fact>
     Public Sub PalletVariablesDialog_EditedValueLandsInValFileAndSavedRoutine()
         Dim prg = PalletRoutine()
         PCD.App = New PCDLRN.Application()
