@@ -6,9 +6,9 @@ Partial Public Class FrmHaupt
 
     ''' <summary>
     ''' "UseSettings" loads the grid size and the release statuses from the file into the text boxes
-    ''' and the grid. "New" writes a fresh file from the text boxes with every place released, then
-    ''' runs the add-ons. Any other argument only builds the path. Errors are logged and not
-    ''' rethrown.
+    ''' and the grid. "New" writes a fresh file from the text boxes with every place released or
+    ''' blocked as ChkAllPlaces shows, as the grid is drawn, then runs the add-ons. Any other
+    ''' argument only builds the path. Errors are logged and not rethrown.
     ''' </summary>
     Private Sub SetSettings(WriteRead As String)
         Dim forTestReleasedListFile As String
@@ -80,9 +80,10 @@ Partial Public Class FrmHaupt
                              passendeSpaltenAnzahl, forTestReleasedListFile)
                         IniWrite("Settings", "RowCount", passendeZeilenAnzahl,
                              forTestReleasedListFile)
-                        ' Every place starts released, whatever ChkAllPlaces shows.
+                        ' Every place starts released or blocked as ChkAllPlaces shows, as the
+                        ' grid is drawn.
                         For intPlace As Integer = 1 To passendeSpaltenAnzahl * passendeZeilenAnzahl
-                            IniWrite("ReleaseStatus", intPlace, True,
+                            IniWrite("ReleaseStatus", intPlace, ChkAllPlaces.Checked,
                                                   forTestReleasedListFile)
                             rcCurrentPlace = MeasurePlace(intPlace)
                             ' MeasurePlace leaves curPlace equal to intPlace when it finds the
