@@ -278,8 +278,8 @@ Partial Public Class FrmHaupt
     End Sub
 
     ''' <summary>
-    ''' Runs only on a user pick in the StartOffset combo. Only the ID is written into the current
-    ''' pallet's StartOffset; its X, Y and Z are left unchanged.
+    ''' Runs only on a user pick in the StartOffset combo. The picked offset's ID, X, Y and Z are
+    ''' written into the current pallet's StartOffset.
     ''' </summary>
     Private Sub CbStartOffset_SelectionChangeCommitted(sender As Object, e As EventArgs)
 
@@ -299,6 +299,9 @@ Partial Public Class FrmHaupt
                         ' The selected item is a Cls_StartOffset from DefinedOffset; a blank ID
                         ' marks the cell red.
                         Dim offset As Cls_StartOffset = cb.SelectedItem
+                        MultiPallet.CurPallet.StartOffset.X = offset.X
+                        MultiPallet.CurPallet.StartOffset.Y = offset.Y
+                        MultiPallet.CurPallet.StartOffset.Z = offset.Z
 
                         cell.Style.BackColor = If(Not String.IsNullOrWhiteSpace(offset.ID), .BackgroundColor, System.Drawing.Color.Red)
 
@@ -309,7 +312,7 @@ Partial Public Class FrmHaupt
                     End With
                     ' The combo's SelectedIndex is a position in DefinedOffset, because that list
                     ' is the combo's data source, so the text boxes show the picked offset's
-                    ' coordinates.
+                    ' coordinates; APPSetting receives them from the pallet.
                     ChangeStartOffset(MultiPallet.CurPallet, cb.SelectedIndex, True)
                 End If
             End If

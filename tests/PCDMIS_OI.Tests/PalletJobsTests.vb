@@ -239,6 +239,60 @@ Public Class PalletJobsTests
     End Sub
 
     <Fact>
+    Public Sub MultiPallet_StartOffsetPickedInTheGridIsTheOffsetTheRunUses()
+        Dim prg = PalletRoutine()
+        Utils.Mdl_JsonHandling.WriteJsonFile(Path.Combine(Folder, "DefinedStartOffsets.json"), New PalletRun.OffsetRoot With {
+            .Defined = New PalletRun.Cls_Defined With {.StartOffsets = New ComponentModel.BindingList(Of PalletRun.Cls_StartOffset) From {
+                New PalletRun.Cls_StartOffset With {.ID = "O1", .X = 10, .Y = 20, .Z = 30},
+                New PalletRun.Cls_StartOffset With {.ID = "O2", .X = 110, .Y = 120, .Z = 130}}}})
+        ' A saved set of one pallet with its own start offset (1, 2, 3).
+        Dim json = Path.Combine(Folder, "set.json")
+        Utils.Mdl_JsonHandling.WriteJsonFile(json, New PalletRun.Root With {.MultiPallet = New PalletRun.Multi With {
+            .Name = "Set", .Pallets = New ComponentModel.BindingList(Of PalletRun.Multi.ClsPallets) From {
+                New PalletRun.Multi.ClsPallets With {
+                    .PalletNumber = 1, .PalletName = "Part", .Routine = prg, .Alignment = "",
+                    .StartOffset = New PalletRun.Multi.ClsStartOffset With {.X = 1, .Y = 2, .Z = 3},
+                    .Columns = New PalletRun.Multi.ClsGrid With {.Axis = "X", .Count = 2, .Offset = 50},
+                    .Rows = New PalletRun.Multi.ClsGrid With {.Axis = "Y", .Count = 1, .Offset = 0},
+                    .Place = New ComponentModel.BindingList(Of PalletRun.Multi.ClsPlace),
+                    .TempValFile = New PalletRun.Multi.ClsFile With {.Content = File.ReadAllLines(Path.ChangeExtension(prg, ".val"))}}}}})
+        Dim flags = APPSetting.MultiplePallet
+        APPSetting.MultiplePallet.UseDefinedStartOffset = True
+        APPSetting.MultiplePallet.PresetDefinedStartOffset = False
+        Try
+            ' The start reads the defined start offsets and the multi-pallet flags.
+            ClosingMessageBoxes(Sub()
+                                    Main.StarteinstellungenHauptForm()
+                                    WaitFor(Function() Not Main.TimerStarttimer.Enabled)
+                                End Sub)
+            Main.RegisterKarten.SelectedTab = Main.PalettenLaufRegister
+            Main.Register_2()
+            Dim grid = Main.DgvMultiPallet
+            Dim combo As ComboBox = Nothing
+            AddHandler grid.EditingControlShowing, Sub(s, e) combo = TryCast(e.Control, ComboBox)
+
+            Dim boxes = ClosingMessageBoxes(
+                Sub()
+                    Main.RbMultiPallet.Checked = True
+                    Answering(Of Form)(Sub(dlg) ChooseFile(dlg, json), Sub() Run("PbLoadMultiPallet_MouseDown", Main.PbLoadMultiPallet, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                    Assert.Equal(1, grid.RowCount)
+                    ' The user opens the row's start offset box and picks the second defined offset.
+                    grid.CurrentCell = grid(grid.Columns("StartOffset").Index, 0)
+                    Assert.True(grid.BeginEdit(True))
+                    Assert.NotNull(combo)
+                    combo.SelectedIndex = 1
+                    GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(combo, {EventArgs.Empty})
+                End Sub)
+
+            Assert.Empty(boxes)
+            Assert.Equal("O2", MultiPallet.CurPallet.StartOffset.ID)
+            Assert.Equal({110.0, 120.0, 130.0}, {APPSetting.StartOffsetX, APPSetting.StartOffsetY, APPSetting.StartOffsetZ})
+        Finally
+            APPSetting.MultiplePallet = flags
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ProbeCheck_UncalibratedTipStopsThePalletRunBeforeTheRoutineOpens()
         Dim prg = PalletRoutine()
         File.WriteAllText(Path.Combine(Folder, "PROBE1.prb"), "T1A0B0")
